@@ -1,0 +1,22 @@
+Namespace Drawing2
+
+    Public Class BitmapUtils
+        Private Sub New()
+        End Sub
+
+        Public Shared Function LoadFromFile(Filename As String) As Image
+            Dim BmpFS As IO.FileStream
+            ' FileMode.Open throws when the file is missing instead of creating it. The stream is
+            ' closed on every path.
+            BmpFS = New IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
+
+            Try
+                Return Image.FromStream(BmpFS)
+            Finally
+                BmpFS.Close()
+            End Try
+        End Function
+
+    End Class
+
+End Namespace

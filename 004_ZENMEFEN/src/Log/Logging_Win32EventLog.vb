@@ -1,0 +1,2 @@
+Namespace Log
+End Namespace

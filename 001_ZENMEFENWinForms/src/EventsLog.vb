@@ -39,48 +39,48 @@ Public Class EventsLog
         Select Case IconSize
             Case EventIconSize.Size16
                 Select Case EventType
-                    Case ZENMEFEN.EventsLog.EventType.Errore : Return My.Resources.Critical16
-                    Case ZENMEFEN.EventsLog.EventType.Modifica : Return My.Resources.Edit16
-                    Case ZENMEFEN.EventsLog.EventType.Servizio : Return My.Resources.Gears16
-                    Case ZENMEFEN.EventsLog.EventType.Informazione : Return My.Resources.Info16
-                    Case ZENMEFEN.EventsLog.EventType.Up : Return My.Resources.GreenLed16
-                    Case ZENMEFEN.EventsLog.EventType.Down : Return My.Resources.RedLed16
-                    Case ZENMEFEN.EventsLog.EventType.Avviso : Return My.Resources.Exclamation16
-                    Case ZENMEFEN.EventsLog.EventType.Risolto : Return My.Resources.Spunta16
-                    Case ZENMEFEN.EventsLog.EventType.Assegnazione : Return My.Resources.Add16
-                    Case ZENMEFEN.EventsLog.EventType.Rimozione : Return My.Resources.Remove16
-                    Case ZENMEFEN.EventsLog.EventType.Abbandono : Return My.Resources.Cancel16
-                    Case ZENMEFEN.EventsLog.EventType.Blocco : Return My.Resources.Lock16
-                    Case ZENMEFEN.EventsLog.EventType.Verifica : Return My.Resources.LightBulb16
-                    Case ZENMEFEN.EventsLog.EventType.Stampa : Return My.Resources.Print16
-                    Case ZENMEFEN.EventsLog.EventType.Ripristino : Return My.Resources.Refresh16
-                    Case ZENMEFEN.EventsLog.EventType.Salvataggio : Return My.Resources.Save16
-                    Case ZENMEFEN.EventsLog.EventType.Stop : Return My.Resources.Shutdown16
-                    Case ZENMEFEN.EventsLog.EventType.Sync : Return My.Resources.Sync16
-                    Case ZENMEFEN.EventsLog.EventType.Termine : Return My.Resources.Term16
+                    Case ZENMEFEN.EventsLog.EventType.Critical : Return My.Resources.Critical16
+                    Case ZENMEFEN.EventsLog.EventType.Custom : Return My.Resources.Edit16
+                    Case ZENMEFEN.EventsLog.EventType.Debug : Return My.Resources.Gears16
+                    Case ZENMEFEN.EventsLog.EventType.Information : Return My.Resources.Info16
+                    Case ZENMEFEN.EventsLog.EventType.Start : Return My.Resources.GreenLed16
+                    Case ZENMEFEN.EventsLog.EventType.Stop : Return My.Resources.RedLed16
+                    Case ZENMEFEN.EventsLog.EventType.Warning : Return My.Resources.Exclamation16
+                    Case ZENMEFEN.EventsLog.EventType.AllOk : Return My.Resources.Spunta16
+                    Case ZENMEFEN.EventsLog.EventType.Add : Return My.Resources.Add16
+                    Case ZENMEFEN.EventsLog.EventType.Remove : Return My.Resources.Remove16
+                    Case ZENMEFEN.EventsLog.EventType.Cancel : Return My.Resources.Cancel16
+                    Case ZENMEFEN.EventsLog.EventType.Lock : Return My.Resources.Lock16
+                    Case ZENMEFEN.EventsLog.EventType.Hint : Return My.Resources.LightBulb16
+                    Case ZENMEFEN.EventsLog.EventType.Print : Return My.Resources.Print16
+                    Case ZENMEFEN.EventsLog.EventType.Refresh : Return My.Resources.Refresh16
+                    Case ZENMEFEN.EventsLog.EventType.Save : Return My.Resources.Save16
+                    Case ZENMEFEN.EventsLog.EventType.Shutdown : Return My.Resources.Shutdown16
+                    Case ZENMEFEN.EventsLog.EventType.Synchronization : Return My.Resources.Sync16
+                    Case ZENMEFEN.EventsLog.EventType.Terminal : Return My.Resources.Term16
                     Case Else : Return My.Resources.Edit16
                 End Select
             Case EventIconSize.Size48
                 Select Case EventType
-                    Case ZENMEFEN.EventsLog.EventType.Errore : Return My.Resources.Critical48
-                    Case ZENMEFEN.EventsLog.EventType.Modifica : Return My.Resources.Edit48
-                    Case ZENMEFEN.EventsLog.EventType.Servizio : Return My.Resources.Gears48
-                    Case ZENMEFEN.EventsLog.EventType.Informazione : Return My.Resources.Info48
-                    Case ZENMEFEN.EventsLog.EventType.Up : Return My.Resources.GreenLed48
-                    Case ZENMEFEN.EventsLog.EventType.Down : Return My.Resources.RedLed48
-                    Case ZENMEFEN.EventsLog.EventType.Avviso : Return My.Resources.Exclamation48
-                    Case ZENMEFEN.EventsLog.EventType.Risolto : Return My.Resources.Spunta48
-                    Case ZENMEFEN.EventsLog.EventType.Assegnazione : Return My.Resources.Add48
-                    Case ZENMEFEN.EventsLog.EventType.Rimozione : Return My.Resources.Remove48
-                    Case ZENMEFEN.EventsLog.EventType.Abbandono : Return My.Resources.Cancel48
-                    Case ZENMEFEN.EventsLog.EventType.Blocco : Return My.Resources.Lock48
-                    Case ZENMEFEN.EventsLog.EventType.Verifica : Return My.Resources.LightBulb48
-                    Case ZENMEFEN.EventsLog.EventType.Stampa : Return My.Resources.Print48
-                    Case ZENMEFEN.EventsLog.EventType.Ripristino : Return My.Resources.Refresh48
-                    Case ZENMEFEN.EventsLog.EventType.Salvataggio : Return My.Resources.Save48
-                    Case ZENMEFEN.EventsLog.EventType.Stop : Return My.Resources.Shutdown48
-                    Case ZENMEFEN.EventsLog.EventType.Sync : Return My.Resources.Sync48
-                    Case ZENMEFEN.EventsLog.EventType.Termine : Return My.Resources.Term48
+                    Case ZENMEFEN.EventsLog.EventType.Critical : Return My.Resources.Critical48
+                    Case ZENMEFEN.EventsLog.EventType.Custom : Return My.Resources.Edit48
+                    Case ZENMEFEN.EventsLog.EventType.Debug : Return My.Resources.Gears48
+                    Case ZENMEFEN.EventsLog.EventType.Information : Return My.Resources.Info48
+                    Case ZENMEFEN.EventsLog.EventType.Start : Return My.Resources.GreenLed48
+                    Case ZENMEFEN.EventsLog.EventType.Stop : Return My.Resources.RedLed48
+                    Case ZENMEFEN.EventsLog.EventType.Warning : Return My.Resources.Exclamation48
+                    Case ZENMEFEN.EventsLog.EventType.AllOk : Return My.Resources.Spunta48
+                    Case ZENMEFEN.EventsLog.EventType.Add : Return My.Resources.Add48
+                    Case ZENMEFEN.EventsLog.EventType.Remove : Return My.Resources.Remove48
+                    Case ZENMEFEN.EventsLog.EventType.Cancel : Return My.Resources.Cancel48
+                    Case ZENMEFEN.EventsLog.EventType.Lock : Return My.Resources.Lock48
+                    Case ZENMEFEN.EventsLog.EventType.Hint : Return My.Resources.LightBulb48
+                    Case ZENMEFEN.EventsLog.EventType.Print : Return My.Resources.Print48
+                    Case ZENMEFEN.EventsLog.EventType.Refresh : Return My.Resources.Refresh48
+                    Case ZENMEFEN.EventsLog.EventType.Save : Return My.Resources.Save48
+                    Case ZENMEFEN.EventsLog.EventType.Shutdown : Return My.Resources.Shutdown48
+                    Case ZENMEFEN.EventsLog.EventType.Synchronization : Return My.Resources.Sync48
+                    Case ZENMEFEN.EventsLog.EventType.Terminal : Return My.Resources.Term48
                     Case Else : Return My.Resources.Edit48
                 End Select
             ' Reached when an integer other than 16 or 48 is cast to EventIconSize.

@@ -25,7 +25,7 @@ Partial Public Class TimeLine
     ''' DefaultValue attribute on DayStyle.
     ''' </summary>
     Private pDayStyle As DayStyleEnum 'Stile con cui visualizzare lo sfondo
-    Private WithEvents pBars As New ZENMEFEN.Generic.EventCollection(Of Bar) 'Collezione delle barre
+    Private WithEvents pBars As New ZENMEFEN.Generics.EventCollection(Of Bar) 'Collezione delle barre
     Private pHourFontHeight As Integer = 15 'Altezza in pixel del font dell'ora visualizzata sotto alla barra
     Private pDayFontHeight As Integer = 15 'Altezza in pixel del font del giorno visualizzato sotto alla barra
     Private pTimeScale As TimeScaleEnum = TimeScaleEnum.ContentDays 'Scala temporale visualizzata sulla barra
@@ -435,7 +435,7 @@ Partial Public Class TimeLine
 
     <System.ComponentModel.Description("Barre temporali contenute nel grafico")> _
     <System.ComponentModel.Category("Data")> _
-    Public ReadOnly Property Bars() As ZENMEFEN.Generic.EventCollection(Of Bar)
+    Public ReadOnly Property Bars() As ZENMEFEN.Generics.EventCollection(Of Bar)
         Get
             Return pBars
         End Get
@@ -1292,7 +1292,7 @@ CASECUSTOM:
         End If
     End Sub
 
-    Private Sub pBars_Inserted(sender As Object, e As ZENMEFEN.Generic.ItemIndexEventArgs(Of Bar)) Handles pBars.Inserted
+    Private Sub pBars_Inserted(sender As Object, e As ZENMEFEN.Generics.ItemIndexEventArgs(Of Bar)) Handles pBars.Inserted
         ' Bars need their parent so their own property changes can ask this control to
         ' repaint.
         e.Item.SetParentTimeline(Me)
@@ -1302,7 +1302,7 @@ CASECUSTOM:
         End If
     End Sub
 
-    Private Sub pBars_ItemChanged(sender As Object, e As ZENMEFEN.Generic.ItemIndexSubstituteEventArgs(Of Bar)) Handles pBars.ItemChanged
+    Private Sub pBars_ItemChanged(sender As Object, e As ZENMEFEN.Generics.ItemIndexSubstituteEventArgs(Of Bar)) Handles pBars.ItemChanged
         ' The replaced bar is detached so later changes to it no longer repaint this control.
         e.OldItem.SetParentTimeline(Nothing)
         e.NewItem.SetParentTimeline(Me)
@@ -1313,7 +1313,7 @@ CASECUSTOM:
         End If
     End Sub
 
-    Private Sub pBars_Removed(sender As Object, e As ZENMEFEN.Generic.ItemIndexEventArgs(Of Bar)) Handles pBars.Removed
+    Private Sub pBars_Removed(sender As Object, e As ZENMEFEN.Generics.ItemIndexEventArgs(Of Bar)) Handles pBars.Removed
         e.Item.SetParentTimeline(Nothing)
 
         If pLoading = False Then

@@ -15,6 +15,11 @@ Public Module Extenders
     End Function
 
     <System.CLSCompliant(False), Extension()> _
+    Function FromInteger(ByVal source As UInteger) As System.Net.IPAddress
+        Return Networking.IP.FromInteger(source)
+    End Function
+
+    <System.CLSCompliant(False), Extension()> _
     Function ToInteger(ByVal source As System.Net.IPAddress) As UInteger
         Dim i As Integer
         Dim IpBytes() As Byte = source.GetAddressBytes

@@ -1,7 +1,7 @@
 Imports System.Threading
 Imports System.Windows.Forms
 
-Partial Public Class Thread
+Partial Public Class ThreadBase
 
     ''' <summary>
     ''' The worker thread object. Each Start replaces it, so a reference taken before Start points

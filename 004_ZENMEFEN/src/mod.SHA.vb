@@ -1859,9 +1859,11 @@ Public Class SHA
 
 	Public Enum TimeSpanSymbols As Byte
 		Symbolic = 0 : ShortITA = 1 : ShortENG = 2 : WordITA = 3 : WordENG = 4
+		HH_MM = Symbolic : [Short] = ShortITA : Abbreviation = ShortITA
 	End Enum
 	Public Enum TimeSpanPart As Byte
 		Auto = 0 : Days = 1 : Hours = 2 : Minutes = 3 : Seconds = 4 : Milliseconds = 5
+		None = Auto
 	End Enum
 	Private Shared TimeSpanFormatSymbols(,,) As String = { _
 	  {{"A", ".", ":", ":", ".", ""}, {"A", " g ", " ora ", " min ", " sec ", " ms"}, {"A", " day ", " H ", " min ", " sec ", " ms"}, {"A", " giorno ", " ora ", " minuto ", " secondo ", " millisecondo"}, {"A", " day ", " hour ", " minute ", " second ", " millisecond"}}, _

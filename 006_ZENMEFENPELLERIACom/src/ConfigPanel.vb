@@ -1,4 +1,4 @@
-Imports ZENMEFEN.EventArgs
+Imports ZENMEFEN.EventArguments
 Imports ZENMEFEN.ZLib
 Imports ZENMEFEN.WinForms
 

@@ -43,9 +43,9 @@ Public Class PanelBase
             End If
         End Get
     End Property
-    Public Event Closing(ByVal e As ZENMEFEN.EventArgs.CancellableEventArgs)
+    Public Event Closing(ByVal e As ZENMEFEN.EventArguments.CancellableEventArgs)
     Friend Function OnClosing() As Boolean
-        Dim e As New ZENMEFEN.EventArgs.CancellableEventArgs
+        Dim e As New ZENMEFEN.EventArguments.CancellableEventArgs
         RaiseEvent Closing(e)
         ' All handlers share one args object, so a later handler can clear an earlier Cancel. True
         ' means closing may go on.

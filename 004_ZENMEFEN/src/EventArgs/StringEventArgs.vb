@@ -1,4 +1,4 @@
-Namespace EventArgs
+Namespace EventArguments
 
     Public Class StringEventArgs
         Inherits System.EventArgs

@@ -1,4 +1,4 @@
-Namespace Generic
+Namespace Generics
 ''' <summary>
 ''' Item is a writable public field, so a handler can replace it. The raiser sees the change only if
 ''' it reads the field after raising the event.

@@ -1,7 +1,7 @@
 Imports System.Collections.ObjectModel, System.Globalization
 Imports System.Threading.Thread
 
-Namespace Globalization
+Namespace Localization
     ''' <summary>Represent a Culture-dependent string.</summary>
     Public Class CultureString
         ''' <summary>Represent a Culture-dependent string.</summary>

@@ -1,6 +1,6 @@
 Imports System.Globalization, System.Threading.Thread, System.IO
 
-Namespace Globalization
+Namespace Localization
     ''' <summary>
     ''' A simple carrier of language-dependent string using INIFile and Multiculture implementation.
     ''' </summary>

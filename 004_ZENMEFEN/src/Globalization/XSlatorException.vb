@@ -1,4 +1,4 @@
-Namespace Globalization
+Namespace Localization
     ''' <summary>Exception used when a specified key is not found by XSlator</summary>
     ''' <remarks></remarks>
     Public Class XSlatorKeyNotFoundException

@@ -1,7 +1,7 @@
 Imports ZENMEFEN.Log.ThreadSafe
 Imports System.Threading
 Imports System.Collections.Concurrent
-Imports ZENMEFEN.Threading
+Imports ZENMEFEN.Concurrency
 
 Namespace Log
     ''' <summary>

@@ -57,7 +57,7 @@ Namespace Log
         Implements IDisposable
 
 
-        Public Event ItemWritten(ByVal sender As Object, ByVal e As ZENMEFEN.EventArgs.StringEventArgs)
+        Public Event ItemWritten(ByVal sender As Object, ByVal e As ZENMEFEN.EventArguments.StringEventArgs)
         ''' <summary>
         ''' ItemWriting fires before the Enabled and level checks, with the unformatted text for
         ''' plain writes. ItemWritten fires only after output, with the formatted buffer.
@@ -126,7 +126,7 @@ Namespace Log
             OnClose()
         End Sub
         Protected Overridable Sub OnItemWritten(ByVal Text As String)
-            If Text IsNot Nothing Then RaiseEvent ItemWritten(Me, New ZENMEFEN.EventArgs.StringEventArgs(Text))
+            If Text IsNot Nothing Then RaiseEvent ItemWritten(Me, New ZENMEFEN.EventArguments.StringEventArgs(Text))
         End Sub
         Protected Overridable Sub OnItemWriting(ByVal DateTime As Date, ByVal LogLevel As LogEventLevel, ByVal Text As String)
             If Text IsNot Nothing Then RaiseEvent ItemWriting(Me, New LogWriteEventArgs(DateTime, LogLevel, Text))

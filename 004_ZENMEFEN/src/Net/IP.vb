@@ -1,4 +1,4 @@
-Namespace Net
+Namespace Networking
 
     Public Class IP
         Private Sub New()

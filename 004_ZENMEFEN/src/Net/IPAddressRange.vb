@@ -1,6 +1,6 @@
-Imports ZENMEFEN.Net
+Imports ZENMEFEN.Networking
 
-Namespace Net
+Namespace Networking
 
   ''' <summary>Range di indirizzi IP</summary>
   <Serializable()> Public Class IPAddressRange

@@ -1,6 +1,6 @@
-Imports ZENMEFEN.Net
+Imports ZENMEFEN.Networking
 
-Namespace Net
+Namespace Networking
 
   ''' <summary>Indirizzo fisico di un dispositivo</summary>
   <Serializable()> _

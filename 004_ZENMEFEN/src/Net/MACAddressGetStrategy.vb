@@ -1,4 +1,4 @@
-Namespace Net
+Namespace Networking
 Public Enum MACAddressGetStrategy
     RequestToNode
     UseCache

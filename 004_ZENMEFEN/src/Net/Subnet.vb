@@ -1,6 +1,6 @@
-Imports ZENMEFEN.Net
+Imports ZENMEFEN.Networking
 
-Namespace Net
+Namespace Networking
 
   ''' <summary>Subnet IP</summary>
   Public Class Subnet

@@ -1,6 +1,6 @@
 Imports System.Threading
 
-Namespace Threading
+Namespace Concurrency
 ''' <summary>
 ''' Holds the value as 0 or 1 because Interlocked has no Boolean overload.
 ''' </summary>

@@ -1,0 +1,102 @@
+Imports System.IO
+Imports Xunit
+Imports ZENMEFEN.Log
+
+Public Class BaseLibraryTests
+
+    Private Shared Function TempFile(ByVal Name As String) As String
+        Dim d As String = Path.Combine(Path.GetTempPath, "zmtests-" & Guid.NewGuid.ToString("N"))
+        Directory.CreateDirectory(d)
+        Return Path.Combine(d, Name)
+    End Function
+
+    <Fact>
+    Public Sub RotatingLogFile_WritesToTodaysFileInBothModes()
+        Dim Base As String = TempFile("op.log")
+        Dim Log As New RotatingLogFile(Base)
+        Log.Write("first line")
+        Log.WriteMode = RotatingLogFile.WriteModeEnum.Performance
+        Log.Write("second line")
+        Log.Close()
+        Dim Expected As String = Path.Combine(Path.GetDirectoryName(Base), "op " & Now.ToString("yyyy-MM-dd") & ".log")
+        Assert.Equal(Expected, Log.Filename)
+        Dim Text As String = File.ReadAllText(Expected)
+        Assert.Contains("first line", Text)
+        Assert.Contains("second line", Text)
+    End Sub
+
+    <Fact>
+    Public Sub INIFile_SavesAndReadsBackSectionsAndKeys()
+        Dim FileName As String = TempFile("def.ini")
+        Assert.Throws(Of FileNotFoundException)(Function() New INIFile(FileName, False))
+        Dim Ini As New INIFile(FileName, True)
+        Ini.SetKey("General", "SkipRows", 3)
+        Ini.SetKey("General", "Name", "a=b")
+        Ini.Save()
+        Ini.RemoveKey("General", "SkipRows")
+        Dim Back As New INIFile(FileName)
+        Assert.Equal("3", Back("general", "skiprows"))
+        Assert.Equal("a=b", Back.GetKey("General", "Name", ""))
+        Assert.Equal("0", Back.GetKey("General", "Missing", 0))
+        Assert.False(Ini.IsKeyPresent("General", "SkipRows"))
+    End Sub
+
+    Private Class TestMemory
+        Inherits Config.INIFilePermanentMemory
+        Public Sub New(ByVal FileName As String, ByVal Priority As Config.PermanentMemoryPriority)
+            MyBase.New(FileName, Priority)
+        End Sub
+        Protected Overrides Sub OnConfigItemsInit()
+        End Sub
+        Public Sub Put(ByVal Key As String, ByVal Value As String)
+            SetValue(Key, Value)
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub INIFilePermanentMemory_SecurityPrioritySavesEachChange()
+        Dim FileName As String = TempFile("mem.ini")
+        Dim Mem As New TestMemory(FileName, Config.PermanentMemoryPriority.Security)
+        Mem.Put("Net.Port", "4370")
+        Mem.Put("Plain", "x")
+        Dim Ini As New INIFile(FileName)
+        Assert.Equal("4370", Ini("Net", "Port"))
+        Assert.Equal("x", Ini("Generic", "Plain"))
+    End Sub
+
+    <Fact>
+    Public Sub CRC_KnownCheckValues()
+        Dim Data As Byte() = Text.Encoding.ASCII.GetBytes("123456789")
+        Assert.Equal(&HCBF43926UI, New CRC.CRC32().GetUInteger(Data))
+        Assert.Equal(CUShort(&H29B1), New CRC.CRC16CCITT().GetUShort(Data))
+    End Sub
+
+    <Fact>
+    Public Sub ParamField_FormatsValuesWidthsAndNulls()
+        Dim p As New ParamField("{Code,5}|{Name}|{When:yyyyMMdd}|{Missing|NA}")
+        p.ParamValues.Add("Code", 42)
+        p.ParamValues.Add("Name", "Rossi")
+        p.ParamValues.Add("When", New Date(2026, 12, 15))
+        p.ParamValues.Add("Missing", DBNull.Value)
+        Assert.Equal("   42|Rossi|20261215|NA", p.ToString)
+    End Sub
+
+    <Fact>
+    Public Sub SHA_Conversions()
+        Assert.True(SHA.ConvertToBoolean("si", False))
+        Assert.False(SHA.ConvertToBoolean("0", True))
+        Assert.True(SHA.ConvertToBoolean("not a boolean", True))
+        Assert.Equal("abc", SHA.StringDeApix("'abc'"))
+        Assert.Equal("7", SHA.IsNull(DBNull.Value, "7"))
+        Assert.Equal("02:05", SHA.TimeSpanFormat(New TimeSpan(2, 5, 0), SHA.TimeSpanSymbols.HH_MM, SHA.TimeSpanPart.Hours, SHA.TimeSpanPart.Minutes))
+        Assert.Equal(New String() {"a", "{b;c}", "d"}, SHA.SplitParametricString("a;{b;c};d", ";", "{", "}"))
+    End Sub
+
+    <Fact>
+    Public Sub Crypt_RoundTripsTaggedValuesInsideText()
+        Dim Enc As String = Crypt.GetEncryptedString("secret", "PWS", True)
+        Assert.DoesNotContain("secret", Enc)
+        Assert.Equal("Password=secret;", Crypt.DecryptAll("Password=" & Enc & ";"))
+        Assert.Equal(Enc, Crypt.GetEncryptedString("secret", "PWS", True))
+    End Sub
+End Class

@@ -217,11 +217,9 @@ Namespace ChangeLog
         ''' <remarks>Ogni singola lingua gestita deve mantenere una tipizzazione delle linee coerente</remarks>
         Public Shared Function GetChangeLogItemTypePrefix(ByVal ItemType As ChangeLogItemType, Optional ByVal NotSpecifiedPrefix As String = "*") As String
             ' SELEZIONARE SEMPRE LA LINGUA PRIMARIA
-            Select Case System.Threading.Thread.CurrentThread.CurrentCulture.ToString.Substring(0, 2).ToUpper
-                ' The first two letters of the current culture name choose the language. Every
-                ' culture other than Italian and Spanish gets English labels. A culture name
-                ' shorter than two characters, such as the invariant culture's, makes Substring
-                ' throw.
+            Select Case System.Threading.Thread.CurrentThread.CurrentCulture.TwoLetterISOLanguageName.ToUpper
+                ' The language of the current culture chooses the labels. Every culture other
+                ' than Italian and Spanish (the invariant one included) gets English labels.
                 Case "IT"
                     Select Case ItemType
                         Case ChangeLogItemType.Info

@@ -298,7 +298,7 @@ Public Class EtkSelector
     ''' <summary>
     ''' Returns false before the grid exists, and true for an empty grid where Rows or Columns is 0.
     ''' </summary>
-    Public ReadOnly Property AllSelected() As Boolean
+    Public Property AllSelected() As Boolean
         Get
             If pSelectedEtk Is Nothing Then Return False
             Dim u As Integer
@@ -307,5 +307,12 @@ Public Class EtkSelector
             Next
             Return True
         End Get
+        Set(ByVal value As Boolean)
+            ' Sets every cell; before the grid exists there is nothing to set.
+            If pSelectedEtk Is Nothing Then Return
+            For u As Integer = 0 To pSelectedEtk.Length - 1
+                Me(u) = value
+            Next
+        End Set
     End Property
 End Class

@@ -6,7 +6,7 @@ Public Class EventDetails
     ''' Needs a non-null event. The details follow the event text on the next line, and the caret
     ''' starts at the top.
     ''' </summary>
-    Public Sub New(ByVal [Event] As ZENMEFEN.Data.EventsLogItem)
+    Public Sub New(ByVal [Event] As ZENMEFEN.EventsLogItem)
         MyBase.New()
 
         ' Chiamata richiesta da Progettazione Windows Form.

@@ -92,7 +92,7 @@ Public Class FloatingOnScreenKeyboard
         If hwnd <> IntPtr.Zero Then
             ' Ripristino la tastiera, se minimizzata
             If Not API.ShowWindow(hwnd, API.ShowWindowCommands.Restore) Then
-                Throw New API.ApiException("Errore mostrando la tastiera")
+                Throw New ZENMEFEN.API.ApiException("Errore mostrando la tastiera")
             End If
             ' Se è specificato il controllo, sposto la tastiera per non coprirlo
             If Not Control Is Nothing Then
@@ -100,7 +100,7 @@ Public Class FloatingOnScreenKeyboard
                 System.Threading.Thread.Sleep(100)
                 ' Acquisisco informazioni sulla finestra e sul controllo
                 If Not API.GetWindowRect(hwnd, wndRect) Then
-                    Throw New API.ApiException("Errore acquisizione posizione tastiera")
+                    Throw New ZENMEFEN.API.ApiException("Errore acquisizione posizione tastiera")
                 End If
                 Dim wndWidth = wndRect.Right - wndRect.Left
                 Dim wndHeight = wndRect.Bottom - wndRect.Top
@@ -137,7 +137,7 @@ Public Class FloatingOnScreenKeyboard
                     ScreenFull.Bottom - wndHeight, _
                     wndWidth, _
                     wndHeight, False) Then
-                        Throw New API.ApiException("Errore spostando la tastiera su schermo")
+                        Throw New ZENMEFEN.API.ApiException("Errore spostando la tastiera su schermo")
                     End If
                 ElseIf DeltaYTop > 0 OrElse (DeltaYTop < 0 AndAlso DeltaY < 0 AndAlso DeltaYTop > DeltaY) Then
                     If DeltaYTop < 0 Then
@@ -148,7 +148,7 @@ Public Class FloatingOnScreenKeyboard
                     ScreenFull.Top, _
                     wndWidth, _
                     wndHeight, False) Then
-                        Throw New API.ApiException("Errore spostando la tastiera su schermo")
+                        Throw New ZENMEFEN.API.ApiException("Errore spostando la tastiera su schermo")
                     End If
                 End If
             End If
@@ -166,7 +166,7 @@ Public Class FloatingOnScreenKeyboard
         ' The keyboard is minimized, not closed, so the process keeps running and OnShow can
         ' restore it.
         If Not API.ShowWindow(hwnd, API.ShowWindowCommands.Minimize) Then
-            Throw New API.ApiException("Errore minimizzando la tastiera")
+            Throw New ZENMEFEN.API.ApiException("Errore minimizzando la tastiera")
         End If
     End Sub
 

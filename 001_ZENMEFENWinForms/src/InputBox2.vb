@@ -8,7 +8,7 @@ Public Class InputBox2
 
         Try
             'Crea il componente a seconda delle opzioni attive
-            If pTouchFriendlyInterface Then
+            If Global.ZENMEFEN.WinForms.Options.pTouchFriendlyInterface Then
                 Dlg = New _TouchInputBox
             Else
                 ' The standard InputBox returns an empty string both on Cancel and on empty input,

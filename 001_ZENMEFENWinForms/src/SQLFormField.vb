@@ -28,19 +28,19 @@ Public MustInherit Class SQLFormField
         ' and reading Value then throws.
         Name = Node.Attributes.Item("Name").Value
         Caption = Node.Attributes.Item("Caption").Value
-        InitialValue = GetXMLAttributeValue(Node, "InitialValue")
-        AllowNull = GetXMLAttributeBoolValue(Node, "AllowNull", True)
+        InitialValue = XML.GetXMLAttributeValue(Node, "InitialValue")
+        AllowNull = XML.GetXMLAttributeBoolValue(Node, "AllowNull", True)
         ' The match ignores case and defaults to String. Any other value stops the field from
         ' being built.
-        Select Case GetXMLAttributeValue(Node, "DataType", "String").ToUpper
+        Select Case XML.GetXMLAttributeValue(Node, "DataType", "String").ToUpper
             Case "STRING" : DataType = FieldDataType.String
             Case "NUMBER" : DataType = FieldDataType.Number
             Case "DECIMAL" : DataType = FieldDataType.Decimal
             Case "DATE" : DataType = FieldDataType.Date
             Case Else : Throw New ArgumentOutOfRangeException("DataType del nodo " & Name & " non valido")
         End Select
-        [Readonly] = GetXMLAttributeBoolValue(Node, "ReadOnly", "False")
-        Tag = GetXMLAttributeValue(Node, "Tag")
+        [Readonly] = XML.GetXMLAttributeBoolValue(Node, "ReadOnly", "False")
+        Tag = XML.GetXMLAttributeValue(Node, "Tag")
     End Sub
 
     Public Property Text As String
@@ -105,7 +105,7 @@ Public MustInherit Class SQLFormField
             ' Every caption gets the same width, so all input boxes start at the same left
             ' edge: 10 + CaptionMaxWidth + 10 + 1.
             .Width = ParentControl.CaptionMaxWidth + 10
-            .Text = IsNull(Caption, "Campo '" & Name & "':")
+            .Text = SHA.IsNull(Caption, "Campo '" & Name & "':")
             .Name = Name & "Label"
             .Anchor = AnchorStyles.Left Or AnchorStyles.Top
         End With
@@ -168,7 +168,7 @@ Public Class SQLFormTextBox
     Public Sub New(ByVal Node As XmlNode, ByVal ParentControl As SQLFormControl)
         MyBase.New(Node, ParentControl)
         ' Lines must be integer text, otherwise CInt throws.
-        Lines = CInt(GetXMLAttributeValue(Node, "Lines", "1"))
+        Lines = CInt(XML.GetXMLAttributeValue(Node, "Lines", "1"))
     End Sub
 
     Protected Overrides Sub OnCreateControl()
@@ -237,7 +237,7 @@ Public Class SQLFormComboBox
 
     Public Sub New(ByVal Node As XmlNode, ByVal ParentControl As SQLFormControl)
         MyBase.New(Node, ParentControl)
-        Select GetXMLAttributeValue(Node, "DropDownStyle", "DropDownList").ToUpper
+        Select XML.GetXMLAttributeValue(Node, "DropDownStyle", "DropDownList").ToUpper
             Case "DROPDOWN" : DropDownStyle = ComboBoxStyle.DropDown
             Case "DROPDOWNLIST" : DropDownStyle = ComboBoxStyle.DropDownList
             Case Else : Throw New Exception("Attributo DropDownStyle di " & Name & " non previsto")

@@ -76,7 +76,7 @@ Public Class SerialSettingsControl
             ' bits, One and None.
             If pSettingsCache Is Nothing AndAlso PortComboBox.SelectedIndex >= 0 Then
 
-                pSettingsCache = New Devices.SerialSettingsInfo(CStr(PortComboBox.SelectedItem), _
+                pSettingsCache = New SerialSettingsInfo(CStr(PortComboBox.SelectedItem), _
                                                                 If(BaudrateComboBox.SelectedIndex >= 0, CInt(BaudrateComboBox.SelectedItem), 9600), _
                                                                 If(ParityComboBox.SelectedIndex >= 0, DirectCast([Enum].Parse(GetType(IO.Ports.Parity), CStr(ParityComboBox.SelectedItem), False), IO.Ports.Parity), IO.Ports.Parity.None), _
                                                                 If(BitsComboBox.SelectedIndex >= 0, CByte(BitsComboBox.SelectedItem), CByte(8)), _

@@ -57,7 +57,7 @@ Partial Class _TouchMessageBox2
         NormalFont = New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Regular)
         BoldFont = New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Bold)
         ' Three quarters of the normal size, so 26 becomes 19.5 points.
-        ReducedFont = New Font(Me.Font.FontFamily.Name, FontSize * 3 / 4, FontStyle.Regular)
+        ReducedFont = New Font(Me.Font.FontFamily.Name, CSng(FontSize * 3 / 4), FontStyle.Regular)
 
         ' The sample mixes tall capitals and descenders so the height covers a full line. The
         ' Single result is rounded to Integer.
@@ -254,7 +254,7 @@ Partial Class _TouchMessageBox2
     ''' (their height needs FontSize) while the form is still at full height, then the text measured
     ''' at the final width.
     ''' </summary>
-    Protected Sub PrepareDialog(ByVal Owner As IWin32Window)
+    Friend Sub PrepareDialog(ByVal Owner As IWin32Window)
 
         Dim currentScreen As Screen
         If (Not Owner Is Nothing) Then

@@ -12,6 +12,8 @@ End Enum
 Public Enum AccessContactConfigEnum
     ElectricLock = &H0       ' Elettroserratura - Deadbolt control/Lock control
     ScheduledBell = &H1     ' Campanella programmata
+    RelayLike = ElectricLock
+    Bell = ScheduledBell
 End Enum
 
 Public Enum AttendanceLogFormat
@@ -31,6 +33,12 @@ Public Enum AttendanceType As Byte
     External = 101
     Web = 254
     Unknown = &HFF
+    ' Used by the program's own records (inferred values)
+    NotSpecified = 0
+    RFID2 = 2
+    RFIDWorktocco = 102
+    Aura = 103
+    RFIDWeb = 253
 End Enum
 
 ''' <summary>
@@ -45,4 +53,5 @@ Public Enum ClearDataEnum As Byte
     Users = &H5
     UData = 6
     Workcode = 17
+    UsersOnly = Users
 End Enum

@@ -52,6 +52,7 @@ Public Class ZPacket
         ReadOption = &HB
         WriteOption = &HC
         ReadAttendanceLog = &HD
+        CMD_ATTLOG_RRQ = ReadAttendanceLog
         ClearData = &HE
         ClearAttendanceLog = &HF
         DeleteUser = &H12

@@ -362,10 +362,10 @@ Partial Public MustInherit Class ZTerm
     End Function
 
     Public Shared Function GetConfigKeyName(Key As ConfigKeyEnum) As String
-        Dim retVal As String = [Enum].GetName(GetType(ConfigKeyEnum), Key)
+        ' The first declared name, so an alias (declared last) never reaches the device.
+        Dim retVal As String = GetType(ConfigKeyEnum).GetFields(Reflection.BindingFlags.Public Or Reflection.BindingFlags.Static).First(Function(F) CType(F.GetValue(Nothing), ConfigKeyEnum) = Key).Name
         ' Key names with a leading underscore are reported with "~" instead. For example,
-        ' "_SerialNumber" becomes "~SerialNumber". An undefined key gives Nothing from GetName and
-        ' StartsWith then throws.
+        ' "_SerialNumber" becomes "~SerialNumber". An undefined key makes First throw.
         If retVal.StartsWith("_") Then
             retVal = "~" & retVal.Substring(1)
         End If

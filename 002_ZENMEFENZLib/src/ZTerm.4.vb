@@ -155,7 +155,7 @@ Partial Public MustInherit Class ZTerm
     End Function
 
     Public Function DumpConfig() As SortedDictionary(Of String, String)
-        Dim allPossibleConfig() As String = [Enum].GetNames(GetType(ZTerm.ConfigKeyEnum))
+        Dim allPossibleConfig() As String = [Enum].GetNames(GetType(ConfigKeyEnum))
         Dim cfgName As String = ""
         Dim cfg As New SortedDictionary(Of String, String)
         Dim totOptions As Integer = allPossibleConfig.Length
@@ -205,7 +205,7 @@ Partial Public MustInherit Class ZTerm
     Public Property AccessContactConfig() As AccessContactConfigEnum
         Get
             Try
-                If ReadOption(ZTerm.ConfigKeyEnum.UseNewBell) Then
+                If ReadOption(ConfigKeyEnum.UseNewBell) Then
                     Return AccessContactConfigEnum.ScheduledBell
 
                 Else
@@ -222,20 +222,20 @@ Partial Public MustInherit Class ZTerm
             ' on with "0". These pairs must match the ones CheckAccessContactConfig expects.
             Select Case value
                 Case AccessContactConfigEnum.ElectricLock
-                    WriteOption(ZTerm.ConfigKeyEnum.UseNewBell, False)
-                    WriteConfig(ZTerm.ConfigKeyEnum._LockFunOn, "15")
+                    WriteOption(ConfigKeyEnum.UseNewBell, False)
+                    WriteConfig(ConfigKeyEnum._LockFunOn, "15")
                     Try
                         ' A failure here is ignored, so devices without this option still switch
                         ' mode.
-                        WriteOption(ZTerm.ConfigKeyEnum.isSupportAlarmExt, False)
+                        WriteOption(ConfigKeyEnum.isSupportAlarmExt, False)
                     Catch
 
                     End Try
                 Case AccessContactConfigEnum.ScheduledBell
-                    WriteOption(ZTerm.ConfigKeyEnum.UseNewBell, True)
-                    WriteConfig(ZTerm.ConfigKeyEnum._LockFunOn, "0")
+                    WriteOption(ConfigKeyEnum.UseNewBell, True)
+                    WriteConfig(ConfigKeyEnum._LockFunOn, "0")
                     Try
-                        WriteOption(ZTerm.ConfigKeyEnum.isSupportAlarmExt, True)
+                        WriteOption(ConfigKeyEnum.isSupportAlarmExt, True)
                     Catch
 
                     End Try

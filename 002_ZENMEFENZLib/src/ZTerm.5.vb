@@ -1,4 +1,3 @@
-Imports DraveTra
 Imports ZENMEFEN.ZLib.ZPacket
 Imports ZENMEFEN.ZLib.ZTermCommException
 Imports System.Threading
@@ -741,7 +740,7 @@ Partial Public MustInherit Class ZTerm
         ' Tries only reaches the limit when every attempt timed out, and then this throws if
         ' ThrowException is set.
         If ThrowException AndAlso Tries >= Me.pRetries Then
-            Throw New ZTermCommException(CommandEnum.Reply_Error)
+            Throw New ZTermCommException(ZTermCommException.ErrorEnum.Reply_Timeout)
         End If
 
         Return Pkt

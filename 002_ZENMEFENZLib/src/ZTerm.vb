@@ -1,7 +1,6 @@
 Imports System.Runtime.InteropServices
 Imports System.Collections.Concurrent
 Imports System.Windows.Forms
-Imports ZENMEFEN.ZLib.Utils.Utils
 
 Partial Public MustInherit Class ZTerm
   Implements IDisposable, ICloneable
@@ -10,7 +9,7 @@ Partial Public MustInherit Class ZTerm
   ''' <summary>
   ''' ICloneable.Clone is routed to this method, so each child class decides how it is copied.
   ''' </summary>
-  Protected MustOverride Function OnClone() As Object Implements ICloneable.Clone
+  Protected MustOverride Function OnClone() As Object
   Public MustOverride ReadOnly Property URI() As String
   Protected MustOverride Function OnSend(ByVal Packet As ZPacket) As ZPacket
   Protected MustOverride Function OnCommConnect() As Boolean
@@ -247,10 +246,7 @@ Partial Public MustInherit Class ZTerm
   Private ReadOnly OnDataDownloadProgressMarshaller As New OnDataDownloadProgressDelegate(AddressOf OnDataDownloadProgressEx)
   Private ReadOnly OnDataDownloadEndMarshaller As New OnDataDownloadEndDelegate(AddressOf OnDataDownloadEndEx)
   Private ReadOnly OnDumpConfigProgressMarshaller As New OnDumpConfigProgressDelegate(AddressOf OnDumpConfigProgressEx)
-  ''' <summary>
-  ''' Unlike the other marshallers, this one is not created here.
-  ''' </summary>
-  Private ReadOnly OnUnexpectedErrorMarshaller As OnUnexpectedErrorDelegate
+  Private ReadOnly OnUnexpectedErrorMarshaller As New OnUnexpectedErrorDelegate(AddressOf OnUnexpectedErrorEx)
 
 #End Region
 

@@ -835,6 +835,11 @@ Public Class ZTermCommException : Inherits Exception
         Reply_NonExpectedReply = 2
         Reply_SynchroError = 3
         DeviceError = 4
+        UnknownError = 5
+        FailedAuthentication = 6
+        NotConnected = Not_Connected
+        DeviceNotConnected = Not_Connected
+        NonExpectedReply = Reply_NonExpectedReply
 
         Reply_Error = 2001
         Reply_Retry = 2003
@@ -900,6 +905,12 @@ Public Class ZTermCommException : Inherits Exception
 
             Case ErrorEnum.Reply_SynchroError
                 Return "Synchronization error"
+
+            Case ErrorEnum.UnknownError
+                Return "Unknown error"
+
+            Case ErrorEnum.FailedAuthentication
+                Return "Authentication failed"
 
             Case ErrorEnum.Reply_CommandError
                 Return "Command error"

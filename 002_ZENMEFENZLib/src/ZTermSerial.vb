@@ -1,5 +1,5 @@
 Imports System.Runtime.InteropServices.Marshal
-Imports ZENMEFEN.ZLib.SHA
+Imports ZENMEFEN.SHA
 
 Public Class ZTermSerial
     Inherits ZTerm
@@ -99,7 +99,7 @@ Public Class ZTermSerial
         Dim sp() As ZPacket = Nothing
         ' Packets still queued from earlier traffic are dequeued and only logged, so they are
         ' dropped before the request is written.
-        If PacketsBuf.TryDequeue(ZCmd.NoCommand, sp) Then
+        If PacketsBuf.TryDequeue(ZPacket.CommandEnum.NoCommand, sp) Then
             For Each p In sp
                 AddLog(LogType.LOG, "Trovato pacchetto nel buffer durante pulizia prima dell'invio. Segue dettaglio pacchetto:" & vbCrLf & p.ToString)
             Next

@@ -288,7 +288,7 @@ Public Class ZTermTCP
         If Not ar.IsCompleted Then Exit Sub
 
         '--- Esistenza Socket
-        If Not SocketAlive OrElse Socket Is Nothing Then Exit Sub
+        If Not SocketAlive OrElse Socket Is Nothing OrElse Socket IsNot pSocket Then Exit Sub
 
         Try
 
@@ -670,7 +670,7 @@ Public Class ZTermUDP
         If Not ar.IsCompleted Then Exit Sub
 
         '--- Esistenza socket
-        If Not SocketAlive OrElse Socket Is Nothing Then Exit Sub
+        If Not SocketAlive OrElse Socket Is Nothing OrElse Socket IsNot pSocket Then Exit Sub
 
         Try
             '--- Rileva quanti dati ha ricevuto e li aggiunge al buffer dei dati da leggere

@@ -1,4 +1,4 @@
-Imports ZENMEFEN.ZLib.SHA
+Imports ZENMEFEN.SHA
 
 ''' <summary>
 ''' Classe per la scoperta dei terminali nella rete locale.

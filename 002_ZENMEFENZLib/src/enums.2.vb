@@ -28,6 +28,7 @@ Public Enum ZTermModel
     PW262
     IS560
     I560
+    PW230
 End Enum
 
 ''' <summary>
@@ -619,6 +620,27 @@ Public Enum ConfigKeyEnum
     ZKFP09PARAM
     ZKFP10PARAM
     ZKFP50PARAM
+    ' Names used by the program with no equivalent key: sent as they are
+    UsaLetturaMistaImprontaRFID
+    InfoLetturaImpronte
+    DurataBuzzerPressioneTasto
+    SecondiAzzeramentoLCD
+    ' Names used by the program for existing keys (aliases stay last: GetConfigKeyName sends the first name)
+    cfgMACADDRESS = MAC
+    ip = IPAddress
+    gateway = GATEIPAddress
+    PinHiLow = COMKey
+    cfgNOINSENSORE = _IsOnlyRFMachine
+    DisabilitaLetturaImpronte = OnlyPINCard
+    AbilitaLetturaRFID = _RFCardOn
+    SensibilitaLetturaImpronte = FingerSensitivity
+    BloccaStaccaSpina = LockPWRButton
+    VolumeDiffusioneAudio = VOLUME
+    BIT_ConfigAbilitaFeedbackVocale = VoiceOn
+    AbilitaBeepTastiera = KeyPadBeep
+    FiltroMinutiDoppiaTimbrata = AlarmReRec
+    ForzaInserimentoCodiceTimbrata = _MustChoiceInOut
+    RichiediCodiceLavoroSempre = MustChoiceWorkCode
 End Enum
 
 ''' <summary>
@@ -633,6 +655,17 @@ Public Enum ConnectResult As Integer
     ''' </summary>
     [Error]
     Unknown
+    ' Names used by the program for the same results
+    OK = Connected
+    Timeout = Failed
+    UserNotExist = Unauthorized
+    UserAlreadyExist = Unauthorized
+    EvaluationError = [Error]
+    UnknownError = Unknown
+    ''' <summary>
+    ''' The transport (socket, serial port) could not be opened.
+    ''' </summary>
+    SocketError = 5
 End Enum
 
 ''' <summary>
@@ -724,6 +757,7 @@ Public Enum UserPrivileges As Byte
     Enroller = 1
     SuperUser = 2
     Supervisor = 3
+    Administrator = SuperUser
 End Enum
 
 Public Enum FingerprintAlgorithmEnum As Integer

@@ -381,6 +381,9 @@ Public Class DBUpgrade
         SingleCommands = 1
         SingleVersions = 2
         [Global] = 3
+        ' Other names of Global used by callers.
+        Atomic = [Global]
+        tl_GlobalAndGroup = [Global]
     End Enum
 
 #End Region

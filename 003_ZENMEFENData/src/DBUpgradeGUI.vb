@@ -102,7 +102,7 @@ Friend Class DBUpgradeGUI
             StatusLabel.BackColor = System.Drawing.Color.Red
             StatusLabel.ForeColor = System.Drawing.Color.White
             MessageBox.Show("E' stato salvato il log dell'aggiornamento contenente gli errori avvenuti nel seguente " & _
-                "file: " & My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\" & Text & ".log. Si consiglia di " & _
+                "file: " & IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, Text & ".log") & ". Si consiglia di " & _
                 "inviare tale file all'asistenza tecnica per valutare la procedura da seguire.", _
                 "Salvato file di log degli errori", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
         End If
@@ -344,7 +344,7 @@ Friend Class DBUpgradeGUI
                     Case DBUpgrade.TransactionsLevelEnum.NoTransaction, DBUpgrade.TransactionsLevelEnum.SingleCommands
                         ' The reported version depends on reference identity with DBUp(Version).
                         ' Any other script of that version gets "++" after the number.
-                        If Post.Upgrade Is DBUp(Post.Upgrade.Version) Then
+                        If Post.Upgrade Is DBUp.LastUpgrade(Post.Upgrade.Version) Then
                             CurrentVersionLabel.Text = CStr(Post.Upgrade.Version)
                             PostUpdateDBVersion = Post.Upgrade.Version
                         Else
@@ -354,7 +354,7 @@ Friend Class DBUpgradeGUI
                     ' Each version's transaction is committed only after all its scripts, so only
                     ' the script matching DBUp(Version) moves the version.
                     Case DBUpgrade.TransactionsLevelEnum.SingleVersions
-                        If Post.Upgrade Is DBUp(Post.Upgrade.Version) Then
+                        If Post.Upgrade Is DBUp.LastUpgrade(Post.Upgrade.Version) Then
                             CurrentVersionLabel.Text = CStr(Post.Upgrade.Version)
                             PostUpdateDBVersion = Post.Upgrade.Version
                         End If
@@ -452,7 +452,7 @@ Friend Class DBUpgradeGUI
 
     Private Function WriteLog() As Boolean
         Dim W As StreamWriter = Nothing
-        Dim FullName As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\" & Text & ".log"
+        Dim FullName As String = IO.Path.Combine(My.Computer.FileSystem.SpecialDirectories.MyDocuments, Text & ".log")
         Try
             ' Append mode keeps the logs of earlier runs in the same file.
             W = New StreamWriter(FullName, True)

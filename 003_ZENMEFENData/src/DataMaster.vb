@@ -116,6 +116,10 @@ Public Class DataMaster
         MySQL = 5
         MSOracle = 6
         SunOracle = 7
+        ' Other names of SQLite and SQL Server used by callers.
+        ein_SqliteAdoProvider = SQLite
+        ManagedSQLite = SQLite
+        SqlClient = SQLServer
         ''' <summary>
         ''' Custom means connection, adapter, invariant name and parameter derivation are
         ''' supplied through the events below.
@@ -2419,7 +2423,7 @@ Public Class DataMaster
                         Else
                             ' A Binary parameter whose value is not a Byte array makes this
                             ' CType throw.
-                            BinaryValue = Security.Binary.GetHexStr(CType(P.Value, Byte()), " ")
+                            BinaryValue = ZENMEFEN.Binary.GetHexStr(CType(P.Value, Byte()), " ")
                         End If
                         SB.Append(P.ParameterName & "=" & BinaryValue)
                     Case DbType.Guid

@@ -2,7 +2,7 @@ Imports System.Threading
 Imports System.Data.SqlClient
 
 Friend Class QuickFailOpenThread
-    Inherits Thread
+    Inherits ThreadBase
 
     Public Connection As IDbConnection
     Public Result As Boolean = False
@@ -66,6 +66,6 @@ Friend Class QuickFailOpenThread
         End Try
     End Sub
 
-    Private Sub QuickFailOpenThread_ThreadException(ByVal sender As Object, ByVal e As Thread.ExceptionEventArgs) Handles MyBase.ThreadException
+    Private Sub QuickFailOpenThread_ThreadException(ByVal sender As Object, ByVal e As ThreadBase.ExceptionEventArgs) Handles MyBase.ThreadException
     End Sub
 End Class

@@ -1176,7 +1176,7 @@ Public Class MainForm
                 End Try
 
                 'Ask for values
-                Using Dlg As New WinForms.ZLib.IPAddressChangeDialog(Term.StandardName, CType(DHCP, TriState), IPAddress, ReadFromTerm, Gateway, SubnetMask, UDPPort, TCPPort)
+                Using Dlg As New WinForms.ZLib.IPAddressChangeDialog(Term.StandardName, CType(DHCP, TriState), IPAddress, ReadFromTerm, SubnetMask, Gateway, UDPPort, TCPPort)
                     If Dlg.ShowDialog(Me) = DialogResult.OK Then
                         If Dlg.SelectedUpdateTerm Then
 
@@ -1358,7 +1358,7 @@ Public Class MainForm
     End Sub
 
     Private Sub CompletoToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles CompletoToolStripMenuItem.Click
-        Dim Info As ChangeLogInfo = ChangeLogInfo.LoadFromAssembly(Nothing)
+        Dim Info As ChangeLogInfo = ChangeLogInfo.LoadFromAssembly(System.Reflection.Assembly.GetExecutingAssembly)
 
         Using Dlg As New ChangeLogDialog(Info, Nothing, True)
             Dlg.ShowDialog(Me)

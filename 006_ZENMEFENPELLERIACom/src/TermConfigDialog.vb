@@ -586,7 +586,7 @@ Public Class TermConfigDialog
     Private Sub PinTextBox_KeyDown(sender As Object, e As KeyEventArgs) Handles PinTextBox.KeyDown
     End Sub
 
-    Private Sub PinTextBox_KeyPress(sender As Object, e As KeyPressEventArgs) Handles PinTextBox.KeyPress
+    Private Sub PinTextBox_KeyPress(sender As Object, e As System.Windows.Forms.KeyPressEventArgs) Handles PinTextBox.KeyPress
         'Autorizzo soltano i numeri
         If e.KeyChar < "0" OrElse e.KeyChar > "9" Then
             ' Only digits and backspace are accepted, matching the numeric pin parsed in

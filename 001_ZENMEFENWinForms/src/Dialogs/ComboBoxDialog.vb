@@ -158,22 +158,22 @@ Public Class ComboBoxDialog
     ''' Each row is wrapped with the text of DescrColumn. DescrColumn must name a column of DT, or
     ''' reading the row throws.
     ''' </summary>
-    Public Shared Function Show(ByVal Title As String, ByVal Caption As String, ByVal DT As Data.DataTable, ByVal DescrColumn As String) As Data.DataRow
+    Public Shared Function Show(ByVal Title As String, ByVal Caption As String, ByVal DT As System.Data.DataTable, ByVal DescrColumn As String) As System.Data.DataRow
         Using Dlg As New ComboBoxDialogEx
-            Dim IDtX As IDText(Of Data.DataRow)
+            Dim IDtX As IDText(Of System.Data.DataRow)
 
             Dlg.Text = Title
             Dlg.Caption = Caption
 
             ' Popolo la lista dei valori.
-            For Each DR As Data.DataRow In DT.Rows
-                IDtX = New IDText(Of Data.DataRow)(DR, CStr(Base.SHA.IsNull(DR.Item(DescrColumn), "-")))
+            For Each DR As System.Data.DataRow In DT.Rows
+                IDtX = New IDText(Of System.Data.DataRow)(DR, CStr(SHA.IsNull(DR.Item(DescrColumn), "-")))
                 Dlg.ComboBox.Items.Add(IDtX)
             Next
             If Dlg.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' Only IDText(Of DataRow) items were added, so the cast holds, and ID is the row
                 ' itself.
-                Return CType(Dlg.ComboBox.SelectedItem, IDText(Of Data.DataRow)).ID
+                Return CType(Dlg.ComboBox.SelectedItem, IDText(Of System.Data.DataRow)).ID
             Else
                 Return Nothing
             End If

@@ -127,7 +127,7 @@ Public Class Connectors
         ' included, so check IsConnectorImplemented before requesting a dialog.
         Dim li As New List(Of IDText(Of DataMaster.DataProviderEnum))
 
-        For Each item As DataMaster.DataProviderEnum In [Enum].GetValues(GetType(DataMaster.DataProviderEnum))
+        For Each item As DataMaster.DataProviderEnum In [Enum].GetValues(GetType(DataMaster.DataProviderEnum)).Cast(Of DataMaster.DataProviderEnum).Distinct
             If item <> DataMaster.DataProviderEnum.Custom Then
                 li.Add(New IDText(Of DataMaster.DataProviderEnum)(item, ProviderDescription(item)))
             End If

@@ -220,7 +220,7 @@ Public Class DataMaster
         ' resolves the assembly once, on first use. A copy in the application folder is
         ' preferred over a load by name.
         Static SQLiteAssembly As [Assembly] = Nothing
-        Static SQLiteDLLPath As String = AppPath & "\System.Data.SQLite.dll"
+        Static SQLiteDLLPath As String = IO.Path.Combine(AppPath, "System.Data.SQLite.dll")
         If SQLiteAssembly Is Nothing Then
             If IO.File.Exists(SQLiteDLLPath) Then
                 SQLiteAssembly = [Assembly].LoadFrom(SQLiteDLLPath)

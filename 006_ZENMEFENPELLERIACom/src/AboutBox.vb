@@ -10,9 +10,8 @@ Public Class AboutBox
     End Sub
 
     Private Sub AboutBox_Load(sender As Object, e As EventArgs) Handles MyBase.Load
-        ' Scales the background image from 96 DPI to the monitor's DPI; a 400-pixel width at 144
-        ' DPI becomes 600.
-        Dim imageSize As Size = New Size(Me.BackgroundImage.Size.Width * (Me.DeviceDpi / 96), Me.BackgroundImage.Size.Height * (Me.DeviceDpi / 96))
+        ' Scales the background image by the program's UI scale factor (UI.GetScaleFactor).
+        Dim imageSize As Size = New Size(Me.BackgroundImage.Size.Width * UI.GetScaleFactor(Me), Me.BackgroundImage.Size.Height * UI.GetScaleFactor(Me))
         ' Border and title bar thickness, added back so the client area matches the image exactly.
         Dim switchSize As Size = New Size(Me.Size.Width - Me.ClientSize.Width, Me.Size.Height - Me.ClientSize.Height)
         ' The form stays hidden after loading; SetVisible decides when it appears.

@@ -161,10 +161,10 @@ Friend Module Archive
       Dlg.Progress = 0
       Do While BR.PeekChar >= 0
         Select Case Month.Format
-          Case ArchiveFormat.OnlyTimbs
+          Case ArchiveFormat.OrigTimbsOnly
             Dim Timb As TimbInfo = TimbInfo.FromBinaryReader(BR)
             Timb.WriteToDB(Nothing)
-          Case ArchiveFormat.SyncedTimbEdits, ArchiveFormat.SecurePwD
+          Case ArchiveFormat.OrigAndEditTimbs, ArchiveFormat.OrigAndEditTimbsWithTermID
             Dim Timb As TimbEditResultInfo = TimbEditResultInfo.FromBinaryReader(BR, Month.Format)
             Timb.WriteToDB()
         End Select

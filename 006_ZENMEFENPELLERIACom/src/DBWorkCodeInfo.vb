@@ -45,8 +45,8 @@ Public Class DBWorkCodeInfo
 			                                                  "@Code, " & _
 			                                                  "@Description, " & _
 			                                                  "@Active)", _
-			                                       DM.CreateParameter("@Code", DbType.String), _
-			                                       DM.CreateParameter("@Description", DbType.String), _
+			                                       DM.CreateParameter("@Code", DbType.String, Nothing), _
+			                                       DM.CreateParameter("@Description", DbType.String, Nothing), _
 			                                       DM.CreateParameter("@Active", DbType.Boolean, True))
 		End If
 

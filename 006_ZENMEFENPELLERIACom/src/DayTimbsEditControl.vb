@@ -101,9 +101,9 @@ Public Class DayTimbsEditControl
                 For I = 0 To pDayTimbs.Count - 1
                     If Not pDayTimbs(I).IsDeleted Then
                         If IsStart Then
-                            Start = pDayTimbs(I).Item(False)
+                            Start = pDayTimbs(I).ResultDateTime(False)
                         Else
-                            Res = Res.Add(pDayTimbs(I).Item(False).Subtract(Start))
+                            Res = Res.Add(pDayTimbs(I).ResultDateTime(False).Subtract(Start))
                         End If
                         IsStart = Not IsStart
                     End If
@@ -182,7 +182,7 @@ Public Class DayTimbsEditControl
             .Size = New Size(80 * UI.GetScaleFactor(Me.FindForm), _
                              (Me.Height * UI.GetScaleFactor(Me.FindForm)) - 4),
             .ContextMenuStrip = TimbContextMenu,
-            .Value = Timb.Item(False),
+            .Value = Timb.ResultDateTime(False),
             .Tag = Timb
         }
         TimbCtrl.Font = Me.Font

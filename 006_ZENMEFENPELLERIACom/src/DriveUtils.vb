@@ -157,6 +157,7 @@ Public Class DrivesMonitor
             If value <> pActive Then
                 If value Then
                     'Collega watcher
+                    Try
                     If MountWatcher IsNot Nothing Then MountWatcher.Dispose()
                     Dim Query As New WqlEventQuery()
                     ' WITHIN 1 makes WMI poll about once a second, so events can arrive up to a
@@ -171,6 +172,11 @@ Public Class DrivesMonitor
                         "WHERE TargetInstance isa ""Win32_LogicalDisk"""
                     UnmountWatcher = New ManagementEventWatcher(Query)
                     UnmountWatcher.Start()
+                    Catch ex As Exception
+                        ' Without WMI events (Mono) the monitor stays off; pen drives are read from the toolbar button.
+                        AddLog(EventType.Warning, "Monitor unità rimovibili non disponibile: " & ex.Message)
+                        Return
+                    End Try
                 Else
                     'Scollega watcher
                     MountWatcher.Stop()
@@ -180,7 +186,7 @@ Public Class DrivesMonitor
                     UnmountWatcher.Dispose()
                     UnmountWatcher = Nothing
                 End If
-                ' If a watcher fails to start, the exception leaves pActive unchanged.
+                ' If a watcher fails to start, pActive stays unchanged.
                 pActive = value
             End If
         End Set

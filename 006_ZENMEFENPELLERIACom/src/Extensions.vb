@@ -35,8 +35,9 @@ Module Extensions
         Return User.Code = "677789" OrElse User.Code = "67778"
     End Function
 
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function GetByCode(ByVal List As ZLib.ZTermList, ByVal Code As String, Optional ByVal ExcludeTerm As ZLib.ZTerm = Nothing) As ZLib.ZTerm
-        For Each Term In Terms.Devices
+        For Each Term In List
             ' Codes match ignoring case; the first match wins. ExcludeTerm is compared by
             ' reference, so a term being edited can be skipped when checking that its code is
             ' unique.
@@ -50,6 +51,7 @@ Module Extensions
         Return GetByCode(List, Code, ExcludeTerm) IsNot Nothing
     End Function
 
+    <System.Runtime.CompilerServices.Extension()> _
     Public Function GetByDBID(ByVal List As ZLib.ZTermList, ByVal ID As Integer, Optional ByVal ExcludeTerm As ZLib.ZTerm = Nothing) As ZLib.ZTerm
         For Each Term In List
             ' Info attaches an empty DBTermInfo to any term that lacks one, so this lookup can

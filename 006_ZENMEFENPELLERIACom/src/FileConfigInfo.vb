@@ -20,7 +20,7 @@ Public Class FileConfigInfo
     End Enum
 
     Public Sub New()
-        MyBase.New(Config.DocumentsFolderPath, PermanentMemoryPriority.Medium)
+        MyBase.New(Config.DocumentsFolderPath, PermanentMemoryPriority.Performance)
     End Sub
 
     Protected Overrides Sub OnConfigItemsInit()
@@ -28,7 +28,7 @@ Public Class FileConfigInfo
         MyBase.AddItem(UniqueIDKey, ItemInfo.ValueTypeEnum.String, "")
         ' Status is kept as the enum name, so reordering the enum does not change stored values.
         MyBase.AddItem(VoteStatusKey, ItemInfo.ValueTypeEnum.String, AmazonVoteEnum.NotYetAsked.ToString)
-        MyBase.AddItem(VoteStarsKey, ItemInfo.ValueTypeEnum.Byte, 0)
+        MyBase.AddItem(VoteStarsKey, ItemInfo.ValueTypeEnum.Integer, 0)
         MyBase.AddItem(VoteTextKey, ItemInfo.ValueTypeEnum.String, "")
         MyBase.AddItem(LastVoteDateKey, ItemInfo.ValueTypeEnum.DateTime, Date.MinValue)
         MyBase.AddItem(AmazonVoteClickedKey, ItemInfo.ValueTypeEnum.Boolean, False)

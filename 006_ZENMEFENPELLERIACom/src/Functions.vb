@@ -1203,7 +1203,7 @@ ExitWhile:
                                 If Autosense_Field Then
                                     ' Each user's punch list is loaded once per export run and
                                     ' reused across terminals.
-                                    If Not UsersTimb.Contains(dr.Item("UserID")) Then
+                                    If Not UsersTimb.Contains(CInt(dr.Item("UserID"))) Then
                                         UsersTimb.Add(TimbInfoList.FromDB(dr.Item("UserID"), DataFrom, DataTo.AddDays(1), 0, False))
                                     End If
 

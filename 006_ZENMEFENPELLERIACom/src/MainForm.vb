@@ -200,7 +200,7 @@ Public Class MainForm
             Next
 
             If MainModule.StartParams.Debug = True Then
-                AddLog(EventType.Debug, "MainForm.Load. AutoScaleFactor = " & Me.AutoScaleFactor.ToString & " , DPI = " & Me.DeviceDpi & ", UI.GetScaleFactor = " & UI.GetScaleFactor(Nothing) & ", 32 size => " & 32 * UI.GetScaleFactor(Nothing))
+                AddLog(EventType.Debug, "MainForm.Load. AutoScaleFactor = " & Me.AutoScaleFactor.ToString & " , AutoScaleDimensions = " & Me.CurrentAutoScaleDimensions.ToString & ", UI.GetScaleFactor = " & UI.GetScaleFactor(Nothing) & ", 32 size => " & 32 * UI.GetScaleFactor(Nothing))
             End If
 
             UI.RegisterToolStrip(MainToolStrip, 32)

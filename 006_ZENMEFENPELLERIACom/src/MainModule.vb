@@ -191,7 +191,7 @@ Module MainModule
       If OpLog IsNot Nothing Then
         ' Autoflush is used so that each line reaches the file even if the process dies soon
         ' after.
-        OpLog.WriteMode = RotatingLogFile.WriteModeEnum.wm_BRAutoflush
+        OpLog.WriteMode = RotatingLogFile.WriteModeEnum.SecureWrite
         OpLog.Write("------------------------------------------------------------")
         OpLog.Write("[" & Type.ToString.PadRight(7) & "] " & Text & " (segue dettaglio)")
         OpLog.Write(SHA.ExceptionToString(Ex))
@@ -199,7 +199,7 @@ Module MainModule
         ' The file is closed after the block so the detail is on disk. The next Write reopens it
         ' in the mode restored below.
         OpLog.Close()
-        OpLog.WriteMode = RotatingLogFile.WriteModeEnum.wm_AROnewOnChange
+        OpLog.WriteMode = RotatingLogFile.WriteModeEnum.Performance
       End If
     End If
   End Sub

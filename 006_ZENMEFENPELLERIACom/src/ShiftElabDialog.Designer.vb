@@ -258,6 +258,6 @@ Partial Class ShiftElabDialog
     Friend WithEvents ParamsPanel As Panel
     Friend WithEvents StatusPanel As Panel
     Friend WithEvents StatusLabel As Label
-    Friend WithEvents ProgressBar As ProgressBar
+    Friend WithEvents ProgressBar As System.Windows.Forms.ProgressBar
     Friend WithEvents BackgroundWorker As System.ComponentModel.BackgroundWorker
 End Class

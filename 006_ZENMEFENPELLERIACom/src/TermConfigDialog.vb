@@ -294,8 +294,8 @@ Public Class TermConfigDialog
                     ' "|".
                     Dim idx As Integer = Riga.IndexOf("|")
                     If idx > 0 AndAlso idx < Riga.Length - 1 Then
-                        Dim Format As String = Riga.Substring(0, idx).Trim.StringDeApix
-                        Dim Text As String = Riga.Substring(idx + 1).Trim.StringDeApix
+                        Dim Format As String = StringDeApix(Riga.Substring(0, idx).Trim)
+                        Dim Text As String = StringDeApix(Riga.Substring(idx + 1).Trim)
                         ' Built as (ID, text) like the "Personalizzato" entry below. The part
                         ' after "|" becomes the ID, which is the format string; the part before it
                         ' is what the list shows.

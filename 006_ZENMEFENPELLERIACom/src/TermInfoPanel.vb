@@ -28,7 +28,7 @@ Public Class TermInfoPanel
             Dim LastContact As Date = CDate(MainModule.DM.ExecuteScalar("SELECT LastOnline FROM Devices WHERE ID = " & SelectedDevice.Info.ID, Date.MinValue))
             FirmwareLabel.Text = My.Resources.Lang.LastContact
             If LastContact > Date.MinValue Then
-                FirmwareTextBox.Text = LastContact.FormatDateTimeAgo & " [" & LastContact.ToString & "]"
+                FirmwareTextBox.Text = FormatDateTimeAgo(LastContact) & " [" & LastContact.ToString & "]"
             Else
                 FirmwareTextBox.Text = My.Resources.Lang.Never.ToLower
             End If

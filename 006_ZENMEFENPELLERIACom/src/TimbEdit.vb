@@ -264,9 +264,9 @@ Public Class TimbEditInfo
 					.pUserID = BR.ReadInt32
 					.pFunctionKey = BR.ReadInt32
 					.pEditDateTime = New Date(BR.ReadInt64)
-					' TermID exists only from Nov2011 archives onward. Older records leave it
+					' TermID exists only in OrigAndEditTimbsWithTermID archives. Older records leave it
 					' at 0.
-					If ArchiveVersion >= ArchiveFormat.Nov2011 Then .pTermID = BR.ReadInt32
+					If ArchiveVersion >= ArchiveFormat.OrigAndEditTimbsWithTermID Then .pTermID = BR.ReadInt32
 					.RecordState = TimbEditRecordStateEnum.Unchanged
 
 					Return Temp
@@ -292,7 +292,7 @@ Public Class TimbEditInfo
 		BW.Write(UserID)
 		BW.Write(FunctionKey)
 		BW.Write(EditDateTime.Ticks)
-		If ArchiveVersion >= ArchiveFormat.Nov2011 Then BW.Write(pTermID)
+		If ArchiveVersion >= ArchiveFormat.OrigAndEditTimbsWithTermID Then BW.Write(pTermID)
 	End Sub
 
 	Public Shared Sub WriteFillerToFile(ByVal BW As BinaryWriter, ByVal ArchiveVersion As ArchiveFormat)

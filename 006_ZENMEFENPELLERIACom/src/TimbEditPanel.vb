@@ -313,7 +313,7 @@ Public Class TimbEditPanel
             ' The view reloads before the setting is saved, and the setting is saved only on a
             ' user change, never during Load.
             OnSelectionChanged()
-            SetConfig("Arrot", CType(ArrotComboBox.SelectedItem, IDText(Of Integer)).ID)
+            SetConfig("Arrot", CStr(CType(ArrotComboBox.SelectedItem, IDText(Of Integer)).ID))
         End If
     End Sub
 

@@ -27,13 +27,13 @@ Friend Module UI
             FRM.SuspendLayout()
             ' The IsHandleCreated check is there because reading Handle would force the handle to
             ' be created.
-            If FRM.IsHandleCreated Then SendMessage(FRM.Handle, WM.SETREDRAW, False, 0)
+            If FRM.IsHandleCreated Then SendMessage(FRM.Handle, WindowMessages.WM_SETREDRAW, False, 0)
             ResizeComponents(sender)
             ' This is posted with BeginInvoke, so the extra PerformLayout runs only after this
             ' handler returns and ResumeLayout has run.
             FixToolStripsResizingAsync(sender)
         Finally
-            If FRM.IsHandleCreated Then SendMessage(FRM.Handle, WM.SETREDRAW, True, 0)
+            If FRM.IsHandleCreated Then SendMessage(FRM.Handle, WindowMessages.WM_SETREDRAW, True, 0)
             FRM.ResumeLayout(True)
             FRM.Refresh()
         End Try

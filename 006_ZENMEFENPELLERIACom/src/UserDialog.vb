@@ -105,7 +105,7 @@ Public Class UserDialog
 		CurrentWebPasswordStatus = User.WebPasswordStatus
 		For i As Integer = 0 To WebPermissionsCheckedListBox.Items.Count - 1
 			Dim Permission As IDText(Of Byte) = CType(WebPermissionsCheckedListBox.Items(i), IDText(Of Byte))
-			WebPermissionsCheckedListBox.SetItemChecked(i, User(Permission.ID))
+			WebPermissionsCheckedListBox.SetItemChecked(i, User.Perms(Permission.ID))
 		Next
 
 		If User.WebLastAccess IsNot Nothing AndAlso User.WebLastAccessIP IsNot Nothing Then
@@ -241,7 +241,7 @@ Public Class UserDialog
                 If WebPermissionsCheckedListBox.Tag IsNot Nothing Then
                     For i As Integer = 0 To WebPermissionsCheckedListBox.Items.Count - 1
                         Dim Permission As IDText(Of Byte) = CType(WebPermissionsCheckedListBox.Items(i), IDText(Of Byte))
-                        .Item(Permission.ID) = WebPermissionsCheckedListBox.GetItemChecked(i)
+                        .Perms(Permission.ID) = WebPermissionsCheckedListBox.GetItemChecked(i)
                     Next
                 End If
 

@@ -109,10 +109,10 @@ Public Class UsersPanel
         ' The web column reads like "yes: <cartellino>, <presenti> (1)". " (1)" is added only for
         ' PlainText password status. With access but no permission flags the text is just "yes: ".
         Select Case U.WebPasswordStatus
-            Case WebPasswordStatusEnum.None
+            Case WebPasswordStatusEnum.NotSet
                 WebAccessText = Lang.No.ToLower & ":" & Lang.PasswordNotSet.ToLower
 
-            Case WebPasswordStatusEnum.PlainText, WebPasswordStatusEnum.HashV1
+            Case WebPasswordStatusEnum.PlainText, WebPasswordStatusEnum.Encrypted
                 If U.PermAccess Then
                     WebAccessText = ""
                     If U.PermCartellino Then

@@ -160,8 +160,9 @@ Public Class IPAddressChangeDialog
     Private Sub IPAddressTextbox_Validating(ByVal sender As Object, ByVal e As CancelEventArgs) Handles IPAddressTextbox.Validating
         Dim CheckAddress As IPAddress = Nothing
 
-        ' In DHCP mode nothing is checked, so an empty address is accepted.
-        If Me.StaticIPRadioButton.Checked Then
+        ' In DHCP mode nothing is checked, so an empty address is accepted; the address box is
+        ' checked whenever it is shown (as EnableDisableFields shows it).
+        If Me.StaticIPRadioButton.Checked OrElse Not Me.UpdateTermCheckBox.Checked Then
             'Test IPAddress textbox
             If Me.IPAddressTextbox.Text.Trim.Length = 0 Then
                 e.Cancel = True

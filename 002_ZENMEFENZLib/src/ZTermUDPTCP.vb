@@ -464,13 +464,14 @@ Public Class ZTermTCP
     End Function
 
     Protected Overrides Function OnCommDisconnect() As Boolean
-        If pSocket IsNot Nothing Then
+        ' Taken once: a receive callback failing on the closing socket disconnects at the same time
+        Dim Socket As Socket = System.Threading.Interlocked.Exchange(pSocket, Nothing)
+        If Socket IsNot Nothing Then
             ' Cleared before Close so that callbacks completing with ObjectDisposedException or
             ' with no data do not re-arm.
             SocketAlive = False
-            pSocket.Close()
-            pSocket.Dispose()
-            pSocket = Nothing
+            Socket.Close()
+            Socket.Dispose()
             Return True
         Else
             ' No socket means there was nothing to close.

@@ -9,8 +9,10 @@ dotnet build ZENMEFEN.sln -v q -nologo >/dev/null
 export MONO_IOMAP=all ZTERM_DISCOVERY_ADDRESS=127.0.0.1
 # The customisation key that the program's installation creates (HKLM\Software\PELLERIA-COM, Mono's registry).
 csharp -e 'Microsoft.Win32.Registry.LocalMachine.CreateSubKey("Software\\PELLERIA-COM").Dispose();' >/dev/null
-mono stubs/ZTermStub/bin/Debug/net48/ZTermStub.exe stubs/ZTermStub/terminal1.txt -a 127.0.0.1 -q </dev/null &
-trap 'kill $! 2>/dev/null' EXIT
+mono stubs/ZTermStub/bin/Debug/net48/ZTermStub.exe stubs/ZTermStub/terminal1.txt -a 127.0.0.1 -q </dev/null & stubs=$!
+# The update-check and device-info services, at the address of the program's config file.
+(cd stubs/SoapStandIn && exec mono bin/Debug/net48/SoapStandIn.exe 8086 </dev/null >/dev/null) & stubs="$stubs $!"
+trap 'kill $stubs 2>/dev/null' EXIT
 sleep 2
 run=(); [ -n "${DISPLAY:-}" ] || run=(xvfb-run -a)
 "${run[@]}" mono 006_ZENMEFENPELLERIACom/src/bin/Debug/net48/PELLERIACom.exe "$@"

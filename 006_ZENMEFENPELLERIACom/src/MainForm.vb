@@ -165,7 +165,7 @@ Public Class MainForm
 
             ' Help menu entries are hidden when the customisation gives them no target.
             GuidaInLineaToolStripMenuItem.Visible = (Custom.GuideFilename <> "")
-            RichiediAssistenzaToolStripMenuItem.Visible = (Custom.SupportEMail <> "")
+            RichiediAssistenzaToolStripMenuItem.Visible = (Custom.SupportEMail <> "" OrElse Custom.SupportURL <> "")
             ControllaAggiornamentiToolStripMenuItem.Visible = Custom.EnableAutoupdate
             PaginaWebAggiornamentiToolStripMenuItem.Visible = (Custom.UpdatesURL <> "")
 

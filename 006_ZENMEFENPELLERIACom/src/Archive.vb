@@ -57,7 +57,7 @@ Friend Module Archive
       FS = New IO.FileStream(Filename, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.None)
       BW = New IO.BinaryWriter(FS)
       DM.CreateTransaction()
-      Timbs = TimbEditResultInfoList.LoadFromDB(Month.Month, Month.Month.AddMonths(1), 0, True)
+      Timbs = TimbEditResultInfoList.LoadFromDB(0, Month.Month, Month.Month.AddMonths(1), 0, True, True) ' work-code punches too: the whole month leaves
       Dlg.ProgressMax = Timbs.Count
       Dlg.Progress = 0
       For Each Timb As TimbEditResultInfo In Timbs

@@ -1,5 +1,6 @@
 Public Class CartelliniPanel
-    Private Loading As Boolean
+    ' True until Load ends, so the designer's initial values are not saved over the settings.
+    Private Loading As Boolean = True
     Private WithEvents Calc As TimeCardCalc
 
     Private Sub CartelliniPanel_Load(sender As Object, e As EventArgs) Handles MyBase.Load

@@ -46,7 +46,7 @@ Public Class DBTermInfo
     Dim S As String = DR.GetValue(Of String)("MACAddress", Nothing)
     ' A null column gives Nothing, an empty string gives PhysicalAddress.None, and anything else
     ' must parse as a MAC address or Parse throws.
-    If S Is Nothing Then MACAddress = Nothing Else If S.Length > 0 Then MACAddress = PhysicalAddress.Parse(S) Else : MACAddress = PhysicalAddress.None
+    If S Is Nothing Then MACAddress = Nothing Else If S.Length > 0 Then MACAddress = PhysicalAddress.Parse(S) Else MACAddress = PhysicalAddress.None
     DiscardTimbs = DR.GetValue(Of Boolean)("DiscardTimbs", False)
   End Sub
 

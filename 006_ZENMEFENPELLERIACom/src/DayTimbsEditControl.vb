@@ -517,8 +517,8 @@ Public Class DayTimbsEditControl
         If MessageBox.Show(String.Format("Ripristinare lo stato originale della giornata annullando le eventuali timbrature modificate/aggiunte/rimosse di {0:dddd dd/MM/yyyy}?", Me.DayDate), "Ripristino giornata", MessageBoxButtons.OKCancel, MessageBoxIcon.Question, MessageBoxDefaultButton.Button1) = Windows.Forms.DialogResult.OK Then
             Try
                 ' Removes all edits of this user from DayDate up to the next day, for example
-                ' 20/03 to 21/03.
-                DB.DeleteTimbEditByUserDateInterval(Me.UserID, Me.DayDate, Me.DayDate.AddDays(1))
+                ' 20/03 to 21/03, both at the virtual midnight as the day's punches are shown.
+                DB.DeleteTimbEditByUserDateInterval(Me.UserID, Me.DayDate + Config.VirtualMidnightTime, Me.DayDate.AddDays(1) + Config.VirtualMidnightTime)
                 For Each Timb In pDayTimbs
                     ' Punches with an original just drop their edit. Manual punches leave the
                     ' month list.

@@ -2020,7 +2020,7 @@ ExitWhile:
                 End If
                 Filters.LoadLastUsedValues()
 
-                Calc.InitLocalReport(Rep, False)
+                Calc.InitLocalReport(Rep, Filters.GroupByTerm)
                 Calc.Calc(Filters)
 
                 ' Scrive su disco il file della stampa
@@ -2065,7 +2065,7 @@ ExitWhile:
 
                         ' The report is re-initialised before every Calc, because one LocalReport
                         ' is reused for all users.
-                        Calc.InitLocalReport(Rep, False)
+                        Calc.InitLocalReport(Rep, Filters.GroupByTerm)
                         If Calc.Calc(Filters) Then
                             ' Ha calcolato la timecard; crea il file nella cartella di destinazione
                             FS = New IO.FileStream(FName, IO.FileMode.Create, IO.FileAccess.Write)

@@ -175,10 +175,11 @@ Public Class ShiftElabDialog
             Exit Sub
         End If
 
+        ' The pickers give days: the period runs from the start of From to the end of To.
         StartElab(New ParamsInfo(
             IDText(Of Integer).GetSelectedID(Me.UsersComboBox, 0),
             If(Me.PeriodDatesRadioButton.Checked,
-            New Period(Me.FromDateTimePicker.Value, Me.ToDateTimePicker.Value), Nothing)
+            New Period(Me.FromDateTimePicker.Value.Date, Me.ToDateTimePicker.Value.Date.AddDays(1)), Nothing)
             ))
     End Sub
 

@@ -327,7 +327,7 @@ Public Class TimbEditPanel
             ' The month's edits are deleted in one transaction. On failure it is rolled back, and
             ' the Finally reload shows whatever the database holds.
             DM.CreateTransaction()
-            DeleteTimbEditByUserDateInterval(CurrentUserID, CurrentMonth, CurrentMonth.AddMonths(1))
+            DeleteTimbEditByUserDateInterval(CurrentUserID, CurrentMonth + Config.VirtualMidnightTime, CurrentMonth.AddMonths(1) + Config.VirtualMidnightTime)
             DM.CommitTransaction()
         Catch ex As Exception
             DM.RollBackTransaction()

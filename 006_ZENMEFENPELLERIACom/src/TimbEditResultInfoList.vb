@@ -153,9 +153,9 @@ Public Class TimbEditResultInfoList
             ' hours.
             If Not List(I).IsDeleted Then
                 If IsStartDate Then
-                    StartEntering = List(I).DateTime
+                    StartEntering = List(I).ResultDateTime(False)
                 Else
-                    WorkTS = WorkTS.Add(List(I).DateTime.Subtract(StartEntering))
+                    WorkTS = WorkTS.Add(List(I).ResultDateTime(False).Subtract(StartEntering))
                 End If
                 IsStartDate = Not IsStartDate 'Si alternano entrata e uscita!
             End If
@@ -219,7 +219,7 @@ Public Class TimbEditResultInfoList
                 XMin = X.Minute
                 ' A new virtual day, or a gap over 16 hours, starts again with an entry.
                 If D.Date <> DPrec.Date OrElse D.Subtract(DLast).TotalHours > 16 Then
-                    DPrec = X.Date
+                    DPrec = D.Date
                     InSend = True
                 Else
                     InSend = Not InSend
@@ -286,9 +286,9 @@ Public Class TimbEditResultInfoList
                 End If
 
                 If DateIsStart Then
-                    Start = T.DateTime
+                    Start = T.ResultDateTime(False)
                 Else
-                    S.UserWorkedTime += T.DateTime - Start
+                    S.UserWorkedTime += T.ResultDateTime(False) - Start
                 End If
             End If
         Next

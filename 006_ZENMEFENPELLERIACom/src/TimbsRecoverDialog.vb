@@ -344,11 +344,11 @@ Public Class TimbsRecoverDialog
                                 End If
                                 ' CByte and CUInt throw on a non-numeric or out-of-range field 3
                                 ' or 4, which aborts and rolls back the whole run.
-                                Dim newBatchID As Integer = DB.InsertTimb(currentBatch.TermID, TimbDateTime, dip.ID, Nothing, CByte(tokens(3)), attType, CUInt(tokens(4)), batchID, TimbDirectionEnum.NotSet, Nothing, m)
-                                ' A punch counts as imported when InsertTimb returns a value
-                                ' different from the one the previous call returned (at first, the
-                                ' new batch ID). An equal value counts it as duplicate.
-                                If newBatchID <> oldBatchID Then
+                                ' The header's ID is the terminal's own ID (its Devices.Code); Timbs.Device holds Devices.ID.
+                                Dim newBatchID As Integer = DB.InsertTimb(If(Terms.Devices.GetByCode(CStr(currentBatch.TermID))?.Info().ID, 0), TimbDateTime, dip.ID, Nothing, CByte(tokens(3)), attType, CUInt(tokens(4)), batchID, TimbDirectionEnum.NotSet, Nothing, m)
+                                ' INSERT OR IGNORE changed no row for a duplicate (the returned rowid
+                                ' can't tell: a new punch's ID may equal the batch ID).
+                                If CLng(m.ExecuteScalar("SELECT changes()")) > 0 Then
                                     result.ImportedTimbs += 1
                                 Else
                                     result.DuplicatedTimbs += 1

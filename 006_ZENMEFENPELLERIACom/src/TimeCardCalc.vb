@@ -144,7 +144,8 @@ Public Class TimeCardCalc
                     ' cleared.
                     UserGroupID = CInt(DM.ExecuteScalar("SELECT ID FROM UsersGroups WHERE Code = @Code", 0, DM.CreateParameter("@Code", DbType.String, Selection.UserGroupCode)))
                     If UserGroupID = 0 Then Throw New ArgumentException(String.Format(My.Resources.Lang.InexistantUsersGroupCode, Selection.UserGroupCode))
-                    sql = String.Concat("SELECT * FROM [Users] WHERE [Group] = ", UserGroupID, If(Selection.FiredUsersToo, "", " AND [Active] <> 0"), " ORDER BY [Surname], [Name];")
+                    ' CStr: four Object arguments would bind the vararg Concat overload, which Mono refuses.
+                    sql = String.Concat("SELECT * FROM [Users] WHERE [Group] = ", CStr(UserGroupID), If(Selection.FiredUsersToo, "", " AND [Active] <> 0"), " ORDER BY [Surname], [Name];")
                 Case TimeCardCalc.SelectionTypeEnum.ByUserID
                     sql = String.Concat("SELECT * FROM [Users] WHERE ID = ", Selection.UserID)
                 Case Else
@@ -191,7 +192,7 @@ Public Class TimeCardCalc
                                         ' when there is one, otherwise the original time. Without
                                         ' it, the resulting time is shown. Deleted punches take no
                                         ' slot.
-                                        Giorno("Timb" & TimbNo) = If(Selection.ShowOrigTimbs, If(Timb.EditTimb IsNot Nothing, Timb.EditTimb.DateTime, Timb.OrigDateTime), Timb.DateTime)
+                                        Giorno("Timb" & TimbNo) = If(Selection.ShowOrigTimbs, If(Timb.EditTimb IsNot Nothing, Timb.EditTimb.DateTime, Timb.OrigDateTime), Timb.ResultDateTime(False))
                                         Giorno("Timb" & TimbNo & "IsOrig") = Timb.IsOriginal
                                         TimbNo = TimbNo + 1
                                         ' Only Timb1 to Timb8 exist, so later punches of the day
@@ -234,7 +235,7 @@ Public Class TimeCardCalc
                                     TimbNo = 1
                                     For Each Timb As TimbEditResultInfo In Timbs
                                         If Not Timb.IsDeleted Then
-                                            Giorno("Timb" & TimbNo) = If(Selection.ShowOrigTimbs, If(Timb.EditTimb IsNot Nothing, Timb.EditTimb.DateTime, Timb.OrigDateTime), Timb.DateTime)
+                                            Giorno("Timb" & TimbNo) = If(Selection.ShowOrigTimbs, If(Timb.EditTimb IsNot Nothing, Timb.EditTimb.DateTime, Timb.OrigDateTime), Timb.ResultDateTime(False))
                                             Giorno("Timb" & TimbNo & "IsOrig") = Timb.IsOriginal
                                             TimbNo = TimbNo + 1
                                             If TimbNo > 8 Then Exit For
@@ -282,6 +283,8 @@ Public Class TimeCardCalc
         Me.CartellinoDataSet = New CartellinoDataSet
         If Report.DataSources.Count > 0 Then Report.DataSources.Clear()
         Report.DataSources.Add(New ReportDataSource("Cartellini", Me.CartellinoDataSet.Cartellini))
+        ' Removed first: a LocalReport used again must not raise the handler once per earlier call.
+        RemoveHandler Report.SubreportProcessing, AddressOf Cartellino_SubreportProcessing
         AddHandler Report.SubreportProcessing, AddressOf Cartellino_SubreportProcessing
     End Sub
 

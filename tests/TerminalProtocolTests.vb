@@ -79,6 +79,15 @@ Public Class TerminalProtocolTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub AttendanceLog_ExtraSmallRecordsGiveTheUsersCode()
+        Dim Seed As String = StandIn.DefaultSeed.Replace("~Platform=ZMM220_TFT", "~Platform=ZEM500").Replace("~ExtendFmt=1", "~ExtendFmt=0")
+        Using S As New StandIn("127.0.7.8", Seed, "-q"), T As ZTerm = Connected("UDP://127.0.7.8")
+            Assert.Equal(AttendanceLogFormat.ExtraSmall, T.AttendanceLogFormat)
+            Assert.Equal({"1001", "1002", "1001", "1002"}, T.ReadAttendanceLog(False).Select(Function(R) R.GetUserCode()))
+        End Using
+    End Sub
+
     ''' <summary>The record of a punch given on the stand-in's console, once it is in the log</summary>
     Private Shared Function WaitForPunch(ByVal T As ZTerm, ByVal Code As String) As AttendanceRecord
         For I As Integer = 1 To 50

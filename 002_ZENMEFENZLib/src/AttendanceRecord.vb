@@ -18,7 +18,8 @@ Public Class AttendanceRecord
     ''' User index (Long and ExtraSmall records); ExtraSmall records carry no other user code.
     ''' </summary>
     Public ReadOnly UserCodeOld As UInt16
-    Private ReadOnly UserCode As String
+    ''' <summary>User code; for ExtraSmall records ZTerm.ReadAttendanceLog sets it from the terminal's user list</summary>
+    Friend UserCode As String
 
     Public Sub New(ByVal Buf() As Byte, ByVal Pos As Integer, ByVal Format As AttendanceLogFormat)
         Select Case Format

@@ -466,6 +466,13 @@ Partial Public MustInherit Class ZTerm
             If AttData IsNot Nothing Then
 
                 AttendanceRecords = ParseAttLogPermissive(AttData, Me.AttendanceLogFormat, RetryWrongAttendanceReading)
+                If Me.AttendanceLogFormat = AttendanceLogFormat.ExtraSmall Then
+                    ' These records hold only the user's index on the terminal
+                    For Each R In AttendanceRecords
+                        Dim U As UserInfo = Me.Users.ItemByIndex(R.UserCodeOld)
+                        If U IsNot Nothing Then R.UserCode = U.Code
+                    Next
+                End If
 
             End If
             If RetryWrongAttendanceReading IsNot Nothing AndAlso RetryWrongAttendanceReading.Length > 0 Then

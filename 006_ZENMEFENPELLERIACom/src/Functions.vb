@@ -1440,7 +1440,6 @@ ExitWhile:
         Dim TimbList As New TimbFileRecordList
         Dim ParzDlg As New WaitDialog(MainFrm)
         Dim FileNo As Integer
-        Dim ElabTimbLastRecID As Integer
         Dim ShiftHelper As ShiftElabHelper = If(Config.ShiftIdentify, New ShiftElabHelper(), Nothing)
 
         Try
@@ -1493,10 +1492,6 @@ ExitWhile:
             ' The USB import opens its own batch, named after the disk or file, and records
             ' per-file results in it.
             CurrentDownloadBatch = New DownloadBatchInfo() With {.ID = DB.InsertDownloadBatch(False, DownloadBatchTitle, Nothing)}
-
-            ' Seeds the duplicate test below. A returned ID equal to the previous one means the
-            ' insert was skipped, so ElabTimbLastRecID must always hold the last ID returned.
-            ElabTimbLastRecID = DB.GetLastInsertedID
 
             For Each DatFile In Files
                 ParzDlg.Progress = 0
@@ -1561,11 +1556,11 @@ ExitWhile:
 
                                 ' Only new punches of known users are counted in RecCount and
                                 ' passed to shift identification. A duplicate only increases
-                                ' DupeCount.
-                                If FileNo <> ElabTimbLastRecID Then
+                                ' DupeCount. INSERT OR IGNORE changed no row for a duplicate (the
+                                ' returned rowid can't tell: the first punch's ID may equal the batch ID).
+                                If CLng(DM.ExecuteScalar("SELECT changes()")) > 0 Then
                                     ' Inserita timbratura
                                     If ShiftHelper IsNot Nothing Then ShiftHelper.SetShiftInfo(TimbInDB, True, DM)
-                                    ElabTimbLastRecID = FileNo
                                     RecCount += 1
                                 Else
                                     ' Timbratura già presente
@@ -1578,8 +1573,7 @@ ExitWhile:
                                 ' always stored here, with user 0 and the raw code, whatever
                                 ' AllowOrphanTimbs says.
                                 FileNo = DB.InsertTimb(Term.Info().ID, CurrTimb.DateTime, 0, CurrTimb.UserCode, CurrTimb.Status, CurrTimb.AttendanceType, CurrTimb.WorkCode, CurrentDownloadBatch.ID, TimbDirectionEnum.NotSet, Nothing, Nothing)
-                                If FileNo <> ElabTimbLastRecID Then
-                                    ElabTimbLastRecID = FileNo
+                                If CLng(DM.ExecuteScalar("SELECT changes()")) > 0 Then
                                     orphanTimbCounter += 1
                                 Else
                                     DupeCount += 1

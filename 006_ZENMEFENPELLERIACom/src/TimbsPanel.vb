@@ -610,8 +610,8 @@ Public Class TimbsPanel
                 'Transazione e aggiornamento
                 DM.CreateTransaction()
 
-                For Each ir As Integer In TimbsListView.SelectedIndices
-                    R = CType(TimbsListView.Items.Item(ir).Tag, DataRow)
+                ' Rows read before any update: under an "exported" filter each update shifts the list's rows.
+                For Each R In TimbsListView.SelectedIndices.Cast(Of Integer).Select(Function(ir) CType(TimbsListView.Items.Item(ir).Tag, DataRow)).ToList()
                     DataMaster.SetParameter(cmd, "@ID", CType(R("ID"), Integer))
                     DM.Execute(cmd)
                     i += 1

@@ -111,6 +111,8 @@ Friend Class DBUpgradeGUI
         ' ShowDialog throws on a form that is already visible, so the form is hidden first and
         ' then reopened modally until OK is pressed.
         Visible = False
+        ' A new window for the modal phase: Mono keeps the input of a re-shown form on its old window
+        RecreateHandle()
         ShowDialog()
         Return UpdateOK
     End Function

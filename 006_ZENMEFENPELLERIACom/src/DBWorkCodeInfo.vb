@@ -15,7 +15,7 @@ Public Class DBWorkCodeInfo
 	End Sub
 
 	Public Sub New(ByVal DR As DataRow)
-		MyBase.New(DR.Item("Code"), DR.Item("Description"))
+		MyBase.New(CInt(DR.Item("Code")), CStr(DR.Item("Description")))
 
 		pActive = DR.Item("Active")
 	End Sub

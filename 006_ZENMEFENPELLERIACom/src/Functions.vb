@@ -127,7 +127,7 @@ Module Functions
     End Function
 
     Public Sub InviaUtenti(ByVal IsAuto As Boolean, ByVal ClearUsers As Boolean, ByVal SingleUser As DBUserInfo)
-        InviaUtenti(IsAuto, ClearUsers, New DBUserInfo() {SingleUser})
+        InviaUtenti(IsAuto, ClearUsers, Terms.GetActiveDevices(TriState.False, True), SingleUser)
     End Sub
 
     Public Sub InviaUtenti(ByVal IsAuto As Boolean, ByVal ClearUsers As Boolean)
@@ -241,7 +241,7 @@ Module Functions
         AddLog(EventType.Info, Term, "ID installazione cancellato sul terminale")
     End Sub
 
-    Public Sub InviaUtenti(ByVal IsAuto As Boolean, ByVal ClearUsers As Boolean, ByVal Terms As IList(Of ZTerm))
+    Public Sub InviaUtenti(ByVal IsAuto As Boolean, ByVal ClearUsers As Boolean, ByVal Terms As IList(Of ZTerm), Optional ByVal SingleUser As DBUserInfo = Nothing)
         Dim Msg As New System.Text.StringBuilder
         Dim ErrorDevices As New System.Text.StringBuilder
         Dim ErrorsLog As New System.Text.StringBuilder
@@ -255,7 +255,7 @@ Module Functions
         Try
             ' Users are read once for all terminals. GetForTerm then narrows them to the ones
             ' assigned to each terminal.
-            DBUsers = DB.GetAllUsers()
+            DBUsers = If(SingleUser Is Nothing, DB.GetAllUsers(), New DBUsersList From {SingleUser})
 
             ' Rimuove i terminali push
             RemovePushTerms(Terms)
@@ -388,7 +388,7 @@ Module Functions
                                 ' Proteggi l'utente superuser dalla cancellazione e mantiene gli utenti presenti nel database
                                 ' ------------------------------------------------------------------------------------------
                                 If CodeOnDevice.Code <> If(CurrTerm.UserCodeMaxLength(True) > 5, SuperUserCode, SuperUserCode.Substring(0, 5)) AndAlso
-                                   Not UsersInDevice.ContainsCode(CodeOnDevice.Code, Nothing) Then
+                                   Not UsersInDevice.ContainsCode(CodeOnDevice.Code, Nothing) AndAlso (SingleUser Is Nothing OrElse CodeOnDevice.Code = SingleUser.Code) Then
 
                                     ' Cancellazione dell'utente dal dispositivo
                                     If Not CurrTerm.DeleteUserByCode(CodeOnDevice.Code) Then

@@ -65,6 +65,8 @@ Public Class ReadRFIDFromDeviceDialog
     ''' and disconnect. CodeRead is set first, so the caller finds it once OK is returned.
     ''' </summary>
     Private Sub CurrentTerm_RTRFIDRead(sender As Object, e As RFIDReadEventArgs) Handles CurrentTerm.RTRFIDRead
+        ' Raised on the terminal's receive thread: the form is handled on its own thread.
+        If InvokeRequired Then BeginInvoke(New RTRFIDReadEventHandler(AddressOf CurrentTerm_RTRFIDRead), sender, e) : Return
         PlaySound(SoundEnum.RFIDRead)
         InfoLabel.Text = "LETTO: " & e.RFIDCode & ", ATTENDERE..."
         WaitLabel.Visible = True

@@ -822,6 +822,7 @@ Public Class UsersPanel
 
             Using FE As New FingerEnroll(U)
                 FE.ShowDialog(Me)
+                If U.Fingerprints.Changed Then U.Save()
                 UpdateLVI(LVI, U)
             End Using
 

@@ -30,6 +30,7 @@ Public Class StandIn
             If Line Is Nothing Then Throw New InvalidOperationException("terminal stand-in did not start")
             If Line.Contains("listening") Then Exit Do
         Loop
+        Threading.Tasks.Task.Run(Function() Proc.StandardOutput.ReadToEnd()) ' keeps its log from filling the pipe
     End Sub
 
     ''' <summary>Shipped seed data file of the stand-in</summary>

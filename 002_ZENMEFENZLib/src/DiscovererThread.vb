@@ -12,10 +12,14 @@ Friend Class DiscovererThread
     Inherits ThreadBase
 
     ''' <summary>
-    ''' Address the discovery is sent to: the environment variable ZTERM_DISCOVERY_ADDRESS if set,
+    ''' Address the discovery is sent to: the environment variable ZTERM_DISCOVERY_ADDRESS (read at each run) if set,
     ''' else the local broadcast address.
     ''' </summary>
-    Public Shared Property DiscoveryAddress As IPAddress = IPAddress.Parse(If(Environment.GetEnvironmentVariable("ZTERM_DISCOVERY_ADDRESS"), "255.255.255.255"))
+    Public Shared ReadOnly Property DiscoveryAddress As IPAddress
+        Get
+            Return IPAddress.Parse(If(Environment.GetEnvironmentVariable("ZTERM_DISCOVERY_ADDRESS"), "255.255.255.255"))
+        End Get
+    End Property
 
     Private ReadOnly Owner As ZTermsDiscoverer
     Private ReadOnly Port As Integer

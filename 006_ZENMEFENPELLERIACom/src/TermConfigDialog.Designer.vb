@@ -446,7 +446,6 @@ Partial Class TermConfigDialog
         Me.BellDurationTrackBar.Name = "BellDurationTrackBar"
         Me.BellDurationTrackBar.Size = New System.Drawing.Size(441, 45)
         Me.BellDurationTrackBar.TabIndex = 17
-        Me.BellDurationTrackBar.Tag = "{0:N0} sec"
         Me.ToolTips.SetToolTip(Me.BellDurationTrackBar, "Specifica la durata della campana/sirena, in secondi")
         Me.BellDurationTrackBar.Value = 13
         '

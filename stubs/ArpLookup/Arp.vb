@@ -1,12 +1,17 @@
 ' Stand-in for the ArpLookup package (not available here): only the members 006 calls. It reads the
-' kernel's ARP table (/proc/net/arp) and sends nothing on the network; where that file is missing
+' kernel's ARP table (/proc/net/arp, or the file ARPLOOKUP_TABLE names) and sends nothing on the network; where that file is missing
 ' (e.g. Windows) IsSupported is False.
 Imports System.Net
 Imports System.Net.NetworkInformation
 
 Public NotInheritable Class Arp
 
-    Private Const ArpTable As String = "/proc/net/arp"
+    ''' <summary>The kernel's table, or a file of its format named by ARPLOOKUP_TABLE (loopback has no ARP entries)</summary>
+    Private Shared ReadOnly Property ArpTable As String
+        Get
+            Return If(Environment.GetEnvironmentVariable("ARPLOOKUP_TABLE"), "/proc/net/arp")
+        End Get
+    End Property
 
     Public Shared ReadOnly Property IsSupported As Boolean
         Get

@@ -60,7 +60,7 @@ Public Class MaintenanceTests
     End Sub
 
     Private Function OpenConfigPanel() As ConfigPanel
-        Main = New MainForm With {.BaseRegKey = "Software\PELLERIACom\MainFormInfo"} ' no entry assembly in the test domain
+        Main = TestEnv.NewMainForm()
         Answer(Sub() Main.Show())
         Dim P As New ConfigPanel
         Assert.True(Main.SetPanel(P, False))

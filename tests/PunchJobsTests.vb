@@ -95,7 +95,7 @@ Public Class PunchJobsTests
     End Sub
 
     Private Sub OpenMain()
-        Main = New MainForm With {.BaseRegKey = "Software\PELLERIACom\MainFormInfo"} ' no entry assembly in the test domain
+        Main = TestEnv.NewMainForm()
         Drive(Sub() Main.Show())
     End Sub
 

@@ -60,6 +60,11 @@ Public Module TestEnv
         Return d
     End Function
 
+    ''' <summary>The program's main window for a test (the test domain has no entry assembly to name its registry key)</summary>
+    Public Function NewMainForm() As MainForm
+        Return New MainForm With {.BaseRegKey = "Software\PELLERIACom\MainFormInfo"}
+    End Function
+
     ''' <summary>Closes every modal window the program opens (MessageBox, upgrade dialog...) with OK while Action runs</summary>
     Public Sub ConfirmDialogs(ByVal Action As Action)
         Using T As New Windows.Forms.Timer With {.Interval = 300}

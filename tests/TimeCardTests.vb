@@ -42,7 +42,7 @@ Public Class TimeCardTests
         MainModule.Config.AutoDetectAtStart = False
         MainModule.Config.AutoDetectPenDrive = False
         MainModule.Config.CheckUpdatesAtStartup = False
-        Main = New MainForm With {.BaseRegKey = "Software\PELLERIACom\MainFormInfo"} ' no entry assembly in the test domain
+        Main = TestEnv.NewMainForm()
         TestEnv.ConfirmDialogs(Sub() Main.Show())
     End Sub
 

@@ -56,6 +56,12 @@ Public Class SoapStandIn
         Throw New InvalidOperationException("SOAP stand-in did not start")
     End Sub
 
+    ''' <summary>Ends the stand-in; the program's endpoints stay at its port, where nothing answers then</summary>
+    Public Sub [Stop]()
+        Proc.Kill()
+        Proc.WaitForExit()
+    End Sub
+
     Public Sub Dispose() Implements IDisposable.Dispose
         Live.Endpoints.Clear()
         If Not Proc.HasExited Then Proc.Kill()
@@ -198,6 +204,28 @@ Public Class HelpUpdateTests
                      End Function)
                 Assert.Equal({Custom.SoftwareName & " è già aggiornato"}, Captions)
                 Assert.Contains("CheckUpdates PELLERIA-COM 1.0.0.0: 0 newer", Soap.Log)
+            Finally
+                MainFrm = Nothing
+            End Try
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub UpdateCheck_ForcedAtStartWithNothingNewerSaysItIsUpToDate_AnUnreachableServerLeavesTheMenuUsable()
+        TestEnv.StartProgram(Args:={"/FORCEUPDATE"})
+        Dim Captions As New List(Of String)
+        Dim Answer = Function(F As Form) As Boolean
+                         Captions.Add(F.Text)
+                         F.DialogResult = DialogResult.OK
+                         Return True
+                     End Function
+        Using Soap As New SoapStandIn("PELLERIA-COM|1.0.0.0|2025-06-01|Prima versione|"), Frm As MainForm = NewMainFrm()
+            Try
+                Pump(AddressOf Frm.OnAfterLoad, Function() Frm.ControllaAggiornamentiToolStripMenuItem.Enabled, Answer)
+                Assert.Equal({Custom.SoftwareName & " è già aggiornato"}, Captions)
+                Soap.Stop()
+                Pump(AddressOf Frm.ControllaAggiornamentiToolStripMenuItem.PerformClick, Function() Frm.ControllaAggiornamentiToolStripMenuItem.Enabled, Answer)
+                Assert.Equal(2, Captions.Count) ' the error, then the menu item usable again
             Finally
                 MainFrm = Nothing
             End Try

@@ -87,6 +87,8 @@ Public Class MaintenanceTests
         Dim Language As Object = MyRegKey.GetValue("Language")
         Try
             Dim P As ConfigPanel = OpenConfigPanel()
+            P.ConfigTabs.SelectedTab = P.TermsTabPage ' at load: advanced controls hidden, shift parameters off, as the options are
+            Assert.Equal({False, False}, {P.CheckAndSetInstallationIDCheckBox.Visible, P.ShiftParamsGroupBox.Enabled})
             Dim Boxes As CheckBox() = {P.EnableDHCPCheckBox, P.AutoDetectCheckBox, P.AutoSyncCheckBox, P.AutoExportCheckBox, P.AutoArchiveCheckBox,
                                        P.AutoBackupCheckBox, P.AutoRefreshTermInfoCheckBox, P.ShowDownloadExceptionsCheckBox, P.CheckUpdatesAtStartupCheckBox,
                                        P.ShowWorkcodeTimbsCheckBox, P.ShowAdvancedControlsCheckBox, P.AllowOrphanTimbsCheckBox, P.CheckAndSetInstallationIDCheckBox,

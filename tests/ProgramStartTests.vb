@@ -44,4 +44,22 @@ Public Class ProgramStartTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Start_AutoAsTheProgramKeepsTheDownloadInTheOperationsLog()
+        Dim Folder As String = TestEnv.NewFolder()
+        Assert.True(TestEnv.StartProgram(Folder))
+        DM.Execute("INSERT INTO Devices (URI, Name, Code, Active) VALUES ('UDP://127.0.0.3:4370', 'T1', '1', 1)")
+        ProgramStart.Close()
+        Using Term As New StandIn("127.0.0.3")
+            Dim Info As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PELLERIACom.exe") & """ /AUTO") With {.UseShellExecute = False}
+            Info.EnvironmentVariables(ProgramStart.DataPathVariable) = Folder
+            Using P As Process = Process.Start(Info)
+                Assert.True(P.WaitForExit(120000))
+            End Using
+        End Using
+        Dim OpLog As String = File.ReadAllText(Directory.GetFiles(Path.Combine(Folder, "Log"), "OpLog*").Single)
+        Assert.Contains("Avvio download timbrature terminale", OpLog)
+        Assert.Contains("Timbrature correttamente ricevute da: T1", OpLog) ' written just before the end
+    End Sub
+
 End Class

@@ -70,6 +70,15 @@ Public Class PunchJobsTests
                End Function
     End Function
 
+    ''' <summary>Answer, keeping the text of each message box it is shown in Texts</summary>
+    Private Shared Function Noting(ByVal Texts As List(Of String), ByVal Answer As Func(Of Form, Boolean)) As Func(Of Form, Boolean)
+        Return Function(F)
+                   Dim Text As Reflection.FieldInfo = F.GetType.GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                   If Text IsNot Nothing Then Texts.Add(CStr(Text.GetValue(F)))
+                   Return Answer(F)
+               End Function
+    End Function
+
     Private Shared Function Scalar(ByVal Sql As String) As Long
         Return CLng(DM.ExecuteScalar(Sql))
     End Function
@@ -170,7 +179,9 @@ Public Class PunchJobsTests
         MainModule.Config.AutoDetectPenDrive = True
         OpenMain()
         Assert.False(Main.DrvMonitor.Active) ' no WMI events here: off, and the button still works
-        Drive(Sub() Main.USBTimbdownloadToolStripButton.PerformClick(), FileDialogAnswer(F))
+        Dim Texts As New List(Of String)
+        Drive(Sub() Main.USBTimbdownloadToolStripButton.PerformClick(), Noting(Texts, FileDialogAnswer(F)))
+        Assert.EndsWith("2 nuove timbrature importate e 1 senza utente associato", Texts.Last) ' 3 rows stored
 
         Assert.Equal(2L, Scalar("SELECT COUNT(*) FROM Timbs WHERE User > 0 AND Device = " & Terms.Devices(0).Info.ID))
         Assert.Equal(1L, Scalar("SELECT COUNT(*) FROM Timbs WHERE User = 0 AND UserCode = '9999'"))
@@ -196,8 +207,10 @@ Public Class PunchJobsTests
         End Using
         Assert.Equal(2L, Scalar("SELECT COUNT(*) FROM Timbs T JOIN Devices D ON D.ID = T.Device WHERE D.SerialNumber = 'ZREMOTE0001'"))
 
-        Dim Bad As String = AttLog("7_attlog.dat", "1001|2024-03-01 08:00:00|1|0|1|0", "1001|2024-03-01 17:00|1|1|1|0")
-        Drive(Sub() Functions.USBDownloadTimbs(), FileDialogAnswer(Bad))
+        Dim Bad As String = AttLog("7_attlog.dat", "9999|2024-03-01 07:00:00|1|0|1|0", "1001|2024-03-01 08:00:00|1|0|1|0", "1001|2024-03-01 17:00|1|1|1|0")
+        Dim Texts As New List(Of String)
+        Drive(Sub() Functions.USBDownloadTimbs(), Noting(Texts, FileDialogAnswer(Bad)))
+        Assert.DoesNotContain("senza utente", Texts.Last) ' its orphan was rolled back too
         Assert.Equal(4L, Scalar("SELECT COUNT(*) FROM Timbs"))
         Assert.True(File.Exists(Bad))
         Assert.Contains("7_attlog.dat", Errors())

@@ -157,6 +157,10 @@ Public Class TimeCardTests
         Dim Rendered = AsText(Rep.Render("PDF"))
         Assert.Equal(3, Subreports)
         Assert.Contains("TermName", Rendered)
+        ' a month of 24 hours or more in hours and minutes, as its days
+        Punch(Verdi, T1, "2024-03-07 08:00", "2024-03-07 20:00", "2024-03-08 08:00", "2024-03-08 21:15")
+        Dim V = Cards(Calc, Rep, All(), 15, Fired:=True).Single(Function(R) CStr(R("Surname")) = "Verdi")
+        Assert.Equal({"26:15", "13:15"}, {CStr(V("WorkedTime")), CStr(Calc.CartellinoDataSet.Days.Select("UserID = " & Verdi & " AND Day = #3/8/2024#")(0)("WorkedHours"))})
     End Sub
 
     ''' <summary>Calc's cards for the selection with these options (the report set up as the program does)</summary>

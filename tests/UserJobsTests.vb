@@ -184,6 +184,7 @@ Public Class UserJobsTests
         Assert.True(TestEnv.StartProgram())
         Dim Rossi As DBUserInfo = AddUser("1", "Rossi")
         Rossi.RFID = 555
+        Rossi.Type = UserPrivileges.Enroller ' a type the dialog's combo does not offer
         Rossi.Save()
         Using D As New UserDialog(DB.GetAllUsers())
             D.Show()
@@ -201,9 +202,10 @@ Public Class UserJobsTests
         Dim All As DBUsersList = DB.GetAllUsers()
         Using D As New UserDialog(All, All.Single)
             D.Show()
-            D.OKBtn.PerformClick() ' its own code and badge are no clash
+            TestEnv.ConfirmDialogs(Sub() D.OKBtn.PerformClick()) ' its own code and badge are no clash
             Assert.Equal(DialogResult.OK, D.DialogResult)
         End Using
+        Assert.Equal(UserPrivileges.Enroller, DB.GetAllUsers().Single.Type)
     End Sub
 
     <Fact>

@@ -8,6 +8,7 @@ Namespace My
         Private Sub MyApplication_Startup(sender As Object, e As StartupEventArgs) Handles Me.Startup
             e.Cancel = Not ProgramStart.Run(e.CommandLine)
             If e.Cancel AndAlso Me.SplashScreen IsNot Nothing Then Me.SplashScreen.Close()
+            If e.Cancel Then ProgramStart.Close() ' a cancelled Startup raises no Shutdown
         End Sub
 
         ''' <summary>

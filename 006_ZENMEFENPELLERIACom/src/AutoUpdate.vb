@@ -71,6 +71,7 @@ Module AutoUpdate
                 Else
                     AddLog(EventType.Error, "Errore in EndCheckUpdatesCallBack", ex)
                 End If
+                MainFrm.BeginInvoke(Sub() MainFrm.ControllaAggiornamentiToolStripMenuItem.Enabled = True)
             End Try
         End If
     End Sub
@@ -90,7 +91,7 @@ Module AutoUpdate
             Else
                 LastVersionStr = ""
             End If
-            If Res IsNot Nothing AndAlso (Res.UpdatesAvailable AndAlso (ForceNotIgnore OrElse Config.IgnoreUpdateVersion = "" OrElse Config.IgnoreUpdateVersion <> LastVersionStr) OrElse ForceUpdate) Then 'C'è qualche aggiornamento disponibile
+            If Res IsNot Nothing AndAlso Res.UpdatesAvailable AndAlso (ForceNotIgnore OrElse ForceUpdate OrElse Config.IgnoreUpdateVersion = "" OrElse Config.IgnoreUpdateVersion <> LastVersionStr) Then 'C'è qualche aggiornamento disponibile
                 Using Dlg As New UpdatesAvailableDialog(Res)
                     Select Case Dlg.ShowDialog(MainFrm)
                         Case Windows.Forms.DialogResult.OK ' Avvio aggiornamento
@@ -101,7 +102,7 @@ Module AutoUpdate
                     End Select
                 End Using
             Else ' Tutto aggiornato
-                If ShowIfUpToDate Then MessageBox.Show(String.Format("Complimenti, hai già la versione più recente di {0}!{1}", Custom.SoftwareName, If(Config.CheckUpdatesAtStartup, vbCrLf & "Verrai automaticamente notificato all'avvio del programma se presente un aggiornamento.", vbCrLf & "Controlla di nuovo tra qualche tempo" & If(Custom.EnableAutoupdate, " o abilita il controllo automatico all'avvio!", "!"))), Custom.SoftwareName & " è già aggiornato", MessageBoxButtons.OK, MessageBoxIcon.Information)
+                If ShowIfUpToDate OrElse ForceUpdate Then MessageBox.Show(String.Format("Complimenti, hai già la versione più recente di {0}!{1}", Custom.SoftwareName, If(Config.CheckUpdatesAtStartup, vbCrLf & "Verrai automaticamente notificato all'avvio del programma se presente un aggiornamento.", vbCrLf & "Controlla di nuovo tra qualche tempo" & If(Custom.EnableAutoupdate, " o abilita il controllo automatico all'avvio!", "!"))), Custom.SoftwareName & " è già aggiornato", MessageBoxButtons.OK, MessageBoxIcon.Information)
             End If
         Catch ex As Exception
             If ShowIfUpToDate Then

@@ -165,12 +165,14 @@ Public Class ConfigPanel
             End If
 
             ShiftIdentifyCheckBox.Checked = Config.ShiftIdentify
+            ShiftIdentifyCheckBox_CheckedChanged(Nothing, EventArgs.Empty) ' no CheckedChanged when the value equals the designer's
             ' The range here is 1 to 24 hours in steps of 0.5. A stored value outside it throws
             ' just like the archive months.
             ShiftMaxWorkNumericUpDown.Value = Config.ShiftMaxWorkHours
             PreviousShiftIdentify = Config.ShiftIdentify
 
             ShowAdvancedControlsCheckBox.Checked = Config.ShowAdvancedControls
+            ShowAdvancedControlsCheckBox_CheckedChanged(Nothing, EventArgs.Empty) ' no CheckedChanged when the value equals the designer's
 
             ' Only the time of day matters, so it is placed on today's date for the picker. For
             ' example, a stored 05:30 shows as today at 05:30.

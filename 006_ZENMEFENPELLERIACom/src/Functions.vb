@@ -1519,7 +1519,7 @@ ExitWhile:
                 End If
 
                 If Not Term Is Nothing Then
-
+                    Dim FileOrphansFrom As Integer = orphanTimbCounter
                     Try
                         ' One transaction per file, so a bad line rolls back only that file and
                         ' the import continues with the next one.
@@ -1632,6 +1632,7 @@ ExitWhile:
 
                     Catch ex As Exception
                         DM.RollBackTransaction()
+                        orphanTimbCounter = FileOrphansFrom ' the file's orphans were rolled back too
                         CurrentDownloadBatch.OnDeviceFailed(Term)
 
                         ElabEx(ex, String.Format(My.Resources.Lang.ErrorImportingPunchesFormat, DatFile.Name, If(Row < 0, " " & My.Resources.Lang.DuringFileOpening, String.Format(" " & My.Resources.Lang.AtRowFormat.ToLower(), Row + 1))))

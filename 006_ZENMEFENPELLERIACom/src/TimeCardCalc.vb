@@ -172,7 +172,7 @@ Public Class TimeCardCalc
                             MonthSummary = TimbList.CalcMonthSummary(Selection.Month.Year, Selection.Month.Month)
                             ' The overall card has empty terminal fields and TermID 0.
                             Cartellino = .Cartellini.AddCartelliniRow(RowUser("ID"), RowUser("Code"), Selection.Month, RowUser("Name"), RowUser("Surname"), RowUser("Picture"), RowUser("Active"), _
-                                                                      MonthSummary.UserWorkedDays, MonthSummary.MonthDays, MonthSummary.WorkingDays, MonthSummary.Holidays, SHA.TimeSpanFormat(MonthSummary.UserWorkedTime), "", "", 0, Selection.Month.ToString("MMMM yyyy"), Now)
+                                                                      MonthSummary.UserWorkedDays, MonthSummary.MonthDays, MonthSummary.WorkingDays, MonthSummary.Holidays, SHA.TimeSpanFormat(MonthSummary.UserWorkedTime, SHA.TimeSpanSymbols.HH_MM, SHA.TimeSpanPart.Hours, SHA.TimeSpanPart.Minutes), "", "", 0, Selection.Month.ToString("MMMM yyyy"), Now)
 
                             'Scorre tutti i giorni del mese
                             For Day As Integer = 1 To Date.DaysInMonth(Selection.Month.Year, Selection.Month.Month)
@@ -202,7 +202,7 @@ Public Class TimeCardCalc
                                     End If
                                 Next
                                 DaySummary = TimbList.GetDaySummary([Date])
-                                Giorno.WorkedHours = SHA.TimeSpanFormat(DaySummary.UserWorkedTime)
+                                Giorno.WorkedHours = SHA.TimeSpanFormat(DaySummary.UserWorkedTime, SHA.TimeSpanSymbols.HH_MM, SHA.TimeSpanPart.Hours, SHA.TimeSpanPart.Minutes)
                                 .Days.AddDaysRow(Giorno)
                             Next
                             Result = True
@@ -219,7 +219,7 @@ Public Class TimeCardCalc
                                 ' The terminal label is the custom name when one is requested,
                                 ' otherwise the address.
                                 Cartellino = .Cartellini.AddCartelliniRow(RowUser("ID"), RowUser("Code"), Selection.Month, RowUser("Name"), RowUser("Surname"), RowUser("Picture"), RowUser("Active"), _
-                                    MonthSummary.UserWorkedDays, MonthSummary.MonthDays, MonthSummary.WorkingDays, MonthSummary.Holidays, SHA.TimeSpanFormat(MonthSummary.UserWorkedTime), Term.Info.Code, If(Term.NameRequested, Term.Name, Term.Address), Term.Info.ID, Selection.Month.ToString("MMMM yyyy"), Now)
+                                    MonthSummary.UserWorkedDays, MonthSummary.MonthDays, MonthSummary.WorkingDays, MonthSummary.Holidays, SHA.TimeSpanFormat(MonthSummary.UserWorkedTime, SHA.TimeSpanSymbols.HH_MM, SHA.TimeSpanPart.Hours, SHA.TimeSpanPart.Minutes), Term.Info.Code, If(Term.NameRequested, Term.Name, Term.Address), Term.Info.ID, Selection.Month.ToString("MMMM yyyy"), Now)
 
                                 'Scorre tutti i giorni del mese
                                 For Day As Integer = 1 To Date.DaysInMonth(Selection.Month.Year, Selection.Month.Month)
@@ -242,7 +242,7 @@ Public Class TimeCardCalc
                                         End If
                                     Next
                                     DaySummary = TimbListTerm.GetDaySummary([Date])
-                                    Giorno.WorkedHours = SHA.TimeSpanFormat(DaySummary.UserWorkedTime)
+                                    Giorno.WorkedHours = SHA.TimeSpanFormat(DaySummary.UserWorkedTime, SHA.TimeSpanSymbols.HH_MM, SHA.TimeSpanPart.Hours, SHA.TimeSpanPart.Minutes)
                                     .Days.AddDaysRow(Giorno)
                                 Next
                                 Result = True

@@ -218,7 +218,7 @@ Public Class UserDialog
                 ' as blank.
                 .RFID = If(RFIDTextBox.Text.Trim <> "", CULng(RFIDTextBox.Text.Trim), 0)
 				.Password = If(PasswordTextBox.Text.Trim <> "", PasswordTextBox.Text.Trim, Nothing)
-				.Type = CType(TypeComboBox.SelectedItem, IDText(Of UserPrivileges)).ID
+				.Type = IDText(Of UserPrivileges).GetSelectedID(TypeComboBox, .Type)
 				.Active = ActiveCheckBox.Checked
 				.ExportCode = If(ExportCodeTextBox.Text.Trim = "", Nothing, ExportCodeTextBox.Text.Trim)
 

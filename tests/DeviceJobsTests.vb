@@ -171,6 +171,22 @@ Public Class DeviceJobsTests
         Assert.Equal("", Errors())
     End Sub
 
+    ' 2. An empty address is refused in the add-device dialog
+    <Fact>
+    Public Sub Add_EmptyAddressIsRefused()
+        OpenMain()
+        Dim Listed As Integer = -1
+        Drive(Sub() Main.AddDeviceToolStripButton.PerformClick(),
+              Function(F)
+                  If Not TypeOf F Is DevicesDialog Then Return False
+                  If F.Tag IsNot Nothing Then Listed = Find(Of ListView)(F, "DevicesListView").Items.Count : F.DialogResult = DialogResult.Cancel : Return True
+                  F.Tag = "added"
+                  F.BeginInvoke(New Action(AddressOf Find(Of Button)(F, "AddAddressBtn").PerformClick))
+                  Return True
+              End Function)
+        Assert.Equal(0, Listed)
+    End Sub
+
     ' 2. Remove a terminal that has punches: two confirmations, the punches stay without their terminal
     <Fact>
     Public Sub Remove_KeepsThePunches()
@@ -248,6 +264,39 @@ Public Class DeviceJobsTests
         Assert.Equal("{UserCode};{DateTime:dd/MM/yyyy};{DateTime:HH:mm};{AutoSense:[E;U]}", Template)
         Assert.Equal(Template, CStr(DBValue("ExportRecordFormat", Term)))
         Assert.Same(Term, Main.TermsListView.Items(0).Tag)
+        Assert.Equal("", Errors())
+    End Sub
+
+    ''' <summary>Closes the configuration dialog with OK once it has loaded</summary>
+    Private Function ConfigOK(ByVal F As Form) As Boolean
+        If Not TypeOf F Is TermConfigDialog Then Return False
+        If CBool(GetType(TermConfigDialog).GetField("Loading", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(F)) Then Return True
+        Return Click(F, "OKBtn")
+    End Function
+
+    ' 3. A terminal without the program's custom ID keeps its own ID through Configura... and the download
+    <Fact>
+    Public Sub ConfigDialog_KeepsTheTerminalID()
+        Stand("127.0.1.14")
+        OpenMain(Row("UDP://127.0.1.14"))
+        Drive(Sub() Main.ConfiguraToolStripMenuItem.PerformClick(), AddressOf ConfigOK)
+        Drive(Sub() Functions.ScaricoTimbrature(False, True, TriState.False, "test"))
+        Assert.Equal("1", Probe("127.0.1.14", "DeviceID"))
+        Assert.Equal("1", Probe("127.0.1.14", "C_ID"))
+        Assert.Equal(4L, CLng(DM.ExecuteScalar("SELECT COUNT(*) FROM Timbs")))
+        Assert.Equal("", Errors())
+    End Sub
+
+    ' 3. Configuration dialog on a terminal answering an empty display standby: it loads whole and OK keeps the values
+    <Fact>
+    Public Sub ConfigDialog_EmptyStandbyKeepsTheValues()
+        Stand("127.0.1.15", "SecondiAzzeramentoLCD=")
+        Row("UDP://127.0.1.15")
+        DM.Execute("UPDATE Devices SET DiscardTimbs = 1")
+        DB.LoadTerms()
+        OpenMain(Terms.Devices.Single)
+        Drive(Sub() Main.ConfiguraToolStripMenuItem.PerformClick(), AddressOf ConfigOK)
+        Assert.True(CBool(DM.ExecuteScalar("SELECT DiscardTimbs FROM Devices")))
         Assert.Equal("", Errors())
     End Sub
 

@@ -839,8 +839,11 @@ Partial Public MustInherit Class ZTerm
             If ForceRead OrElse pDeviceID Is Nothing Then
                 pDeviceID = ReadConfig(ConfigKeyEnum.DeviceID).Trim
                 ' The stored "ID" custom value is the reference. When the device's DeviceID key
-                ' differs, the device is overwritten with it.
-                If CustomValue("ID") <> pDeviceID Then
+                ' differs, the device is overwritten with it. An empty custom value takes the
+                ' device's ID instead.
+                If CustomValue("ID") = "" Then
+                    CustomValue("ID") = pDeviceID
+                ElseIf CustomValue("ID") <> pDeviceID Then
                     WriteConfig(ConfigKeyEnum.DeviceID, CustomValue("ID"))
                 End If
             End If
@@ -857,11 +860,13 @@ Partial Public MustInherit Class ZTerm
 
     ''' <summary>
     ''' This returns True when either the cached or the device ID differed from the "ID" custom
-    ''' value. The custom value always wins and is written to the device if needed.
+    ''' value. The custom value wins and is written to the device if needed; an empty one takes
+    ''' the device's ID.
     ''' </summary>
     Public Function VerifyDeviceID() As Boolean
         Dim rVal As Boolean = False
         Dim customVal As String = CustomValue("ID")
+        If customVal = "" Then customVal = DeviceID(True)
         If pDeviceID Is Nothing OrElse pDeviceID <> customVal Then
             rVal = True
         End If

@@ -130,7 +130,8 @@ Public Class DevicesDialog
     Private Sub AddAddressBtn_Click(sender As Object, e As EventArgs) Handles AddAddressBtn.Click
         Dim Term As ZTermUDP
         Try
-            ' L'indirizzo ("HOST" o "HOST:PORTA") è verificato dal terminale stesso.
+            ' L'indirizzo ("HOST" o "HOST:PORTA") è verificato dal terminale stesso; vuoto è rifiutato.
+            If Me.AddressTextBox.Text.Trim = "" Then Throw New ArgumentException("Address not specified")
             Term = New ZTermUDP(Me.AddressTextBox.Text.Trim)
             Dim EP As System.Net.IPEndPoint = Term.EndPoint
         Catch ex As Exception

@@ -570,7 +570,8 @@ Public Class TermConfigDialog
             End If
 
             ' The trackbar range is 0..300, and 0 means the display never turns off.
-            DisplayStandbyTimeTrackBar.Value = Term.ReadConfig(ConfigKeyEnum.SecondiAzzeramentoLCD)
+            Integer.TryParse(Term.ReadConfig(ConfigKeyEnum.SecondiAzzeramentoLCD), Val)
+            DisplayStandbyTimeTrackBar.Value = Val
 
             DiscardTimbsCheckBox.Checked = Term.Info.DiscardTimbs
 

@@ -166,7 +166,7 @@ Partial Public MustInherit Class ZTerm
     ''' <summary>Writes this year's daylight saving transitions of the local time zone</summary>
     Public Sub SetLocalDaylightSavingRules()
         CheckConnected(True, True)
-        Dim Rule As TimeZoneInfo.AdjustmentRule = TimeZoneInfo.Local.GetAdjustmentRules().FirstOrDefault(Function(R) R.DateStart <= Today AndAlso R.DateEnd >= Today)
+        Dim Rule As TimeZoneInfo.AdjustmentRule = TimeZoneInfo.Local.GetAdjustmentRules().FirstOrDefault(Function(R) R.DaylightDelta <> TimeSpan.Zero AndAlso R.DateStart.Year <= Today.Year AndAlso R.DateEnd.Year >= Today.Year)
         If Rule Is Nothing OrElse Not TimeZoneInfo.Local.SupportsDaylightSavingTime Then
             WriteConfig(ConfigKeyEnum.DaylightSavingTimeOn, "0")
         Else

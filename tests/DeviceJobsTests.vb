@@ -212,6 +212,18 @@ Public Class DeviceJobsTests
         Assert.Equal("Magazzino", CStr(DBValue("Name", T)))
     End Sub
 
+    ' 2. Rename ended with Enter (the list's label edit): the typed name is stored without a line break
+    <Fact>
+    Public Sub Rename_WithEnter_StoresTheTypedName()
+        Stand("127.0.1.16")
+        Dim T As ZTerm = Row("UDP://127.0.1.16")
+        OpenMain(T)
+        ' The label as Mono's edit box hands it over when Enter ends the edit
+        GetType(ListView).GetMethod("OnAfterLabelEdit", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(Main.TermsListView, {New LabelEditEventArgs(Main.GetTermLVI(T).Index, "Ingresso Nord" & vbLf)})
+        Assert.Equal("Ingresso Nord", Probe("127.0.1.16", "PWName"))
+        Assert.Equal("Ingresso Nord", CStr(DBValue("Name", T)))
+    End Sub
+
     ' 2. Info panel: identity, MAC and memory use read from the terminal
     <Fact>
     Public Sub InfoPanel_ShowsIdentityMACAndMemory()

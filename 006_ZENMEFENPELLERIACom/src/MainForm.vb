@@ -739,7 +739,8 @@ Public Class MainForm
             ' e.Label is Nothing when the user cancels the edit. Nothing is saved in that case.
             If e.Label Is Nothing Then Exit Sub
 
-            If Not SetName(Term, e.Label) Then
+            ' Under Mono the edit box keeps the line break of the Enter that ends the edit.
+            If Not SetName(Term, e.Label.Replace(vbLf, "")) Then
                 e.CancelEdit = True
             End If
 

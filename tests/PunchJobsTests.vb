@@ -334,6 +334,17 @@ Public Class PunchJobsTests
         Assert.Equal("", Errors())
     End Sub
 
+    ' 3. Punch list: a click just after the date and batch labels reaches their boxes
+    <Fact>
+    Public Sub PunchList_DateAndBatchBoxesAreReachedAfterTheirLabels()
+        Dim P As TimbsPanel = Nothing
+        Drive(Sub() P = OpenPunchList())
+        Dim After = Function(L As ToolStripItem) P.MainToolStrip.GetChildAtPoint(New Drawing.Point(L.Bounds.Right + 40, L.Bounds.Top + L.Height \ 2))
+        Assert.Same(P.DateFromToolStripTextBox.TextBox, After(P.DateTitleToolStripLabel))
+        Assert.Same(P.DateToToolStripTextBox.TextBox, After(P.ToolStripLabel2))
+        Assert.Same(P.BatchToolStripTextBox.TextBox, After(P.BatchTitleToolStripLabel))
+    End Sub
+
     ' Export record formatting through ParamField: export code over code, numeric forms, widths, AutoSense by position in the day
     <Fact>
     Public Sub ExportFiles_FormatEachRecordFromTheTerminalsTemplate()

@@ -136,6 +136,24 @@ Public Class UserJobsTests
     End Sub
 
     <Fact>
+    Public Sub UsersPanel_FiltersByTextTypedInItsBoxOnTheMainWindow()
+        Assert.True(TestEnv.StartProgram())
+        MainModule.Config.AutoDetectAtStart = False : MainModule.Config.CheckUpdatesAtStartup = False
+        AddUser("1", "Rossi") : AddUser("3", "Zeta")
+        Using Main As MainForm = TestEnv.NewMainForm()
+            Answering(Sub() Main.Show())
+            Main.UsersToolStripButton.PerformClick()
+            Dim P As UsersPanel = DirectCast(Main.CurrentPanel, UsersPanel)
+            Dim Clicked As Control = P.PanelToolStrip.GetChildAtPoint(New Drawing.Point(P.ToolStripLabel2.Bounds.Right + 40, P.ToolStripLabel2.Bounds.Top + 5)) ' just after "Cerca:"
+            Assert.Same(P.FilterToolStripTextBox.TextBox, Clicked)
+            Clicked.Text = "zet" ' typed there
+            WaitFor(Function() Not P.FilterTimer.Enabled)
+            Assert.Equal({"3"}, Listed(P.UsersListView))
+        End Using
+        MainFrm = Nothing
+    End Sub
+
+    <Fact>
     Public Sub UserDialog_AddsAndEditsAUserWithAllItsFields()
         Assert.True(TestEnv.StartProgram())
         MainModule.Config.ShowAdvancedControls = True

@@ -92,6 +92,7 @@ Partial Class TimbsPanel
         '
         resources.ApplyResources(Me.DateFromToolStripTextBox, "DateFromToolStripTextBox")
         Me.DateFromToolStripTextBox.Name = "DateFromToolStripTextBox"
+        Me.DateFromToolStripTextBox.TextBox.MinimumSize = New System.Drawing.Size(90, 0)
         '
         'DateFromSelectToolStripButton
         '
@@ -109,6 +110,7 @@ Partial Class TimbsPanel
         '
         resources.ApplyResources(Me.DateToToolStripTextBox, "DateToToolStripTextBox")
         Me.DateToToolStripTextBox.Name = "DateToToolStripTextBox"
+        Me.DateToToolStripTextBox.TextBox.MinimumSize = New System.Drawing.Size(90, 0)
         '
         'DateToSelectToolStripButton
         '
@@ -168,6 +170,7 @@ Partial Class TimbsPanel
         resources.ApplyResources(Me.BatchToolStripTextBox, "BatchToolStripTextBox")
         Me.BatchToolStripTextBox.Name = "BatchToolStripTextBox"
         Me.BatchToolStripTextBox.ReadOnly = True
+        Me.BatchToolStripTextBox.TextBox.MinimumSize = New System.Drawing.Size(120, 0)
         '
         'BatchBrowseToolStripButton
         '

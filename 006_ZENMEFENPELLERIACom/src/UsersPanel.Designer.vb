@@ -293,6 +293,7 @@ Partial Class UsersPanel
     '
     resources.ApplyResources(Me.FilterToolStripTextBox, "FilterToolStripTextBox")
     Me.FilterToolStripTextBox.Name = "FilterToolStripTextBox"
+    Me.FilterToolStripTextBox.TextBox.MinimumSize = New System.Drawing.Size(100, 0)
     '
     'ToolStripLabel3
     '

@@ -345,6 +345,16 @@ Public Class PunchJobsTests
         Assert.Same(P.BatchToolStripTextBox.TextBox, After(P.BatchTitleToolStripLabel))
     End Sub
 
+    ' The punch list open when the program closes is disposed (left to its finalizer, it brought Mono down)
+    <Fact>
+    Public Sub PunchList_IsDisposedWhenTheProgramCloses()
+        Dim P As TimbsPanel = Nothing
+        Drive(Sub() P = OpenPunchList())
+        Drive(Sub() Main.Close())
+        Pump()
+        Assert.True(P.IsDisposed)
+    End Sub
+
     ' Export record formatting through ParamField: export code over code, numeric forms, widths, AutoSense by position in the day
     <Fact>
     Public Sub ExportFiles_FormatEachRecordFromTheTerminalsTemplate()

@@ -326,6 +326,8 @@ Public Class MainForm
                 ContentPanel.Controls.Remove(CurrentPanel)
             End If
             CP.OnClosed()
+            ' Disposed once this event is over: under Mono a panel disposed during its own Load is loaded again.
+            BeginInvoke(New MethodInvoker(AddressOf CP.Dispose))
         End While
 
         Return True

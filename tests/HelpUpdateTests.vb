@@ -219,12 +219,16 @@ Public Class HelpUpdateTests
                          F.DialogResult = DialogResult.OK
                          Return True
                      End Function
-        Using Soap As New SoapStandIn("PELLERIA-COM|1.0.0.0|2025-06-01|Prima versione|"), Frm As MainForm = NewMainFrm()
+        Using Frm As MainForm = NewMainFrm()
             Try
-                Pump(AddressOf Frm.OnAfterLoad, Function() Frm.ControllaAggiornamentiToolStripMenuItem.Enabled, Answer)
+                Using Soap As New SoapStandIn("PELLERIA-COM|1.0.0.0|2025-06-01|Prima versione|")
+                    Pump(AddressOf Frm.OnAfterLoad, Function() Frm.ControllaAggiornamentiToolStripMenuItem.Enabled, Answer)
+                End Using
                 Assert.Equal({Custom.SoftwareName & " è già aggiornato"}, Captions)
-                Soap.Stop()
-                Pump(AddressOf Frm.ControllaAggiornamentiToolStripMenuItem.PerformClick, Function() Frm.ControllaAggiornamentiToolStripMenuItem.Enabled, Answer)
+                Using Soap As New SoapStandIn()
+                    Soap.Stop() ' nothing answers at its port
+                    Pump(AddressOf Frm.ControllaAggiornamentiToolStripMenuItem.PerformClick, Function() Frm.ControllaAggiornamentiToolStripMenuItem.Enabled, Answer)
+                End Using
                 Assert.Equal(2, Captions.Count) ' the error, then the menu item usable again
             Finally
                 MainFrm = Nothing

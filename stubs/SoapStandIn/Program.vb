@@ -95,6 +95,7 @@ Module Program
             Using W As XmlWriter = XmlWriter.Create(Body, New XmlWriterSettings With {.Encoding = New UTF8Encoding(False), .NewLineHandling = NewLineHandling.Entitize})
                 Call New XElement(XName.Get("Envelope", SoapNs), New XAttribute(XNamespace.Xmlns + "s", SoapNs), New XElement(XName.Get("Body", SoapNs), Resp)).WriteTo(W)
             End Using
+            Ctx.Response.KeepAlive = False ' one request a connection: Mono's client was seen to hang reusing a kept-alive one
             Ctx.Response.ContentType = "text/xml; charset=utf-8"
             Ctx.Response.ContentLength64 = Body.Length
             Ctx.Response.OutputStream.Write(Body.ToArray, 0, CInt(Body.Length))

@@ -58,14 +58,13 @@ Public Class SoapStandIn
 
     ''' <summary>Ends the stand-in; the program's endpoints stay at its port, where nothing answers then</summary>
     Public Sub [Stop]()
-        Proc.Kill()
+        If Not Proc.HasExited Then Proc.Kill()
         Proc.WaitForExit()
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
         Live.Endpoints.Clear()
-        If Not Proc.HasExited Then Proc.Kill()
-        Proc.WaitForExit()
+        [Stop]()
     End Sub
 End Class
 

@@ -63,6 +63,7 @@ Friend Class ComboBoxDialogEx
             Finally
                 grDisp.Dispose()
                 grDisp = Nothing
+                strFmt.Dispose()
 
             End Try
         End Set

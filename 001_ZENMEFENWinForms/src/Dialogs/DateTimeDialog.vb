@@ -55,6 +55,7 @@ Friend Class DateTimeDialogEx
             Finally
                 grDisp.Dispose()
                 grDisp = Nothing
+                strFmt.Dispose()
 
             End Try
         End Set

@@ -318,8 +318,8 @@ Public Class EtkPrintDialog
         PrintDocument.DefaultPageSettings.PaperSize.RawKind = pPaperKind
         If pPaperKind = Drawing.Printing.PaperKind.Custom Then
             Dim PapSize As System.Drawing.Printing.PaperSize = PrintDocument.DefaultPageSettings.PaperSize
-            PapSize.Width = pCustomPaperSize.Width * 2.54 / 10
-            PapSize.Height = pCustomPaperSize.Height * 2.54 / 10
+            PapSize.Width = pCustomPaperSize.Width * 10 / 2.54
+            PapSize.Height = pCustomPaperSize.Height * 10 / 2.54
         End If
         PrintDocument.DefaultPageSettings.Landscape = pLandscape
         ' In preview the margins are made equal to the printable area with OriginAtMargins True.
@@ -330,9 +330,9 @@ Public Class EtkPrintDialog
             ' paper beyond the printable area.
             PrintDocument.DefaultPageSettings.Margins = New System.Drawing.Printing.Margins( _
                 r.Left, _
-                PrintDocument.DefaultPageSettings.PaperSize.Width - r.Left - r.Width, _
+                PrintDocument.DefaultPageSettings.Bounds.Width - r.Left - r.Width, _
                 r.Top, _
-                PrintDocument.DefaultPageSettings.PaperSize.Height - r.Top - r.Height)
+                PrintDocument.DefaultPageSettings.Bounds.Height - r.Top - r.Height)
             PrintDocument.OriginAtMargins = True
         Else
             PrintDocument.DefaultPageSettings.Margins = New System.Drawing.Printing.Margins(0, 0, 0, 0)
@@ -351,12 +351,14 @@ Public Class EtkPrintDialog
     ''' Finally, print the content of the labels.
     ''' </summary>
     Private Sub DlgOkButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DlgOkButton.Click
-        Dim r = Me.PrintableArea
         If Not EtkSel.AtLeastOneSelected Then
             MessageBox.Show("Selezionare almeno una etichetta libera da stampare sulla prima pagina di etichette.", "Nessuna etichetta selezionata", MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
             Return
         End If
         If PrintDialog.ShowDialog(Me) = Windows.Forms.DialogResult.OK Then
+            IsPreview = False
+            SetDocument()
+            Dim r = Me.PrintableArea
             ' Both rectangles are in millimeters. A label area outside the printer's printable
             ' area may be cut off, so the user is asked before printing.
             If pEtkArea.Left < r.Left OrElse pEtkArea.Top < r.Top OrElse pEtkArea.Right > r.Right OrElse pEtkArea.Bottom > r.Bottom Then
@@ -449,7 +451,9 @@ Public Class EtkPrintDialog
 
                     ' Drawing is clipped to the cell, so content cannot spill into neighbouring
                     ' labels.
-                    e.Graphics.Clip = New System.Drawing.Region(Etklbl)
+                    Using EtkClip As New System.Drawing.Region(Etklbl)
+                        e.Graphics.Clip = EtkClip
+                    End Using
                     Dim eArg As New EtkPrintEventArgs(e.Graphics, EtkNumber, EtkCopyIndex, r, c, Etklbl, e.PageSettings, Me.IsPreview)
                     ' PrintSessionTag goes out and comes back with each label. A handler can keep
                     ' state across labels and sheets, and OnBeforePrint clears it.

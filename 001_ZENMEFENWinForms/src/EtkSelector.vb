@@ -23,6 +23,21 @@ Public Class EtkSelector
             Me.Column = Column
             Me.IsSelected = IsSelected
         End Sub
+        Public ReadOnly Property EtkRow() As Integer
+            Get
+                Return Row
+            End Get
+        End Property
+        Public ReadOnly Property EtkColumn() As Integer
+            Get
+                Return Column
+            End Get
+        End Property
+        Public ReadOnly Property EtkIsSelected() As Boolean
+            Get
+                Return IsSelected
+            End Get
+        End Property
     End Class
     Public Delegate Sub EtkSelectedChangedEventHandler(ByVal sender As Object, ByVal e As EtkSelectedChangedEventArgs)
     Public Event EtkSelectedChanged As EtkSelectedChangedEventHandler
@@ -181,7 +196,12 @@ Public Class EtkSelector
             RemoveHandler lbl.MouseLeave, AddressOf OnEtkMouseLeave
             RemoveHandler lbl.Click, AddressOf OnEtkClick
         Next
+        Dim oldEtks(Me.Controls.Count - 1) As Control
+        Me.Controls.CopyTo(oldEtks, 0)
         Me.Controls.Clear()
+        For Each oldEtk As Control In oldEtks
+            oldEtk.Dispose()
+        Next
         ' A fresh array of Columns * Rows flags, all False; the default 2 × 6 grid gives indices 0
         ' to 11.
         ReDim pSelectedEtk(pColumns * pRows - 1)

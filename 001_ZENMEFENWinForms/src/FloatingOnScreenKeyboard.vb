@@ -85,13 +85,13 @@ Public Class FloatingOnScreenKeyboard
         ' Avvio la tastiera virtuale?
         If hwnd = IntPtr.Zero Then
             StartOSK()
-            hwnd = API.FindWindow(OSKMainClass, "")
+            hwnd = API.FindWindow(OSKMainClass, Nothing)
         End If
         Dim wndRect As API.RECT
         ' Avvio riuscito?
         If hwnd <> IntPtr.Zero Then
             ' Ripristino la tastiera, se minimizzata
-            If Not API.ShowWindow(hwnd, API.ShowWindowCommands.Restore) Then
+            If Not API.ShowWindow(hwnd, API.ShowWindowCommands.Restore) AndAlso Not OnVisible Then
                 Throw New ZENMEFEN.API.ApiException("Errore mostrando la tastiera")
             End If
             ' Se è specificato il controllo, sposto la tastiera per non coprirlo

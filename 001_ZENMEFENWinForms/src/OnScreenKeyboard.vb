@@ -364,8 +364,9 @@ Partial Public Class TabTipKeyboard
     ''' timeout.
     ''' </summary>
     Public Overrides Sub OnToggle(Control As Control)
+        Dim NeedsToggle As Boolean = Started OrElse Me.OnVisible
         StartTabTip()
-        ToggleInternal()
+        If NeedsToggle Then ToggleInternal()
     End Sub
 
 End Class

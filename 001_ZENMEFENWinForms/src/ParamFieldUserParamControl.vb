@@ -157,6 +157,9 @@ Public Class ParamFieldUserParamControl
         If c = GetType(TextBox) Then
 
             'TextBox
+            If ParamDef.UserDefinition Is Nothing Then
+                Return CType(EditControl, TextBox).Text
+            End If
             Return ParamDef.UserDefinition.GetValue(CType(EditControl, TextBox).Text)
 
         ElseIf c = GetType(ComboBox) Then

@@ -412,7 +412,7 @@ Public Class RFIDReader
                     ' Salvo dall'indice STX in RxBuffer
                     Array.Copy(TempBuf, STXIndex, RxBuffer, 0, RxBufferLen - STXIndex)
                     ' Rimuovo la porzione non significativa di stringa
-                    RemoveFromBuffer(RxBuffer, RxBufferLen, STXIndex)
+                    RxBufferLen -= STXIndex
                 End If
                 ' Rispetto alla STX la terza informazione è la dimensione totale
                 If RxBufferLen < 3 Then

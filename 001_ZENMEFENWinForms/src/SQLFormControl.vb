@@ -37,7 +37,14 @@ Public Class SQLFormControl
         Me.SuspendLayout()
         Try
             Me.Fields.Clear()
+            Dim OldControls(Me.Controls.Count - 1) As Control
+            Me.Controls.CopyTo(OldControls, 0)
             Me.Controls.Clear()
+            For Each OldControl As Control In OldControls
+                OldControl.Dispose()
+            Next
+            Me.LastPositionY = 10
+            Me.CaptionMaxWidth = 0
 
             'qualifica i namespace per via dello schema XML
             NM = New XmlNamespaceManager(XMLDoc.NameTable)

@@ -55,7 +55,8 @@ Public MustInherit Class SQLFormField
     Public Property Value As Object
         Get
             Select Case DataType
-                ' The conversions throw on empty or unparsable text, so call Validate first.
+                ' The conversions throw on empty or unparsable text, so call Validate first and
+                ' check for empty text, which Validate accepts when AllowNull is set.
                 ' They use the current culture, as the TryParse checks in OnValidate do.
                 Case FieldDataType.Date : Return CDate(Me.Text)
                 Case FieldDataType.Decimal : Return CDec(Me.Text)
@@ -200,6 +201,7 @@ Public Class SQLFormTextBox
     Protected Overrides Function OnValidate() As String
         'Controllo se il campo può essere nullo
         If Not AllowNull AndAlso Text = "" Then Return "Valore necessario"
+        If Text = "" Then Return Nothing
         'Controllo il tipo di dati
         Select Case DataType
             Case FieldDataType.Date
@@ -250,8 +252,8 @@ Public Class SQLFormComboBox
         SetCommonProperties(pComboBox)
         If InitialValue IsNot Nothing AndAlso InitialValue <> "" Then
             pComboBox.Text = ParentControl.Eval(InitialValue)
-            pComboBox.DropDownStyle = DropDownStyle
         End If
+        pComboBox.DropDownStyle = DropDownStyle
         'Aggiungo il controllo
         ParentControl.Controls.Add(pComboBox)
         pControl = pComboBox
@@ -266,6 +268,7 @@ Public Class SQLFormComboBox
     Protected Overrides Function OnValidate() As String
         'Controllo se il campo può essere nullo
         If Not AllowNull AndAlso Text = "" Then Return "Valore necessario"
+        If Text = "" Then Return Nothing
         'Controllo il tipo di dati
         Select Case DataType
             Case FieldDataType.Date

@@ -640,6 +640,10 @@ CASECUSTOM:
                 Throw New ArgumentOutOfRangeException("DayStyle")
         End Select
 
+        NightBrush.Dispose()
+        DayBrush.Dispose()
+        If GradientStartBrush IsNot Nothing Then GradientStartBrush.Dispose()
+        If GradientEndbrush IsNot Nothing Then GradientEndbrush.Dispose()
     End Sub
 
 
@@ -659,7 +663,9 @@ CASECUSTOM:
         Dim OldRegion As Region = G.Clip
         ' Days reach past the visible period on both sides, so the clip keeps them inside
         ' Rect. The previous clip is put back at the end.
-        G.Clip = New Region(Rect)
+        Using ClipRegion As New Region(Rect)
+            G.Clip = ClipRegion
+        End Using
 
         'Disegna ogni giornata
         For i = 0 To CInt(EndDate.Subtract(StartDate).TotalDays - 1)
@@ -673,6 +679,7 @@ CASECUSTOM:
 
         'Rimette OldRegion
         G.Clip = OldRegion
+        OldRegion.Dispose()
     End Sub
 
 
@@ -751,7 +758,7 @@ CASECUSTOM:
 
         'Se lo spazio di un'ora è troppo corto (con stringSize3 la più grande) le stringhe si accavallano, quindi disegna solo 
         'alcune stringhe (una ogni x ore, ovvero una quando _HoursSkipCounter = _hoursSkipMod)
-        Do While stringSize2 < stringSize3
+        Do While stringSize1 > 0 AndAlso stringSize2 < stringSize3
             stringSize2 += stringSize1
             _hoursSkipMod += 1
         Loop
@@ -838,6 +845,9 @@ CASECUSTOM:
             End If
         End If
 
+        TextBrush.Dispose()
+        If MyPen IsNot Nothing Then MyPen.Dispose()
+        If MyPen2 IsNot Nothing Then MyPen2.Dispose()
     End Sub
 
 
@@ -851,7 +861,11 @@ CASECUSTOM:
             If tb.RectBorderPen IsNot Nothing Then G.DrawRectangle(tb.RectBorderPen, tb.Rect.X, tb.Rect.Y, tb.Rect.Width, tb.Rect.Height)
 
             ' Bar text uses the control's Font, not HourFont.
-            If tb.Text IsNot Nothing AndAlso tb.Text <> "" Then G.DrawString(tb.Text, Me.Font, New SolidBrush(tb.CurrentStyle.TextColor), tb.RectText, BarStringFormat)
+            If tb.Text IsNot Nothing AndAlso tb.Text <> "" Then
+                Using BarTextBrush As New SolidBrush(tb.CurrentStyle.TextColor)
+                    G.DrawString(tb.Text, Me.Font, BarTextBrush, tb.RectText, BarStringFormat)
+                End Using
+            End If
 
         Next
         'Disegna extras sulla barra evidenziata dal mouse
@@ -887,6 +901,11 @@ CASECUSTOM:
         Rect2 = New Rectangle(Rect.X, Rect.Y + 1, Rect.Width, Rect.Height - 1)
         G.FillRectangle(FillBrush, Rect2)
         G.DrawString(TB.Period.EndDate.ToString("HH.mm"), TimeFont2, TextBrush2, Rect, HourStringFormat)
+
+        Fill1Pen.Dispose()
+        FillBrush.Dispose()
+        TextBrush2.Dispose()
+        TimeFont2.Dispose()
     End Sub
 
     ''' <summary>
@@ -944,6 +963,8 @@ CASECUSTOM:
                 TB.CurrentStyle = TB.CurrentStyle.Combine(pSelectedHoverStyle)
                 'Else TB non è selezionata e nemmeno l'utente l'ha hoverata
             End If
+            If TB.RectBorderPen IsNot Nothing Then TB.RectBorderPen.Dispose()
+            If TB.RectBrush IsNot Nothing Then TB.RectBrush.Dispose()
             With TB.CurrentStyle
                 ' A border is drawn only when its width is above zero and its colour is not
                 ' Color.Empty. A width of 0 or an unset colour gives no pen.
@@ -1033,10 +1054,13 @@ CASECUSTOM:
 
         'Disegna il rettangolo
         G.DrawRectangle(MyPen, DrawRect)
+        MyPen.Dispose()
 
         If Text IsNot Nothing AndAlso Text <> "" AndAlso pTitleFont IsNot Nothing Then
             'Disegna il testo della fascia temporale (titolo)
-            G.DrawString(Text, pTitleFont, New SolidBrush(pTitleColor), DrawRect, stFmtTitle)
+            Using TitleBrush As New SolidBrush(pTitleColor)
+                G.DrawString(Text, pTitleFont, TitleBrush, DrawRect, stFmtTitle)
+            End Using
         End If
 
 
@@ -1227,9 +1251,10 @@ CASECUSTOM:
         ' drawn has an empty Rect and is never found.
         TB = GetBarAtPosition(e.Location)
 
-        ' Work is done only when the bar under the cursor changes, so tooltips and restyling
-        ' are not repeated on every move inside one bar.
-        If TB IsNot MyLastbar Then
+        ' Work is done only when the bar under the cursor changes, or when an enabled bar under
+        ' the cursor is not the hover bar, so tooltips and restyling are not repeated on every
+        ' move inside one bar.
+        If TB IsNot MyLastbar OrElse (TB IsNot Nothing AndAlso TB.Enabled AndAlso TB IsNot pHoverBar) Then
             Dim OldSelectedBar As Bar = pHoverBar
             ' Disabled bars never become the hover bar, so they get no hover style and cannot
             ' be clicked.
@@ -1588,9 +1613,9 @@ CASECUSTOM:
             Return sourceType Is GetType(String)
         End Function
 
-        'Override CanConvertTo in order to return true when the destination type is a BarStyle.
+        'Override CanConvertTo in order to return true when the destination type is a string or a BarStyle.
         Public Overloads Overrides Function CanConvertTo(context As System.ComponentModel.ITypeDescriptorContext, destinationType As Type) As Boolean
-            Return destinationType Is GetType(BarStyle)
+            Return destinationType Is GetType(String) OrElse destinationType Is GetType(BarStyle)
         End Function
 
         'Overrides IsValid in order to return true if the value can be serialized to string.
@@ -1598,7 +1623,11 @@ CASECUSTOM:
             If value Is Nothing OrElse CStr(value).ToUpper = "NOTHING" Then
                 Return True
             Else
-                Return (ValidateAndSplit(CStr(value)) IsNot Nothing)
+                Try
+                    Return (ValidateAndSplit(CStr(value)) IsNot Nothing)
+                Catch ex As ArgumentException
+                    Return False
+                End Try
             End If
         End Function
         Private Shared Function CheckColorValue(Value As String) As Boolean
@@ -1607,6 +1636,7 @@ CASECUSTOM:
             If Value.ToUpper = "NOTHING" Then
                 Return True
             End If
+            If Value.StartsWith("Color [") AndAlso Value.EndsWith("]") Then Return True
             Dim MyConverter As New Drawing.ColorConverter()
             Return (MyConverter.CanConvertFrom(GetType(System.String)) AndAlso MyConverter.IsValid(Value))
         End Function
@@ -1865,8 +1895,9 @@ CASECUSTOM:
             End Get
             Set(value As BarStyle)
                 ' Assigning to the WithEvents field moves the Changed handler to the new
-                ' style. This setter does not mark the bar stale or request a repaint.
+                ' style. The bar is then marked stale and a repaint is requested.
                 pStyle = value
+                ParentInvalidate(False, True)
             End Set
         End Property
 
@@ -1953,7 +1984,13 @@ CASECUSTOM:
                 pEnabled = value
 
                 'Se la barra è quella evidenziata, ridisegna il controllo
-                If pParentTimeLine IsNot Nothing AndAlso pParentTimeLine.pHoverBar Is Me Then pParentTimeLine.InternalInvalidate(False)
+                If pParentTimeLine IsNot Nothing AndAlso pParentTimeLine.pHoverBar Is Me Then
+                    If Not value Then
+                        pParentTimeLine.pHoverBar = Nothing
+                        pParentTimeLine.RecalculateBarDrawData(Me, True)
+                    End If
+                    pParentTimeLine.InternalInvalidate(False)
+                End If
             End Set
         End Property
 

@@ -133,11 +133,12 @@ Public Class TouchTextBox
         ' Backspace always passes so filtered text can still be deleted.
         If AllowedChars <> ZENMEFEN.WinForms.AllowedCharsEnum.Alphanumeric AndAlso e.KeyChar <> Microsoft.VisualBasic.ChrW(Keys.Back) Then
 
-            ' Enter and Tab pass only when AcceptsReturn or AcceptsTab is set and they are also in
-            ' the allowed set.
+            ' Enter and Tab pass only when AcceptsReturn or AcceptsTab is set, whether or not they
+            ' are in the allowed set.
             If (Not AcceptsReturn AndAlso e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Enter)) OrElse
                 (Not AcceptsTab AndAlso e.KeyChar = Microsoft.VisualBasic.ChrW(Keys.Tab)) OrElse
-                (AllowedCharsStr.IndexOf(e.KeyChar) < 0) Then
+                (e.KeyChar <> Microsoft.VisualBasic.ChrW(Keys.Enter) AndAlso e.KeyChar <> Microsoft.VisualBasic.ChrW(Keys.Tab) AndAlso
+                 AllowedCharsStr.IndexOf(e.KeyChar) < 0) Then
 
                 ' Marking the key handled keeps the box from inserting it.
                 e.Handled = True

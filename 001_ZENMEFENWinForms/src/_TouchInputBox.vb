@@ -104,7 +104,7 @@ Friend Class _TouchInputBox
 
     ' Centred horizontally and one third down, e.g. 1024x768 with an 819x200 form gives (102,
     ' 189).
-    Me.Location = New System.Drawing.Point(CInt((Scr.WorkingArea.Width - Me.Width) / 2), CInt((Scr.WorkingArea.Height - Me.Height) / 3))
+    Me.Location = New System.Drawing.Point(Scr.WorkingArea.Left + CInt((Scr.WorkingArea.Width - Me.Width) / 2), Scr.WorkingArea.Top + CInt((Scr.WorkingArea.Height - Me.Height) / 3))
   End Sub
 
   Public Overrides Function ShowDialog() As System.Windows.Forms.DialogResult Implements ZENMEFEN.WinForms.IInputBox2.ShowDialog
@@ -208,7 +208,9 @@ Friend Class _TouchInputBox
         Dim G As Graphics = Me.CreateGraphics
         Try
           ' Padding is 16, or 8 on screens 240 wide or less.
-          pButtonHeight = CInt(G.MeasureString("AaWg", New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Regular)).Height + IIf(Scr.Bounds.Width > 240, 16, 8))
+          Using MeasureFont As New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Regular)
+            pButtonHeight = CInt(G.MeasureString("AaWg", MeasureFont).Height + IIf(Scr.Bounds.Width > 240, 16, 8))
+          End Using
         Finally
           G.Dispose()
         End Try
@@ -295,7 +297,7 @@ Friend Class _TouchInputBox
     ' PrepareDialog.
     Dim Scr As Screen = Screen.FromControl(Me)
 
-    Me.Location = New System.Drawing.Point(CInt((Scr.WorkingArea.Width - Me.Width) / 2), CInt((Scr.WorkingArea.Height - Me.Height) / 3))
+    Me.Location = New System.Drawing.Point(Scr.WorkingArea.Left + CInt((Scr.WorkingArea.Width - Me.Width) / 2), Scr.WorkingArea.Top + CInt((Scr.WorkingArea.Height - Me.Height) / 3))
 
     Scr = Nothing
   End Sub

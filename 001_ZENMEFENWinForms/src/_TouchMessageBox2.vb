@@ -204,7 +204,9 @@ Partial Class _TouchMessageBox2
             Dim G As Graphics = Me.CreateGraphics
             Try
                 ' Text height plus 16 pixels of padding, or 8 on screens up to 240 wide.
-                pButtonHeight = G.MeasureString("AaWg", New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Regular)).Height + IIf(currentScreen.Bounds.Width > 240, 16, 8)
+                Using MeasureFont As New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Regular)
+                    pButtonHeight = G.MeasureString("AaWg", MeasureFont).Height + IIf(currentScreen.Bounds.Width > 240, 16, 8)
+                End Using
             Finally
                 G.Dispose()
             End Try

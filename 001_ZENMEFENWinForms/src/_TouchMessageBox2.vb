@@ -136,7 +136,7 @@ Partial Class _TouchMessageBox2
         Select Case DlgButtons
             Case MessageBoxButtons.AbortRetryIgnore
                 Btn = New Button() {New Button, New Button, New Button}
-                Btn1 = Btn(0) : Btn1.Text = "Annulla" : Btn1.Tag = DialogResult.Cancel : Btn1.Image = Forbidden : Me.CancelButton = Btn1
+                Btn1 = Btn(0) : Btn1.Text = "Annulla" : Btn1.Tag = DialogResult.Abort : Btn1.Image = Forbidden : Me.CancelButton = Btn1
                 Btn1 = Btn(1) : Btn1.Text = "Riprova" : Btn1.Tag = DialogResult.Retry
                 Btn1 = Btn(2) : Btn1.Text = "Ignora" : Btn1.Tag = DialogResult.Ignore
             Case MessageBoxButtons.OK
@@ -328,7 +328,7 @@ Partial Class _TouchMessageBox2
                     End If
             End Select
 
-            Me.Location = New Drawing.Point((currentScreen.WorkingArea.Width - Me.Width) / 2, (currentScreen.WorkingArea.Height - Me.Height) / 2)
+            Me.Location = New Drawing.Point(currentScreen.WorkingArea.Left + (currentScreen.WorkingArea.Width - Me.Width) / 2, currentScreen.WorkingArea.Top + (currentScreen.WorkingArea.Height - Me.Height) / 2)
 
             ' A default button index past the number of buttons leaves DefaultButton unchanged.
             Select Case DlgDefaultButton

@@ -50,7 +50,7 @@ Public Class WorkCodeInfo : Implements IEquatable(Of WorkCodeInfo)
             Return False
         ElseIf Not IsNumeric(Code) Then
             Return False
-        ElseIf CInt(Code) < 0 OrElse CInt(Code) > 99999999 Then
+        ElseIf Math.Round(CDbl(Code)) < 0 OrElse Math.Round(CDbl(Code)) > 99999999 Then
             Return False
         Else
             Return True
@@ -91,7 +91,7 @@ Public Class WorkCodeInfo : Implements IEquatable(Of WorkCodeInfo)
 
     Public Overrides Function Equals(ByVal obj As Object) As Boolean
         ' Only an exact WorkCodeInfo can be equal; a derived type gives False.
-        If obj.GetType Is GetType(WorkCodeInfo) Then
+        If obj IsNot Nothing AndAlso obj.GetType Is GetType(WorkCodeInfo) Then
             Return Equals(CType(obj, WorkCodeInfo))
         Else
             Return False
@@ -99,7 +99,7 @@ Public Class WorkCodeInfo : Implements IEquatable(Of WorkCodeInfo)
     End Function
 
     Public Overloads Function Equals(ByVal other As WorkCodeInfo) As Boolean Implements IEquatable(Of WorkCodeInfo).Equals
-        Return pCode = other.pCode AndAlso If(pDescription, "") = If(other.pDescription, "")
+        Return other IsNot Nothing AndAlso pCode = other.pCode AndAlso If(pDescription, "") = If(other.pDescription, "")
     End Function
 
     Public Overrides Function ToString() As String

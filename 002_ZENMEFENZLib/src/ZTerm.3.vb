@@ -451,7 +451,7 @@ Partial Public MustInherit Class ZTerm
     Public ReadOnly Property AttendanceLogFormat As AttendanceLogFormat
         Get
             Dim tmpPlatform As String = Platform.Trim.ToUpper()
-            Dim DeviceType As String = DeviceModel.Trim.ToUpper()
+            Dim DeviceType As String = If(DeviceModel(), "").Trim.ToUpper()
 
             If tmpPlatform.EndsWith("TFT") OrElse tmpPlatform.EndsWith("10") Then
                 Return ZENMEFEN.ZLib.AttendanceLogFormat.Long
@@ -845,6 +845,7 @@ Partial Public MustInherit Class ZTerm
                     CustomValue("ID") = pDeviceID
                 ElseIf CustomValue("ID") <> pDeviceID Then
                     WriteConfig(ConfigKeyEnum.DeviceID, CustomValue("ID"))
+                    pDeviceID = CustomValue("ID")
                 End If
             End If
             Return pDeviceID

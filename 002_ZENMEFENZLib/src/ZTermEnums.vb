@@ -25,7 +25,7 @@ Public Structure ConfigKey
             Dim Result As ConfigKeyEnum
             ' This overload of Enum.TryParse compares names case-sensitively. A key that matches
             ' no member gives Unknown.
-            If System.Enum.TryParse(Key, Result) Then
+            If System.Enum.TryParse(If(Key, "").Replace("~", "_"), Result) Then
                 Return Result
             Else
                 Return ConfigKeyEnum.Unknown
@@ -405,7 +405,7 @@ Public Class FingerprintsList : Inherits List(Of FingerprintInfo)
         If FPL1 Is Nothing AndAlso FPL2 IsNot Nothing OrElse FPL1 IsNot Nothing AndAlso FPL2 Is Nothing Then
             Return False
         ElseIf FPL1 Is Nothing AndAlso FPL2 Is Nothing Then
-            Return False
+            Return True
         ElseIf FPL2.Count <> FPL1.Count Then
             Return False
         Else

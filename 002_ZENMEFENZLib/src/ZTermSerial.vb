@@ -159,8 +159,8 @@ Public Class ZTermSerial
         End If
     End Function
     Private Function FindSerialHeader(ByVal Buf() As Byte, ByVal Length As Integer, ByVal StartOffset As Integer) As Integer
-        ' The last start tried is Length - 5. It returns -1 when no header is found.
-        For Idx As Integer = StartOffset To Length - 5
+        ' The last start tried is Length - 4. It returns -1 when no header is found.
+        For Idx As Integer = StartOffset To Length - 4
             If Buf(Idx) = 1 AndAlso Buf(Idx + 1) = 1 AndAlso Buf(Idx + 2) = &H81 AndAlso Buf(Idx + 3) = &H7E Then
                 Return Idx
             End If

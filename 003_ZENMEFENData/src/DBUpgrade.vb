@@ -268,8 +268,8 @@ Public Class DBUpgrade
             Throw New DBUpgradeException("La versione corrente del database non è stata specificata tramite la proprietà CurrentVersion ne fornita dall'evento GetCurrentVersion ne è stato possibile prelevarla dalla tabella standard DBUpgrades con almento il campo VersioneDB int!")
         End If
 
-        ' Upgrades is never cleared. Reloading the same folder in a second Start on this instance
-        ' throws the duplicate version/order error.
+        ' Upgrades is cleared first, so a second Start on this instance reloads the folder from scratch.
+        Upgrades.Clear()
         LoadFolderInfo()
         If CurrentVersion >= LastUpgradeVersion Then Return False
 

@@ -66,7 +66,7 @@ Friend Class DBUpgradeGUI
         ProgressBar.Minimum = 0
         ProgressBar.Maximum = ToDoSteps(CurrentDBVersion)
         DetailsTextbox.AppendText("=========================================" & vbCrLf)
-        DetailsTextbox.AppendText(String.Format("#### {0:dd/MM/yyyy HH.mm.ss} ####{1}INIZIO AGGIORNAMENTO DALLA VERSIONE {2} ALLA VERSIONE {3}{1}Stringa di connessione: {4}{1}{1}", Now, vbCrLf, Me.CurrentDBVersion, LastUpgradeVersion, DM.ConnectionString))
+        DetailsTextbox.AppendText(String.Format("#### {0:dd/MM/yyyy HH.mm.ss} ####{1}INIZIO AGGIORNAMENTO DALLA VERSIONE {2} ALLA VERSIONE {3}{1}Stringa di connessione: {4}{1}{1}", Now, vbCrLf, Me.CurrentDBVersion, LastUpgradeVersion, ConnectionStringForLog()))
         DetailsTextbox.AppendText("=========================================" & vbCrLf)
         'Faccio partire aggiornamento in un thread secondario
         BackgroundWorker.RunWorkerAsync(DBUp)
@@ -115,6 +115,14 @@ Friend Class DBUpgradeGUI
         RecreateHandle()
         ShowDialog()
         Return UpdateOK
+    End Function
+
+    Private Function ConnectionStringForLog() As String
+        Dim Builder As New System.Data.Common.DbConnectionStringBuilder()
+        Builder.ConnectionString = DM.ConnectionString
+        Builder.Remove("Password")
+        Builder.Remove("Pwd")
+        Return Builder.ConnectionString
     End Function
 
     Private ReadOnly Property LastUpgradeVersion() As Integer
@@ -245,6 +253,7 @@ Friend Class DBUpgradeGUI
                 Orders = New ArrayList(Upgrader.Upgrades(Version).Keys)
                 For Each Order In Orders
                     Info = Upgrader.Upgrades(Version)(Order)
+                    CommandText = ""
                     ' The script is loaded outside the inner Try, so a read or extraction failure
                     ' is handled by the outer Catch.
                     Script = LoadScript(Info)
@@ -263,6 +272,9 @@ Friend Class DBUpgradeGUI
                         ' of a script stays in the batch text.
                         Commands = Script.Split(New String() {vbCrLf & "GO" & vbCrLf, vbCrLf & "GO ", " GO" & vbCrLf, " GO "}, StringSplitOptions.RemoveEmptyEntries)
                         For i = 0 To Commands.Length - 1
+                            If Cancelled OrElse BackgroundWorker.CancellationPending Then
+                                Throw New DBUpgrade.DBUpgradeException("Aggiornamento annullato dall'utente.")
+                            End If
                             CommandText = Commands(i)
                             ' The command and its running flag change together under this lock, so
                             ' CancelBtn_Click can only cancel a command that is in Execute, never
@@ -404,6 +416,7 @@ Friend Class DBUpgradeGUI
         ' DoWork catches its own exceptions, so e.Error is set only when something throws inside
         ' its Catch blocks, such as the rollback or ReportProgress.
         If e.Error IsNot Nothing Then
+            UpdateOK = False
             With DetailsTextbox
                 .AppendText("AGGIORNAMENTO TERMINATO CON ERRORE!" & vbCrLf)
                 .AppendText(String.Format("Eccezione:{0}{1}{0}{0}", vbCrLf, SHA.ExceptionToString(e.Error)))

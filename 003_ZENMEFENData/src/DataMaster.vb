@@ -478,8 +478,8 @@ Public Class DataMaster
             Case DataProviderEnum.SQLServer
                 S = "System.Data.SqlClient"
             Case DataProviderEnum.SQLServerCE
-                ' The name carries the ".3.5" suffix. GetDataProvider matches only the form
-                ' without it, so passing this result back yields Custom.
+                ' The name carries the ".3.5" suffix. GetDataProvider matches both this form
+                ' and the one without it.
                 S = "System.Data.SqlServerCe.3.5"
             Case DataProviderEnum.SunOracle
                 S = "Oracle.DataAccess.Client"
@@ -551,7 +551,7 @@ Public Class DataMaster
                 Return DataProviderEnum.SQLite
             Case "SYSTEM.DATA.SQLCLIENT", "SQL", "SQLSERVER", "SQL SERVER", "SQLCLIENT", "MSSQL"
                 Return DataProviderEnum.SQLServer
-            Case "SYSTEM.DATA.SQLSERVERCE", "SQLCE", "SQL CE", "SQLSERVERCE", "SQLSERVER CE"
+            Case "SYSTEM.DATA.SQLSERVERCE", "SYSTEM.DATA.SQLSERVERCE.3.5", "SQLCE", "SQL CE", "SQLSERVERCE", "SQLSERVER CE"
                 Return DataProviderEnum.SQLServerCE
             Case "ORACLE.DATAACCESS.CLIENT", "ORACLENATIVE", "ORACLE NATIVE", "SUNORACLE", "SUN ORACLE"
                 Return DataProviderEnum.SunOracle
@@ -968,11 +968,15 @@ Public Class DataMaster
     ''' <returns>True se la Transazione esiste ed è stata committata. False se non esisteva una Transazione</returns>
     Public Function CommitTransaction() As Boolean
         If pTransaction IsNot Nothing Then
-            ' If Commit throws, the exception propagates before Dispose, and pTransaction
-            ' keeps its reference.
-            pTransaction.Commit()
-            pTransaction.Dispose()
-            pTransaction = Nothing
+            ' If Commit throws, the exception propagates, but the transaction is still
+            ' disposed and its reference cleared.
+            Try
+                pTransaction.Commit()
+            Finally
+                Dim T As IDbTransaction = pTransaction
+                pTransaction = Nothing
+                T.Dispose()
+            End Try
             Return True
         Else
             Return False

@@ -55,7 +55,7 @@ Public Class TrimmedStringCollection
    Return CType(List.Item(index), String)
   End Get
   Set(ByVal Value As String)
-   List.Item(index) = Value
+   List.Item(index) = Value.Trim
   End Set
  End Property
 
@@ -173,7 +173,7 @@ Public Class ParametersStringCollection
  End Sub
 
  Public Sub AddSQLParam(ByVal ParamName As String, ByVal ParamType As DbType, ByVal Precision As Byte, ByVal Scale As Byte, ByVal Value As Object)
-  Dim param As New System.Data.SqlClient.SqlParameter(ParamName, CType(ParamType, Object))
+  Dim param As New ParameterInfo(ParamName, ParamType)
   param.Precision = Precision
   param.Scale = Scale
   param.Value = Value
@@ -638,8 +638,8 @@ Public Class SQLSelectQuery
  ''' Crea una copia di questo oggetto
  ''' </summary>
  Public Function Clone() As Object Implements System.ICloneable.Clone
-  ' The copy is always a plain SQLSelectQuery, whatever the runtime type of Me. WhereDBParameters
-  ' is not copied, so the copy's DBCommand carries no parameters.
+  ' The copy is always a plain SQLSelectQuery, whatever the runtime type of Me. The entries of
+  ' WhereDBParameters are shared with the copy, not duplicated.
   Dim Q As New SQLSelectQuery(Me.TableName)
   Dim Field As String
   For Each Field In Me.Fields
@@ -654,6 +654,9 @@ Public Class SQLSelectQuery
   Next
   For Each Field In Me.GroupBy
    Q.GroupBy.Add(Field)
+  Next
+  For Each Param As IDbDataParameter In Me.WhereDBParameters
+   Q.WhereDBParameters.Add(Param)
   Next
   Return Q
  End Function

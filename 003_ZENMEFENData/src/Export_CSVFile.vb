@@ -19,8 +19,8 @@ Partial Public Class Export
             ColumnName
         End Enum
         ''' <summary>
-        ''' Chooses which column text the generated header shows, and which text FieldsToExport is
-        ''' matched against for the header.
+        ''' Chooses which column text the generated header shows; FieldsToExport is always matched
+        ''' against the column name.
         ''' </summary>
         Public HeaderColumnText As HeaderColumnTextEnum = HeaderColumnTextEnum.HeaderText
         Public SeparatorSequence As String = ";"
@@ -91,7 +91,7 @@ Partial Public Class Export
                             Dim ColText As String = If(Me.HeaderColumnText = HeaderColumnTextEnum.ColumnName, Col.Name, Col.Title)
                             ' An empty FieldsToExport exports every column. The match is
                             ' case-sensitive.
-                            If Me.FieldsToExport.Count = 0 OrElse Me.FieldsToExport.Contains(ColText) Then
+                            If Me.FieldsToExport.Count = 0 OrElse Me.FieldsToExport.Contains(Col.Name) Then
                                 If Not First Then SB.Append(SeparatorSequence)
                                 First = False
                                 SB.Append(StringDelimiters)

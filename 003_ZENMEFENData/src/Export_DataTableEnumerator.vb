@@ -56,14 +56,14 @@ Partial Public Class Export
         End Function
 
         Protected Overrides Function OnGetFieldValue(Col As ColumnInfo) As Object
-            Dim X As Object = CurrentRow(Col.Index)
+            Dim X As Object = CurrentRow(Col.Index, If(CurrentRow.RowState = DataRowState.Deleted, DataRowVersion.Original, DataRowVersion.Default))
             ' DBNull comes back as Nothing, so writers only test for one kind of null.
             If X IsNot DBNull.Value Then Return X Else Return Nothing
         End Function
 
         Protected Overrides Sub OnSetFieldValue(Col As ColumnInfo, Value As Object)
             ' Callers may pass either DBNull or Nothing for an empty value.
-            If Value Is DBNull.Value Then Value = Nothing
+            If Value Is Nothing Then Value = DBNull.Value
             CurrentRow(Col.Index) = Value
         End Sub
     End Class

@@ -33,8 +33,8 @@ Partial Public Class Export
                 End Select
                 ' All columns are typed String because the values are subitem texts. Unnamed
                 ' columns get "Col" plus DisplayIndex, so the first one shown becomes Col0.
-                ' DisplayIndex is also the SubItems index read below.
-                List.Add(New ColumnInfo(If(Col.Name = "", "Col" & Col.DisplayIndex, Col.Name), Col.DisplayIndex, Col.Text, True, GetType(String), A))
+                ' Index, not DisplayIndex, is the SubItems index read below.
+                List.Add(New ColumnInfo(If(Col.Name = "", "Col" & Col.DisplayIndex, Col.Name), Col.Index, Col.Text, True, GetType(String), A))
             Next
             Return List
         End Function

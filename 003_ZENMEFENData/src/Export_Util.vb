@@ -52,8 +52,8 @@ Partial Public Class Export
                     DT = Col.ValueType
                 End If
                 Dim A As ColumnAlign
-                ' Only the horizontal part of the alignment is kept; NotSet falls back to Left.
-                If Col.DefaultCellStyle IsNot Nothing Then
+                ' Only the horizontal part of the alignment is kept; NotSet falls back to the value type.
+                If Col.HasDefaultCellStyle AndAlso Col.DefaultCellStyle.Alignment <> DataGridViewContentAlignment.NotSet Then
                     Select Case Col.DefaultCellStyle.Alignment
                         Case DataGridViewContentAlignment.MiddleCenter, DataGridViewContentAlignment.BottomCenter, DataGridViewContentAlignment.TopCenter
                             A = ColumnAlign.Center
@@ -65,8 +65,8 @@ Partial Public Class Export
                             A = ColumnAlign.Left
                     End Select
                 Else
-                    ' Without a style, integer types align right and everything else aligns left.
-                    Select Case DT.ToString
+                    ' Without an alignment, integer types align right and everything else aligns left.
+                    Select Case If(DT Is Nothing, "", DT.ToString)
                         Case "System.Int16"
                             A = ColumnAlign.Right
                         Case "System.Int32"

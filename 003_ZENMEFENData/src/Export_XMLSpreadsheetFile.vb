@@ -20,7 +20,9 @@ Partial Public Class Export
         Public Overrides Sub ImportFrom(Source As TableEnumerator, Title As String)
             ' The default sheet name is "Tabella " followed by the source name.
             If Title Is Nothing Then Title = "Tabella " & Source.Name
+            Title = Title.Replace("&", "&amp;").Replace("<", "&lt;")
             Dim SW As New StreamWriter(Me.Filename)
+            Try
 
             Dim RowCount As Integer = 0
             Dim PageNum As Integer = 1
@@ -34,10 +36,11 @@ Partial Public Class Export
 
             'Intestazione colonne
             SW.Write("<Row>")
-            ' The header row lists every column, using its title.
+            ' The header row lists every visible column, using its title.
             For Each Col In Source.Columns(False)
+                If Not Col.Visible Then Continue For
                 SW.Write("<Cell ss:StyleID=""BoldColumn""><Data ss:Type=""String"">")
-                SW.Write(Col.Title)
+                SW.Write(("" & Col.Title).Replace("&", "&amp;").Replace("<", "&lt;").Replace(">", "&gt;"))
                 SW.Write("</Data></Cell>")
             Next
             SW.Write("</Row>")
@@ -62,7 +65,7 @@ Partial Public Class Export
                     ' Hidden columns are skipped in the data rows.
                     If C.Visible Then
                         Val = Source.FieldValue(C)
-                        If Val IsNot Nothing Then
+                        If Val IsNot Nothing AndAlso Not TypeOf Val Is DBNull Then
                             ' A column with no DataType is treated as text.
                             Select Case If(C.DataType Is Nothing, "System.String", C.DataType.ToString)
                                 Case "System.DateTime", "System.Date"
@@ -120,7 +123,9 @@ Partial Public Class Export
             SW.Write(" </Worksheet>")
             SW.Write("</Workbook>")
 
+            Finally
             SW.Close()
+            End Try
         End Sub
 
         Public Overrides Sub ExportTo(Source As TableEnumerator)

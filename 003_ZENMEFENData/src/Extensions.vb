@@ -129,7 +129,7 @@ Public Module Extensions
     For Each col As DataColumn In PK
       ' The separator goes before every key column except the first, e.g. "Id = 4, Line = 2".
       If sb.Length > 0 Then sb.Append(", ")
-      sb.Append(String.Format("{0} = {1}", col.ColumnName, DR(col)))
+      sb.Append(String.Format("{0} = {1}", col.ColumnName, DR(col, If(DR.RowState = DataRowState.Deleted, DataRowVersion.Original, DataRowVersion.Default))))
     Next
     Return sb.ToString
   End Function

@@ -44,9 +44,9 @@ Public Class Import
             ' FieldName must be assigned before SetDefinition, which rejects a definition carrying
             ' a different field name.
             FieldName = SHA.StringDeApix(fields(0))
+            FieldType = Type.GetType(SHA.StringDeApix(fields(1)), True, True)
             SetDefinition(fields)
 
-            FieldType = Type.GetType(SHA.StringDeApix(fields(1)), True, True)
             IsEditable = SHA.StringDeApix(CStr(SHA.ConvertToBoolean(fields(5), False)))
             IsMandatory = SHA.StringDeApix(CStr(SHA.ConvertToBoolean(fields(6), False)))
         End Sub
@@ -178,12 +178,13 @@ Public Class Import
             Try
                 Dim ini As New INIFile(Filename, True)
 
-                ini.SetKey("Header", "Version", "0")
+                ini.SetKey("Header", "Version", "1")
 
                 ini.SetKey("General", "SheetIndex", SheetIndex)
                 ini.SetKey("General", "HeaderRowIndex", HeaderRowIndex)
                 ini.SetKey("General", "SkipRows", SkipRows)
                 ini.SetKey("General", "IgnoreRowsWithErrors", IgnoreRowsWithErrors)
+                ini.SetKey("General", "Filename", Me.Filename)
 
                 For i As Integer = 0 To Fields.Count - 1
                     ini.SetKey("Field" & (i + 1).ToString("000"), "Definition", Fields(i).DefinitionStr)
@@ -556,7 +557,7 @@ Public Class Import
 
         Protected Overrides Function OnReadNextRecord() As Boolean
             ' Rows are visited from 1 to Dimension.Rows, one per call.
-            If CurrentRowIndex < Sheet.Dimension.Rows Then
+            If Sheet.Dimension IsNot Nothing AndAlso CurrentRowIndex < Sheet.Dimension.Rows Then
                 CurrentRowIndex += 1
                 Return True
             Else

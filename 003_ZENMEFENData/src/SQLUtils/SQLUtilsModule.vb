@@ -112,7 +112,7 @@ Public Module SQLUtilsModule
         For Each C In DR.Table.Columns
             ' Each column is matched to the parameter named "@" plus the column name. DBNull
             ' values pass through unchanged.
-            P = CMD.Parameters("@" & C.ColumnName)
+            If CMD.Parameters.Contains("@" & C.ColumnName) Then P = CMD.Parameters("@" & C.ColumnName) Else P = Nothing
             If P IsNot Nothing Then P.Value = DR(C.ColumnName)
         Next
     End Sub

@@ -16,6 +16,7 @@ Public Class ConnectorDialogBase
 
     Public Overrides Sub Reset()
         pConnectionString = ""
+        pEncryptedConnectionString = ""
     End Sub
 
     Protected Overrides Function RunDialog(ByVal hwndOwner As System.IntPtr) As Boolean
@@ -32,6 +33,7 @@ Public Class ConnectorDialogBase
                 Return True
             Else
                 pConnectionString = ""
+                pEncryptedConnectionString = ""
                 Return False
             End If
         Finally

@@ -218,7 +218,7 @@ Partial Class ODBCConnector
         Me.CustomParamsTextBox.Name = "CustomParamsTextBox"
         Me.CustomParamsTextBox.Size = New System.Drawing.Size(365, 20)
         Me.CustomParamsTextBox.TabIndex = 6
-        Me.CustomParamsTextBox.UseSystemPasswordChar = True
+        Me.CustomParamsTextBox.UseSystemPasswordChar = False
         '
         'CustomParamsLabel
         '

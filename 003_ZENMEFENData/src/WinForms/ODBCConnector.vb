@@ -66,7 +66,7 @@ Public Class ODBCConnector
                     If DriverListBox.SelectedIndex > -1 Then DriverListBox.TopIndex = DriverListBox.SelectedIndex
 
                     '..parametro specifico
-                    ProviderSpecificTextBox.Text = .GetValue("ProviderSpecific", "")
+                    If DriverListBox.SelectedIndex > -1 Then ProviderSpecificTextBox.Text = .GetValue("ProviderSpecific", "")
                 End If
 
                 'Utente?
@@ -303,10 +303,20 @@ Public Class ODBCConnector
                 ' driver, for example "Sales [SQL Server]".
                 DSNListBox.Items.Add(New IDText(Of String)(DSNName, String.Format("{0} [{1}]", DSNName, DSNSection.GetValue(DSNName, "NULLO"))))
             Next
+            DSNSection.Close()
+            ODBCRegKey.Close()
 
         Catch ex As Exception
             FriendlyException.Show(ex, "Errore caricamento driver ODBC")
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Chiude le chiavi di registro ancora aperte
+    ''' </summary>
+    Private Sub ODBCConnector_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+        If ProviderRegKey IsNot Nothing Then ProviderRegKey.Close()
+        If ODBCINSTRegKey IsNot Nothing Then ODBCINSTRegKey.Close()
     End Sub
 #End Region
 
@@ -333,6 +343,7 @@ Public Class ODBCConnector
 
             Else
                 'Apre la chiave del driver scelto
+                If ProviderRegKey IsNot Nothing Then ProviderRegKey.Close()
                 ProviderRegKey = ODBCINSTRegKey.OpenSubKey(DriverListBox.SelectedItem)
             End If
 

@@ -122,6 +122,7 @@ Public Class SQLiteConnector
                     ' Checked is set before the text. The CheckedChanged handler enables the
                     ' password box and clears it only when unchecking.
                     CryptedDBCheckBox.Checked = True
+                    chkStorePassword.Checked = True
                     PasswordTextBox.Text = CurrentItem.GetValue("Password", "")
                 Else
                     CryptedDBCheckBox.Checked = False

@@ -299,7 +299,7 @@ Namespace CRC
                 For i = StartIndex To StartIndex + Count - 1
                     ' Если CRC-алгоритм необходимо проводить в обратном порядке (от
                     ' младших бит к старшим), то алгоритмать будет младший байт
-                    CRC = (CType((CRC >> 8), Integer) Or (p(i) << ((Order - 8) And 7))) Xor CType(CRCTab(CRC And &HFF), Integer)
+                    CRC = ((CRC >> 8) Or (CULng(p(i)) << (Order - 8))) Xor CRCTab(CRC And &HFF)
                 Next
             End If
 

@@ -728,6 +728,7 @@ Public MustInherit Class INIFilePermanentMemory
     Protected Friend Overrides Sub OnDeleteValue(ByVal Key As String)
         Dim SectionAndKey() As String = GetSectionAndKey(Key)
         INI.RemoveKey(SectionAndKey(0), SectionAndKey(1)) ' Il file viene segnato come modificato
+        pChanged = True
         If pPriority = PermanentMemoryPriority.Security Then OnSave() ' Se la priorità è di sicurezza, scrive mediamente il file modificato su HD
     End Sub
 
@@ -739,6 +740,7 @@ Public MustInherit Class INIFilePermanentMemory
     Protected Friend Overrides Sub OnSetValue(ByVal Key As String, ByVal Value As String)
         Dim SectionAndKey() As String = GetSectionAndKey(Key)
         INI.SetKey(SectionAndKey(0), SectionAndKey(1), Value) ' Il file viene segnato come modificato
+        pChanged = True
         If pPriority = PermanentMemoryPriority.Security Then OnSave() ' Se la priorità è di sicurezza, scrive mediamente il file modificato su HD
     End Sub
 

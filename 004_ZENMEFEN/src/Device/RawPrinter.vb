@@ -77,7 +77,9 @@ Namespace Device
 				If Not EndDocPrinter(hPrinter) Then
 					Throw New API.ApiException(String.Format("Errore fine documento di stampa su {0}", PrinterName))
 				End If
-				If Not ClosePrinter(hPrinter) Then
+				Dim bClosed As Boolean = ClosePrinter(hPrinter)
+				hPrinter = IntPtr.Zero
+				If Not bClosed Then
 					Throw New API.ApiException(String.Format("Errore chiusura stampante {0}", PrinterName))
 				End If
 

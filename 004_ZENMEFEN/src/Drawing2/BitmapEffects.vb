@@ -23,19 +23,23 @@ Namespace Drawing2
             ' Crea una Bitmap nuova nello stesso formato di input, creando prima quello d'appoggio
             ' altrimenti con Alpha viene sbiadita lo sfondo trasparente
             Colorize = New Bitmap(BMP.Width, BMP.Height, BMP.PixelFormat)
-            G = Graphics.FromImage(New Bitmap(BMP.Width, BMP.Height, Imaging.PixelFormat.Format32bppArgb))
+            ColBMP = New Bitmap(BMP.Width, BMP.Height, Imaging.PixelFormat.Format32bppArgb)
+            G = Graphics.FromImage(ColBMP)
 
             Try
                 G.Clear(Col)
             Finally
                 G.Dispose()
+                ColBMP.Dispose()
             End Try
 
             G = Graphics.FromImage(Colorize)
 
             Try
                 G.DrawImage(BMP, New Point(0, 0))
-                G.FillRectangle(New SolidBrush(Col), New Rectangle(0, 0, BMP.Width, BMP.Height))
+                Using Br As New SolidBrush(Col)
+                    G.FillRectangle(Br, New Rectangle(0, 0, BMP.Width, BMP.Height))
+                End Using
                 Return Colorize
             Finally
                 G.Dispose()

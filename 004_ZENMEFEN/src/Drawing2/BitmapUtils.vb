@@ -11,7 +11,11 @@ Namespace Drawing2
             BmpFS = New IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Read)
 
             Try
-                Return Image.FromStream(BmpFS)
+                ' The image reads from this copy for as long as it lives, so the copy stays open.
+                Dim MemFS As New IO.MemoryStream()
+                BmpFS.CopyTo(MemFS)
+                MemFS.Position = 0
+                Return Image.FromStream(MemFS)
             Finally
                 BmpFS.Close()
             End Try

@@ -81,7 +81,7 @@ Namespace Drawing2
             ' there.
             Dim FinalAR As Single = OriginalArea.Width / OriginalArea.Height
             Dim ImmAR As Single = DestinationRect.Width / DestinationRect.Height
-            Dim FinalRect As Rectangle
+            Dim FinalRect As RectangleF
 
             If FinalAR > ImmAR Then
                 ' Allungo vert

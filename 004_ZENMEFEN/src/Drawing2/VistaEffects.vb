@@ -107,7 +107,7 @@ Namespace Drawing2
                 path = VistaUtils.CreateRoundRectangle(r0, ButtonRadius)
                 brush = New LinearGradientBrush(New Point(0, 0), New Point(0, r0.Height + 1), Colors.ChangeBrightness(BackgroundColor, 1.5F), Colors.ChangeBrightness(BackgroundColor, 0.7F))
                 G.FillPath(brush, path)
-            Catch ex As Exception
+            Finally
                 If brush IsNot Nothing Then brush.Dispose()
                 If path IsNot Nothing Then path.Dispose()
             End Try

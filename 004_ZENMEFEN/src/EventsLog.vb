@@ -69,7 +69,7 @@ Public Class EventsLog
 
     Public Event ItemAdded(ByVal source As Object, ByVal e As ItemEventArgs)
     Public Event ItemRemoved(ByVal source As Object, ByVal e As ItemEventArgs)
-    Public Event ItemsClear(ByVal source As Object, ByVal e As EventArgs)
+    Public Event ItemsClear(ByVal source As Object, ByVal e As System.EventArgs)
 
     Protected Sub OnInsertSync(ByVal index As Integer, ByVal value As Object)
         CType(value, EventsLogItem).ContainerEventsLog = Me
@@ -112,7 +112,7 @@ Public Class EventsLog
         End If
     End Sub
     Protected Sub OnclearSync()
-        RaiseEvent ItemsClear(Me, New EventArgs)
+        RaiseEvent ItemsClear(Me, New System.EventArgs)
     End Sub
     Private Delegate Sub OnClearDelegate()
     Private OnClearMarshaller As OnClearDelegate = AddressOf Me.OnclearSync
@@ -449,7 +449,7 @@ Public Class EventsLog
 #End Region
 
   Public Class ItemEventArgs
-    Inherits EventArgs
+    Inherits System.EventArgs
     Public Index As Integer
     Public Ev As EventsLogItem
     Public Sub New(ByVal Index As Integer, ByVal Ev As EventsLogItem)

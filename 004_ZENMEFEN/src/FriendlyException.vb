@@ -24,7 +24,7 @@ Public Class FriendlyException
     ''' Title are copied as given.
     ''' </summary>
     Public Shared Function Show(ByVal ex As Exception, ByVal UserDescription As String, ByVal Title As String, ByVal Owner As IWin32Window) As System.Windows.Forms.DialogResult
-        Dim frm As New FriendlyExceptionForm
+        Using frm As New FriendlyExceptionForm
         frm.Message.Text = ex.Message
         frm.Details.Text = SHA.ExceptionToString(ex)
         frm.UserDescription.Text = UserDescription
@@ -34,6 +34,7 @@ Public Class FriendlyException
             Return frm.ShowDialog()
         End If
         Return frm.ShowDialog(Owner)
+        End Using
     End Function
 End Class
 

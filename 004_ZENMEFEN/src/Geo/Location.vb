@@ -43,8 +43,8 @@ Namespace Geo
         End Function
 
         Public Overrides Function Equals(ByVal obj As Object) As Boolean
-            If (Not (obj.GetType() Is GetType(DD))) Then
-                Throw New NotImplementedException
+            If (obj Is Nothing OrElse Not (obj.GetType() Is GetType(DD))) Then
+                Return False
             Else
                 Dim stObject = CType(obj, DD)
                 Return (MyClass.Degrees = stObject.Degrees AndAlso

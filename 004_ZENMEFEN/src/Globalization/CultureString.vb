@@ -23,7 +23,7 @@ Namespace Localization
             ' Appending "" turns Nothing into "", and ToUpper makes the four invariant aliases
             ' case-insensitive, so "default" and "Invariant" both give
             ' CultureInfo.InvariantCulture.
-            Select Case (CultureName & "").ToUpper
+            Select Case (CultureName & "").ToUpperInvariant
                 Case "", "DEFAULT", "INVARIANT", "-"
                     Culture = CultureInfo.InvariantCulture
                 Case Else
@@ -170,6 +170,7 @@ Namespace Localization
         ''' if not found fall back to invariant culture version; if not found fall back to English
         ''' version</remarks>
         Public Overloads Function GetValue(ByVal Culture As CultureInfo) As String
+            If Culture Is Nothing Then Culture = CurrentThread.CurrentUICulture
             ' Fallback order is: exact name, then same language, then invariant, then "en", then
             ' any name starting with "en", then the first item. An empty collection gives "".
             For Each Item As CultureString In Me
@@ -188,7 +189,7 @@ Namespace Localization
                 For Each Item As CultureString In Me
                     ' For a neutral culture, the first item in insertion order whose name starts
                     ' with the same text is used, for example "pt-BR" for "pt".
-                    If Item.Culture.Name.StartsWith(Culture.Name) Then Return Item.Value
+                    If Item.Culture.Name.StartsWith(BaseCultureName) Then Return Item.Value
                 Next
             End If
             'Cerca la cultura invariante

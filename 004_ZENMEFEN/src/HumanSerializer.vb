@@ -42,7 +42,7 @@ Public Class HumanSerializer
                 ' sets alpha to 255.
                 Return Color.FromArgb(CByte(Components(0)), CByte(Components(1)), CByte(Components(2)))
             ElseIf Components.Length = 4 Then
-                Return Color.FromArgb(CByte(Components(0)), CByte(Components(1)), CByte(Components(2)), CByte(Components(3)))
+                Return Color.FromArgb(CByte(Components(3)), CByte(Components(0)), CByte(Components(1)), CByte(Components(2)))
             Else
                 Throw New HumanSerializerException("Il colore ha " & Components.Length & " componenti. Attesi 3 o 4")
             End If

@@ -46,7 +46,7 @@ Public Class IDText(Of IDType)
     Public Shared Function DBGetSelectedID(ComboBox As Windows.Forms.ComboBox, NullIDValue As IDType) As Object
         If ComboBox.SelectedIndex > -1 Then
             Dim T As IDText(Of IDType) = CType(ComboBox.SelectedItem, IDText(Of IDType))
-            If Not T.ID.Equals(NullIDValue) Then
+            If T.ID IsNot Nothing AndAlso Not T.ID.Equals(NullIDValue) Then
                 Return T.ID
             Else
                 Return DBNull.Value
@@ -72,7 +72,7 @@ Public Class IDText(Of IDType)
     Public Shared Function DBGetSelectedID(ListBox As Windows.Forms.ListBox, NullIDValue As IDType) As Object
         If ListBox.SelectedIndex > -1 Then
             Dim T As IDText(Of IDType) = CType(ListBox.SelectedItem, IDText(Of IDType))
-            If Not T.ID.Equals(NullIDValue) Then
+            If T.ID IsNot Nothing AndAlso Not T.ID.Equals(NullIDValue) Then
                 Return T.ID
             Else
                 Return DBNull.Value

@@ -274,12 +274,11 @@ Public Structure Length
 #Region " Operator "
 
     Public Overloads Overrides Function Equals(ByVal obj As Object) As Boolean
-        ' Only another Length compares; any other type raises ArgumentException. Nothing fails on
-        ' GetType with NullReferenceException.
-        If obj.GetType Is GetType(Length) Then
+        ' Only another Length can compare equal; Nothing or any other type gives False.
+        If TypeOf obj Is Length Then
             Return (Me.nm = CType(obj, Length).nm)
         Else
-            Throw New ArgumentException("Cannot compare with " & obj.GetType.Name, "obj")
+            Return False
         End If
     End Function
 
@@ -433,10 +432,10 @@ Public Structure Length
 
     Public Overrides Function ToString() As String
         ' The branches compare the count against the factors: 1234 units shows as 123.4 μm and
-        ' 250000 as 250.00 cm. Every negative length falls into this first branch and is shown as
-        ' a raw count.
+        ' 250000 as 250.00 cm. Every negative length falls into this first branch and is shown in
+        ' micrometers.
         If (nm < NmPerCm) Then
-            Return ToString(LengthUnit.nm, 0)        ' 1..999 nm
+            Return ToString(LengthUnit.μm, 1)        ' 0,0..99,9 μm
         ElseIf (nm < NmPerDm) Then
             Return ToString(LengthUnit.μm, 1)       ' 1,0..999,9 μm
         ElseIf (nm < NmPerM) Then

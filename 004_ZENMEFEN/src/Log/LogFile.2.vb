@@ -320,7 +320,12 @@ Namespace Log.ThreadSafe
                 End While
 
             Catch ex As Exception
-
+                ' Release the stream; the next write starts a new writer thread
+                Try
+                    Me.OnBackgroundClose()
+                Catch
+                End Try
+                Trace.WriteLine(ex.ToString())
             End Try
 
         End Sub
@@ -388,10 +393,16 @@ Namespace Log.ThreadSafe
         Protected Overrides Sub OnWrite(ByVal Text As String)
             ' The writer thread is created in the constructor but started only by the first write,
             ' so a log that is never written has no running thread.
-            If Not Me.WriterThread.IsAlive Then
-                ' Devo avviare il thread
-                Me.WriterThread.Start(New ThreadStartParams(Me.LogQueue, Me.CancelRequest))
-            End If
+            SyncLock Me.LogQueue
+                If Not Me.WriterThread.IsAlive Then
+                    If (Me.WriterThread.ThreadState And Global.System.Threading.ThreadState.Unstarted) = 0 Then
+                        Me.WriterThread = New Thread(AddressOf Me.WriterThread_Proc)
+                        Me.WriterThread.IsBackground = True
+                    End If
+                    ' Devo avviare il thread
+                    Me.WriterThread.Start(New ThreadStartParams(Me.LogQueue, Me.CancelRequest))
+                End If
+            End SyncLock
             ' Sto scrivendo senza bloccare
             Me.LogQueue.Enqueue(Text)
         End Sub
@@ -409,7 +420,7 @@ Namespace Log.ThreadSafe
         ''' <summary>
         ''' Lock utilizzato contro gli accessi concorrenti in scrittura agli elementi di log
         ''' </summary>
-        Public ReadOnly Lock As String = ""
+        Public ReadOnly Lock As String = New String("L"c, 1)
 
         ''' <summary>
         ''' Il form sincronizzante a cui farà riferimento il log

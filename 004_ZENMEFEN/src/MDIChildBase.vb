@@ -94,9 +94,9 @@ Public Class MDIChildBase
     End Property
 
     'Estensione del file gestito
-    <Description("txt"), _
+    <Description("Estensione del tipo file gestito"), _
     Category("Finestra MDI"), _
-    DefaultValue("Estensione del tipo file gestito"), _
+    DefaultValue("txt"), _
     Browsable(True)> _
     Property FileExtension() As String
         Get
@@ -222,7 +222,7 @@ Public Class MDIChildBase
             'Se il file ha un nome, lo salva.
             Try
                 If OnDataSave(Me.FilePath) Then
-                    FileExtension = IO.Path.GetExtension(FilePath)
+                    FileExtension = IO.Path.GetExtension(FilePath).TrimStart("."c)
                     IsSaved = True 'Imposta che il file è salvato.
                     Save = True
                 Else

@@ -161,9 +161,9 @@ Namespace Networking
       Set(ByVal Value As System.Net.IPAddress)
         Dim v As UInt32 = Value.ToInteger
         If v < FromAddr Then Throw New ArgumentOutOfRangeException("ToIPAddress", "Indirizzo di arrivo specificato superiore all'indirizzo di partenza FromIPAddress")
-        ' Pulls the cursor back when the end moves below it. Raising the end after a walk has
+        ' Pulls the cursor back to just past the end when the end moves below it. Raising the end after a walk has
         ' finished lets NextAddress go on from the old end + 1, unless End_ is set.
-        If pAddr > v Then pAddr = v
+        If pAddr > v Then pAddr = v + 1UI
         ToAddr = v
       End Set
     End Property
@@ -235,9 +235,8 @@ Namespace Networking
       Dim i As Integer = 0
       ' Builds the list from FromAddr and does not touch the NextAddress cursor.
       Dim list(0 To AddressCount - 1) As System.Net.IPAddress
-      For t As UInt32 = FromAddr To ToAddr
-        list(i) = t.FromInteger
-        i += 1
+      For i = 0 To list.Length - 1
+        list(i) = (FromAddr + CUInt(i)).FromInteger
       Next
       Return list
     End Function

@@ -291,9 +291,9 @@ Namespace Networking
           ' dwAddr is passed as read from the table, and the key is its dotted ToString.
           Dim Addr As New System.Net.IPAddress(Rows(t).dwAddr)
           With Rows(t)
-            ' When an IP appears twice the first row wins. Only the first 6 of the 8 address bytes
-            ' are kept.
-            If Not C.ContainsKey(Addr.ToString) Then
+            ' Rows with no address are skipped. When an IP appears twice the first row with an
+            ' address wins. Only the first 6 of the 8 address bytes are kept.
+            If .dwPhysAddrLen <> 0 AndAlso Not C.ContainsKey(Addr.ToString) Then
               C.Add(Addr.ToString, New MACAddress(New Byte() {.mac0, .mac1, .mac2, .mac3, .mac4, .mac5}))
             End If
           End With

@@ -85,8 +85,7 @@ Namespace Networking
             Throw New ArgumentException("Subnet """ & Str & """ con notazione non riconosciuta / non supportata")
         End Select
       End If
-      ' Needed for the slash form, because the SlashNotationSubnetmask setter does not recompute
-      ' pSubnetAddress.
+      ' Recomputes pSubnetAddress once all parts have been set.
       CalcSubnetAddress()
     End Sub
 
@@ -172,11 +171,12 @@ Namespace Networking
       End Get
       Set(ByVal Value As Byte)
         ' Sets positions 32 - Value through 31 and clears the rest. For example, 24 sets positions
-        ' 8 to 31. pSubnetAddress is not recomputed here.
+        ' 8 to 31. pSubnetAddress is then recomputed.
         pSubnetMask = 0
         For t As Integer = 32 - Value To 31
           pSubnetMask = Binary.SetBit(pSubnetMask, CByte(t), True)
         Next
+        CalcSubnetAddress()
       End Set
     End Property
 

@@ -43,12 +43,12 @@ Public Class NetSend
         Dim Message As String
     End Structure
 
-    Private Declare Function NetMessageBufferSend Lib "netapi32" ( _
+    Private Declare Unicode Function NetMessageBufferSend Lib "netapi32" ( _
     <MarshalAs(UnmanagedType.VBByRefStr)> ByRef servername As String, _
     <MarshalAs(UnmanagedType.VBByRefStr)> ByRef msgname As String, _
     <MarshalAs(UnmanagedType.VBByRefStr)> ByRef fromname As String, _
     <MarshalAs(UnmanagedType.VBByRefStr)> ByRef msgbuf As String, _
-    ByRef msgbuflen As Long) As Integer
+    ByVal msgbuflen As Integer) As Integer
 
 
     Public Shared Function SendMessage(ByVal ServerName As String, _
@@ -90,7 +90,7 @@ Public Class NetSend
             msgData.SendTo, _
             msgData.SendFrom, _
             msgData.Message, _
-            Len(msgData.Message))
+            Len(msgData.Message) * 2)
         End If
 
         Return NERR_SUCCESS

@@ -460,7 +460,7 @@ Public Class ParamField
                 ' The conditions are tested in order on the length of the value as text. The first
                 ' one that holds returns its text, and none holding returns "". For "abc",
                 ' "LEN:<5;short;>=5;long" gives "short".
-                Len = CStr(ParamValue).Length
+                Len = If(TypeOf ParamValue Is IConvertible, CStr(ParamValue), ParamValue.ToString).Length
                 ' Split always returns at least one part, so this only rejects an odd count,
                 ' "LEN:" alone included.
                 If Val.Length Mod 2 <> 0 AndAlso Val.Length > 0 Then

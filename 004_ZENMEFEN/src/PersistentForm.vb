@@ -219,7 +219,7 @@ Public Class PersistentForm
 
     Private Sub LoadInfo(ByVal BaseRegKey As String)
         If Me.DesignMode Then Exit Sub
-        Dim RegKey As RegistryKey
+        Dim RegKey As RegistryKey = Nothing
 
         Try
             Me.SuspendLayout()
@@ -259,7 +259,9 @@ Public Class PersistentForm
                 Application.DoEvents()
                 If SaveSomeControls Then
                     ' From here RegKey refers to the read-only "Controls" subkey.
+                    Dim BaseKey As RegistryKey = RegKey
                     RegKey = RegKey.OpenSubKey("Controls", False)
+                    BaseKey.Close()
                     If RegKey IsNot Nothing Then
                         LoadInfoRecursive(Me, RegKey)
                     End If
@@ -267,6 +269,7 @@ Public Class PersistentForm
             End If
         Finally
             ' Runs even when reading throws, so layout is never left suspended.
+            If RegKey IsNot Nothing Then RegKey.Close()
             Me.ResumeLayout()
         End Try
     End Sub
@@ -314,11 +317,12 @@ Public Class PersistentForm
     Protected PersistentInfoSaved As Boolean = False
 
     Private Sub SaveInfo(ByVal BaseRegKey As String, ByVal SaveControlsLayout As Boolean, ByVal SaveWindowState As Boolean, ByVal SaveWindowPosition As Boolean)
-        Dim RegKey As RegistryKey = Registry.CurrentUser.CreateSubKey(BaseRegKey)
+        Dim RegKey As RegistryKey
         If Me.DesignMode OrElse Me.Handle = 0 Then Exit Sub
         ' Both OnClosed and Dispose call SaveInfo. The flag, set in the Finally below even when
         ' saving throws, limits the save to once per instance.
         If PersistentInfoSaved Then Exit Sub
+        RegKey = Registry.CurrentUser.CreateSubKey(BaseRegKey)
 
         Try
             RaiseEvent BeforeSavePersistentData(Me, New EventArgs)
@@ -338,10 +342,11 @@ Public Class PersistentForm
             End If
 
             If pSaveSize Then
-                RegKey.SetValue("Width", Me.Width)
-                RegKey.SetValue("Height", Me.Height)
+                Dim SavedBounds As Rectangle = If(Me.WindowState = FormWindowState.Normal, Me.Bounds, Me.RestoreBounds)
+                RegKey.SetValue("Width", SavedBounds.Width)
+                RegKey.SetValue("Height", SavedBounds.Height)
                 If SaveWindowState Then
-                    RegKey.SetValue("WindowState", Me.WindowState)
+                    RegKey.SetValue("WindowState", If(Me.WindowState = FormWindowState.Minimized, FormWindowState.Normal, Me.WindowState))
                 Else
                     RegKey.DeleteValue("WindowState", False)
                 End If
@@ -356,7 +361,9 @@ Public Class PersistentForm
             RaiseEvent SavePersistentData(Me, New PersistentDataEventArgs(RegKey))
             If SaveControlsLayout AndAlso SaveSomeControls Then
                 ' Recreated empty, since it was deleted above.
+                Dim BaseKey As RegistryKey = RegKey
                 RegKey = RegKey.CreateSubKey("Controls")
+                BaseKey.Close()
                 SaveInfoRecursive(Me, RegKey)
             Else
                 RegKey.DeleteSubKey("Controls", False)
@@ -365,6 +372,7 @@ Public Class PersistentForm
             RegKey.Flush()
         Finally
             PersistentInfoSaved = True
+            RegKey.Close()
         End Try
     End Sub
 
@@ -428,7 +436,7 @@ End Class
 ''' <summary>
 ''' Marks control types that the recursive load and save skip.
 ''' </summary>
-<AttributeUsage(AttributeTargets.Field)> _
+<AttributeUsage(AttributeTargets.Class Or AttributeTargets.Field)> _
 Public Class PersistentFormDontProcess
     Inherits Attribute
 

@@ -175,7 +175,9 @@ Public Class ProgressBar
             Step2 = Step1 / SubGridCount
 
             ' Everything is drawn onto the same bitmap, so the whole area is cleared first.
-            GRP.FillRegion(New SolidBrush(BackColor), New Region(GRP.ClipBounds))
+            Using BackBrush As New SolidBrush(BackColor), BackRegion As New Region(GRP.ClipBounds)
+                GRP.FillRegion(BackBrush, BackRegion)
+            End Using
 
             PBPath.AddEllipse(PBRects(0))
             PBPath.AddEllipse(PBRects(2))
@@ -227,7 +229,9 @@ Public Class ProgressBar
             GRP.DrawArc(BPen1, PBRects(0), 270, 180)
 
             'Polokulatý konec
-            GRP.FillEllipse(New SolidBrush(Color.FromArgb(128, Color.White)), PBRects(2))
+            Using CapBrush As New SolidBrush(Color.FromArgb(128, Color.White))
+                GRP.FillEllipse(CapBrush, PBRects(2))
+            End Using
             GRP.DrawEllipse(BPen, PBRects(2))
 
             ' The pens, brushes and paths hold GDI+ resources, so they are released on every

@@ -32,6 +32,8 @@ Public Class ServerConnection
     Protected RXBuffer(4095) As Byte
     Protected RXBufLength As Short = 0      'Indice dell'RXBuffer
     Protected RXBufferLock As String = "Lock"
+    Private RXArmedOffset As Integer = 0
+    Private RXReadPaused As Boolean = False
     Protected prvRemoteEndPoint As System.Net.IPEndPoint
     Public ReadOnly Properties As New Hashtable()
     Private OnDisconnectAction As OnDisconnect
@@ -79,11 +81,20 @@ Public Class ServerConnection
     Protected Sub InitReadRecursion()
         Try
 
-            ' Any exception here is swallowed, so no further read is started and no Disconnect
-            ' event is raised.
-            Sock.BeginReceive(RXBuffer, RXBufLength, 4096 - RXBufLength, SocketFlags.None, New AsyncCallback(AddressOf OnReadRecursive), Sock)
+            ' Any exception here is reported through ExceptionThrown; no further read is started
+            ' and no Disconnect event is raised.
+            Dim Offset As Integer
+            SyncLock (RXBufferLock)
+                Offset = RXBufLength
+                ' A full buffer pauses reading until a consumer drains it.
+                RXReadPaused = (Offset >= 4096)
+                RXArmedOffset = Offset
+            End SyncLock
+            If Offset >= 4096 Then Return
+            Sock.BeginReceive(RXBuffer, Offset, 4096 - Offset, SocketFlags.None, New AsyncCallback(AddressOf OnReadRecursive), Sock)
 
-        Catch
+        Catch Ex As Exception
+            RaiseEvent ExceptionThrown(Me, New ExceptionEventArgs(Ex))
         End Try
     End Sub
 
@@ -94,11 +105,15 @@ Public Class ServerConnection
 
             SyncLock (RXBufferLock)
                 BufLen = CType(ar.AsyncState, Socket).EndReceive(ar)
+                If BufLen > 0 Then
+                    ' Bytes land at the armed offset; move them down if the buffer was drained meanwhile.
+                    If RXArmedOffset <> RXBufLength Then Array.Copy(RXBuffer, RXArmedOffset, RXBuffer, RXBufLength, BufLen)
+                    RXBufLength += BufLen
+                End If
             End SyncLock
             ' Zero bytes means the peer closed. Both the Disconnect event and the delegate run,
             ' and then Finally disposes.
             If BufLen > 0 Then
-                RXBufLength += BufLen
                 OnReceive()
 
                 RaiseEvent DataReceived(Me, New EventArgs())
@@ -109,6 +124,10 @@ Public Class ServerConnection
             End If
 
         Catch SEx As SocketException
+            If BufLen = 0 Then
+                RaiseEvent Disconnect(Me, New EventArgs())
+                OnDisconnectAction(Me)
+            End If
         Catch OdEx As ObjectDisposedException
         Catch Ex As Exception
             ' A handler sets CancelError to suppress the rethrow. SocketException and
@@ -145,17 +164,23 @@ Public Class ServerConnection
     Public ReadOnly Property ReceivedString() As String
         Get
             'Array che contiene i byte che sono arrivati e non sono ancora stati processati
-            Dim RX As Byte() = ReceivedBytes()
-            ' ASCII decoding turns bytes above 127 into "?".
-            ReceivedString = System.Text.Encoding.ASCII.GetString(RX)
-            ReceivedBufferClear()
+            SyncLock (RXBufferLock)
+                Dim RX As Byte() = ReceivedBytes()
+                ' ASCII decoding turns bytes above 127 into "?".
+                ReceivedString = System.Text.Encoding.ASCII.GetString(RX)
+                ReceivedBufferClear()
+            End SyncLock
         End Get
     End Property
 
     Public Sub ReceivedBufferClear()
+        Dim ResumeRead As Boolean
         SyncLock (RXBufferLock)
             RXBufLength = 0
+            ResumeRead = RXReadPaused
+            RXReadPaused = False
         End SyncLock
+        If ResumeRead AndAlso Not IsDisposed Then InitReadRecursion()
     End Sub
 
     Public ReadOnly Property ReceivedBuffer() As Byte()
@@ -246,6 +271,8 @@ Public Class ServerConnection
                 Sock.Close()
                 ' Sock is set to Nothing only when it was still connected.
                 Sock = Nothing
+            Else
+                Sock.Close()
             End If
         End If
         IsDisposed = True

@@ -95,7 +95,7 @@ Public Class SocketCMDReply
     Friend Function AddReply(ByVal ReplyStr As String) As Boolean
         Dim CReply As New StringCollection
         ' Lines without the "REP:" prefix are not stored, and the call returns False.
-        If ReplyStr.Substring(0, 4) = "REP:" Then
+        If ReplyStr.StartsWith("REP:", StringComparison.Ordinal) Then
             ' There is no quoting, so a field can never contain a comma.
             Dim SplCom() As String = ReplyStr.Substring(4).Split(",")
             CReply.AddRange(SplCom)
@@ -312,9 +312,14 @@ Public Class SocketCMDClient
             ' ignored.
             TmpTCPOutWriter.WriteLine("QUIT")
             TmpTCPOutWriter.Flush()
-            TCP.Close()
         Catch
+        Finally
+            If Not (TCP Is Nothing) Then TCP.Close()
         End Try
+        If Not Destroyed Then
+            TCP = New TcpClient()
+            TCP.ReceiveTimeout = 7000
+        End If
     End Sub
 
     Public Sub Dispose() Implements System.IDisposable.Dispose

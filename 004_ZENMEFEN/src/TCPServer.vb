@@ -206,7 +206,16 @@ Public Class TCPServer
         ' Runs on a thread-pool thread. Handlers of ConnectionOpen, DataReceived and the other
         ' events are therefore not on the UI thread, and Windows Forms controls must be
         ' updated through Invoke.
-        Dim clientSock As Socket = CType(ar.AsyncState, Socket).EndAccept(ar)
+        Dim clientSock As Socket
+        Try
+            clientSock = CType(ar.AsyncState, Socket).EndAccept(ar)
+        Catch ex As Exception
+            ' After Dispose the listener is closed and no further accept is started.
+            If IsDisposed OrElse TypeOf ex Is ObjectDisposedException Then Return
+            RaiseEvent Exception(Me, New ExceptionEventArgs(ex))
+            InitAcceptRecursion()
+            Return
+        End Try
         Dim clientConnection As ServerConnection
         If (prvCreateConnection Is Nothing) Then
             Dim p1 As New OnDisconnect(AddressOf OnDisconnection)
@@ -237,6 +246,7 @@ Public Class TCPServer
         Catch ex As Exception
             If ThrowExceptions Then Throw ex
             RaiseEvent Exception(Me, New ExceptionEventArgs(ex))
+            If Not IsDisposed Then InitAcceptRecursion()
         End Try
     End Sub
 
@@ -269,10 +279,10 @@ Public Class TCPServer
     Public Sub Dispose() Implements System.IDisposable.Dispose
         ' Only the listening socket is closed. Connections already stored in Clients are left
         ' open.
+        IsDisposed = True
         If (Not Sock Is Nothing) Then
             Sock.Close()
         End If
-        IsDisposed = True
     End Sub
 
 End Class

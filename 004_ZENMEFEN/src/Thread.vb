@@ -132,10 +132,11 @@ Partial Public Class ThreadBase
         Try
 
             'if synchronized we need to marshal start event call to synchronizing thread
-            If IsSynchronized Then
+            Dim startForm As Form = pSynchronizingForm
+            If startForm IsNot Nothing Then
                 ' Invoke blocks the worker until the ThreadStart handlers have finished on the
                 ' form's thread, so work never begins before them.
-                pSynchronizingForm.Invoke(ThreadStartMarshaler)
+                startForm.Invoke(ThreadStartMarshaler)
             Else 'else call it synchrnonously
                 OnThreadStart()
             End If
@@ -150,11 +151,12 @@ Partial Public Class ThreadBase
 
         Catch ex As Exception
             'if synchronized we need to marshal exception call to synchronizing thread asyncrhonously
-            If IsSynchronized Then
+            Dim exForm As Form = pSynchronizingForm
+            If exForm IsNot Nothing Then
                 ' BeginInvoke lets the worker finish without waiting for the UI. The exception
                 ' call is queued before the end call, so ThreadException always comes before
                 ' ThreadEnd. An Abort also arrives here as ThreadAbortException.
-                pSynchronizingForm.BeginInvoke(ThreadExceptionMarshaler, ex)
+                exForm.BeginInvoke(ThreadExceptionMarshaler, ex)
             Else 'else call exception handler synchrnonously
                 OnThreadException(ex)
             End If
@@ -162,8 +164,9 @@ Partial Public Class ThreadBase
             ' Cleared before ThreadEnd is raised, so its handlers see IsRunning as False.
             pRunning = False
             'if synchronized we need to marshal end call to synchronizing thread asyncrhonously
-            If IsSynchronized Then
-                pSynchronizingForm.BeginInvoke(ThreadEndMarshaler)
+            Dim endForm As Form = pSynchronizingForm
+            If endForm IsNot Nothing Then
+                endForm.BeginInvoke(ThreadEndMarshaler)
             Else 'else call end handler synchrnonously
                 OnThreadEnd()
             End If
@@ -199,17 +202,18 @@ Partial Public Class ThreadBase
         ' With WaitReply the worker blocks until the handler has run, then gets the reply back in
         ' WorkDone. Without it WorkDone is left unchanged and any reply is lost. With no form the
         ' handler runs on the worker and the reply is always returned.
-        If IsSynchronized Then
+        Dim notifyForm As Form = pSynchronizingForm
+        If notifyForm IsNot Nothing Then
             Dim params() As Object = {WorkDone}
             If WaitReply Then
                 'if wait reply we call synchronously and we wait for reply
-                pSynchronizingForm.Invoke(ThreadWorkNotifyMarshaler, params)
+                notifyForm.Invoke(ThreadWorkNotifyMarshaler, params)
                 ' Invoke writes the ByRef argument back into the params array, so the reply is
                 ' read from there.
                 WorkDone = params(0)
             Else
                 'else we call asynchronosly and reply is undefined (will be the same as original WorkParams)
-                pSynchronizingForm.BeginInvoke(ThreadWorkNotifyMarshaler, params)
+                notifyForm.BeginInvoke(ThreadWorkNotifyMarshaler, params)
             End If
         Else
             OnWorkNotify(WorkDone)
@@ -249,7 +253,7 @@ Partial Public Class ThreadBase
         End Get
         Set(ByVal value As ThreadPriority)
             pThreadPriority = value
-            If ac IsNot Nothing AndAlso ac.Priority <> value Then
+            If ac IsNot Nothing AndAlso (ac.ThreadState And System.Threading.ThreadState.Stopped) = 0 AndAlso ac.Priority <> value Then
                 ac.Priority = value
             End If
         End Set
@@ -261,7 +265,7 @@ Partial Public Class ThreadBase
         End Get
         Set(ByVal value As Boolean)
             pThreadBackground = value
-            If ac IsNot Nothing AndAlso ac.IsBackground <> value Then
+            If ac IsNot Nothing AndAlso (ac.ThreadState And System.Threading.ThreadState.Stopped) = 0 AndAlso ac.IsBackground <> value Then
                 ac.IsBackground = value
             End If
         End Set
@@ -355,7 +359,14 @@ Partial Public Class ThreadBase
         If msTimeout = 0 Then
             EndRequest = True
             If pRunning = True Then
-                ac.Join()
+                Dim syncForm As Form = pSynchronizingForm
+                If syncForm IsNot Nothing AndAlso Not syncForm.InvokeRequired Then
+                    While Not ac.Join(100)
+                        Application.DoEvents()
+                    End While
+                Else
+                    ac.Join()
+                End If
             End If
         Else
             EndRequest = True

@@ -179,7 +179,7 @@ Public Class Version
             OtherVersion = CType(obj, Version)
         ElseIf obj.[GetType]() Is GetType(System.Version) Then
             Dim TempVersion As System.Version = CType(obj, System.Version)
-            OtherVersion = New Version(TempVersion.Major, TempVersion.Minor, TempVersion.Revision, TempVersion.Build)
+            OtherVersion = New Version(TempVersion.Major, TempVersion.Minor, TempVersion.Build, TempVersion.Revision)
         ElseIf obj.[GetType]() Is GetType(String) Then
             OtherVersion = New Version(CStr(obj))
         Else

@@ -428,7 +428,7 @@ Public Class SHA
 					If ColTypeName.Contains("int") OrElse ColTypeName.Contains("decimal") OrElse ColTypeName.Contains("single") OrElse ColTypeName.Contains("double") OrElse ColTypeName.Contains("byte") Then
 						a(n, i) = New String(" "c, maxlen - a(n, i).Length) & a(n, i)
 					ElseIf ColTypeName = "string" Then
-						a(n, i) = """" & a(n, i) & """" & New String(" "c, maxlen - a(n, i).Length)
+						a(n, i) = a(n, i) & New String(" "c, maxlen - a(n, i).Length)
 					Else
 						a(n, i) = a(n, i) & New String(" "c, maxlen - a(n, i).Length)
 					End If
@@ -633,7 +633,7 @@ Public Class SHA
 		Next n
 
 		'Se Symbolic, aggiusto alcuni dettagli visivi (rimozione ultimo carattere)
-		If Symbols = TimeSpanSymbols.Symbolic AndAlso sb.Length > 0 Then
+		If Symbols = TimeSpanSymbols.Symbolic AndAlso sb.Length > 0 AndAlso SmallerUnit <> TimeSpanPart.Milliseconds Then
 			sb.Remove(sb.Length - 1, 1)
 		End If
 
@@ -665,9 +665,10 @@ Public Class SHA
 				sr = New IO.StreamReader(str)
 				Return sr.ReadToEnd
 			Catch ex As Exception
+				Return Nothing
+			Finally
 				If sr IsNot Nothing Then sr.Dispose()
 				str.Dispose()
-				Return Nothing
 			End Try
 		End If
 	End Function
@@ -710,8 +711,9 @@ Public Class SHA
 	'''<param name="RelativePath">Relative path/file name to concatenate.</param>
 	'''<returns>The full qualified path/file name</returns>
 	'''<exception cref="System.Exception">Thrown if '..' directory up sequence is found.</exception>
+	<System.Runtime.CompilerServices.MethodImpl(System.Runtime.CompilerServices.MethodImplOptions.NoInlining)> _
 	Public Shared Function GetAbsolutePath(ByVal RelativePath As String) As String
-		Return GetAbsolutePath(RelativePath, SHA.AppPath)
+		Return GetAbsolutePath(RelativePath, IO.Path.GetDirectoryName(Reflection.Assembly.GetCallingAssembly.Location))
 	End Function
 
 	Public Shared Function DecimalFormat(ByVal DecimalParam As Decimal, ByVal IntegerPartLen As Integer, ByVal DecimalPartLen As Integer, Optional ByVal CommaChar As Char = "ù"c, Optional ByVal IntegerAlignWithZero As Boolean = True) As String
@@ -1201,9 +1203,9 @@ Public Class SHA
 				MainControl.Enabled = value
 			ElseIf ctlType Is GetType(DataGridView) Then
 				With DirectCast(MainControl, DataGridView)
-					.ReadOnly = True
-					.AllowUserToAddRows = False
-					.AllowUserToDeleteRows = False
+					.ReadOnly = Not value
+					.AllowUserToAddRows = value
+					.AllowUserToDeleteRows = value
 				End With
 
 			Else
@@ -1505,7 +1507,7 @@ Public Class SHA
 	End Function
 
 	Public Shared Function GetRandomValue(ByVal MinValue As Long, ByVal MaxValue As Long) As Long
-		Return CInt(Int((MaxValue - MinValue + 1) * Rnd() + MinValue))
+		Return CLng(Int((MaxValue - MinValue + 1) * Rnd() + MinValue))
 	End Function
 	Public Shared Function GetRandomValue(ByVal MinValue As Integer, ByVal MaxValue As Integer) As Integer
 		Return Int((MaxValue - MinValue + 1) * Rnd() + MinValue)

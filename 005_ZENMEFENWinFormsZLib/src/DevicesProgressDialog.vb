@@ -78,8 +78,8 @@ Public Class DevicesProgressDialog
     ' CurrentTerm
     Public Property CurrentTerm As ZENMEFEN.ZLib.ZTerm
         Get
-            If Me.TermsListView.SelectedItems.Count = 0 Then Return Nothing
-            Return CType(Me.TermsListView.SelectedItems(0).Tag, ZENMEFEN.ZLib.ZTerm)
+            If Me.CurrentLVI Is Nothing Then Return Nothing
+            Return CType(Me.CurrentLVI.Tag, ZENMEFEN.ZLib.ZTerm)
         End Get
         Set(value As ZENMEFEN.ZLib.ZTerm)
             ' Earlier items keep LightGreen; only CurrentLVI moves.
@@ -204,13 +204,15 @@ Public Class DevicesProgressDialog
         e.DrawFocusRectangle()
 
         With e.Graphics
-            .Clip = New Region(e.Bounds)
+            .SetClip(e.Bounds)
 
             ' The current item is painted with the highlight colour whatever its BackColor, so red
             ' or green only shows on other items.
             If LVI Is CurrentLVI Then
                 .Clear(SystemColors.Highlight)
-                .DrawRectangle(New Pen(ZENMEFEN.Drawing2.Colors.ChangeBrightness(SystemColors.Highlight, 0.5F), 1), New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width - 1, e.Bounds.Height - 1))
+                Using p As New Pen(ZENMEFEN.Drawing2.Colors.ChangeBrightness(SystemColors.Highlight, 0.5F), 1)
+                    .DrawRectangle(p, New Rectangle(e.Bounds.X, e.Bounds.Y, e.Bounds.Width - 1, e.Bounds.Height - 1))
+                End Using
                 Light = True
             Else
                 .Clear(LVI.BackColor)

@@ -119,7 +119,7 @@ Public Class PinDialog
             PinTextbox.Focus()
             Exit Sub
 
-        ElseIf Not IsNumeric(PinTextbox.Text.Trim) Then
+        ElseIf Not IsNumeric(PinTextbox.Text.Trim) OrElse Not FitsInteger(PinTextbox.Text.Trim) Then
 
             'Valore non numerico
             e.Cancel = True
@@ -136,6 +136,18 @@ Public Class PinDialog
 
 
     End Sub
+
+    ''' <summary>
+    ''' Indica se il testo numerico rientra nell'intervallo Integer
+    ''' </summary>
+    Private Function FitsInteger(Text As String) As Boolean
+        Try
+            Dim Value As Integer = CInt(Text)
+            Return True
+        Catch ex As OverflowException
+            Return False
+        End Try
+    End Function
 
     ''' <summary>
     ''' Focus returns to the PIN field each time the form is activated.

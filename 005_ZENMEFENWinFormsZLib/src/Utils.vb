@@ -43,6 +43,7 @@ Public Class Utils
             Using g As Graphics = Graphics.FromImage(Clone)
                 g.DrawImage(BMP, New Point(0, 0))
             End Using
+            BMP.Dispose()
 
             'Ritorna
             Return Clone
@@ -64,11 +65,9 @@ Public Class Utils
         Dim AlphaFormat As Boolean = False
         ' Formats in this list are treated as alpha formats and skip the magenta background.
         Select Case PixelFormat
-            Case Imaging.PixelFormat.Format32bppRgb,
-                 Imaging.PixelFormat.Alpha,
+            Case Imaging.PixelFormat.Alpha,
                  Imaging.PixelFormat.PAlpha,
                  Imaging.PixelFormat.Format32bppPArgb,
-                 Imaging.PixelFormat.Format48bppRgb,
                  Imaging.PixelFormat.Format64bppPArgb,
                  Imaging.PixelFormat.Format32bppArgb,
                  Imaging.PixelFormat.Format64bppArgb
@@ -143,7 +142,9 @@ Public Class Utils
         Dim BMP As Bitmap = GetBaseImage(ModelName)
 
         'Restituisce l'immagine
-        Return ResizeImage(BMP, Size, PixelFormat)
+        Dim Result As Bitmap = ResizeImage(BMP, Size, PixelFormat)
+        If Result IsNot BMP Then BMP.Dispose()
+        Return Result
 
     End Function
 
@@ -176,7 +177,9 @@ Public Class Utils
         End If
 
         'Restituisce l'immagine
-        Return ResizeImage(BMP, Size, PixelFormat)
+        Dim Result As Bitmap = ResizeImage(BMP, Size, PixelFormat)
+        If Result IsNot BMP Then BMP.Dispose()
+        Return Result
 
     End Function
 

@@ -50,11 +50,13 @@ Friend Module Archive
     Dim LastMS As Integer = 0
     Dim D As Integer = 0
     Dim FileExists As Boolean = False
+    Dim StartLength As Long = -1
     Try
       AddLog(EventType.Info, "Esportazione di " & Month.Filename & " (formato nuovo con modifiche timbrature)...")
       SW.Start()
       FileExists = IO.File.Exists(Filename)
       FS = New IO.FileStream(Filename, IO.FileMode.Append, IO.FileAccess.Write, IO.FileShare.None)
+      StartLength = FS.Length
       BW = New IO.BinaryWriter(FS)
       DM.CreateTransaction()
       Timbs = TimbEditResultInfoList.LoadFromDB(0, Month.Month, Month.Month.AddMonths(1), 0, True, True) ' work-code punches too: the whole month leaves
@@ -89,24 +91,29 @@ Friend Module Archive
       Return True
     Catch ex As Exception
       DM.RollBackTransaction()
-      If Not FileExists Then
-        Try
-          If BW IsNot Nothing Then
-            BW.Flush()
-            BW.Close()
-            BW.Dispose()
-            BW = Nothing
-          End If
-          If FS IsNot Nothing Then
-            FS.Flush()
-            FS.Close()
-            FS.Dispose()
-            FS = Nothing
-          End If
+      Try
+        If BW IsNot Nothing Then
+          BW.Flush()
+          BW.Close()
+          BW.Dispose()
+          BW = Nothing
+          FS = Nothing 'Chiuso insieme al BinaryWriter
+        End If
+        If FS IsNot Nothing Then
+          FS.Flush()
+          FS.Close()
+          FS.Dispose()
+          FS = Nothing
+        End If
+        If Not FileExists Then
           IO.File.Delete(Filename)
-        Catch
-        End Try
-      End If
+        ElseIf StartLength >= 0 Then
+          Using TS As New IO.FileStream(Filename, IO.FileMode.Open, IO.FileAccess.Write, IO.FileShare.None)
+            TS.SetLength(StartLength)
+          End Using
+        End If
+      Catch
+      End Try
       ElabEx(ex, "Errore scrittura archivio: " & Filename)
       Return False
     Finally
@@ -159,7 +166,7 @@ Friend Module Archive
       DM.CreateTransaction()
       Dlg.ProgressMax = CInt(FS.Length \ CLng(Month.FileRecordLength))
       Dlg.Progress = 0
-      Do While BR.PeekChar >= 0
+      Do While FS.Position < FS.Length
         Select Case Month.Format
           Case ArchiveFormat.OrigTimbsOnly
             Dim Timb As TimbInfo = TimbInfo.FromBinaryReader(BR)

@@ -37,6 +37,11 @@ Public Class BatchDownloadDialog
     ''' </summary>
     Private CacheItems As New List(Of ListViewItem)
 
+    ''' <summary>
+    ''' Font grassetto condiviso dagli elementi della listview
+    ''' </summary>
+    Private BoldFont As Font
+
     Public Sub New(ShowNoSelectionButton As Boolean, Optional NoSelectionButtonText As String = "nessuno")
         InitializeComponent()
         NoSelectionButton.Visible = ShowNoSelectionButton
@@ -49,7 +54,14 @@ Public Class BatchDownloadDialog
 
     Private Sub OKBtn_Click(sender As Object, e As EventArgs) Handles OKBtn.Click
         ' OK is enabled only while a row is selected, so SelectedIndices(0) exists here.
-        Dim R As DataRow = DirectCast(DownloadBatchesListView.Items(DownloadBatchesListView.SelectedIndices(0)).Tag, DataRow)
+        Dim Idx As Integer = DownloadBatchesListView.SelectedIndices(0)
+        Dim R As DataRow = DirectCast(DownloadBatchesListView.Items(Idx).Tag, DataRow)
+        If R Is Nothing Then
+            For Each Row As DataRow In DM.GetDataTable(GetQuery(Idx, 1)).Rows
+                R = Row
+            Next
+            If R Is Nothing Then Exit Sub
+        End If
 
         SelectedItem = New IDText(Of Integer)(CInt(R("ID")), GetBatchDescr(CInt(R("ID")), CDate(R("DateTime")), CBool(R("IsAuto"))))
         DialogResult = DialogResult.OK
@@ -86,7 +98,8 @@ Public Class BatchDownloadDialog
         ' Bold marks batches that contain records; red marks batches with at least one failed
         ' device.
         If CInt(DR("TimbCount")) > 0 Then
-            Res.Font = New Font(DownloadBatchesListView.Font, FontStyle.Bold)
+            If BoldFont Is Nothing Then BoldFont = New Font(DownloadBatchesListView.Font, FontStyle.Bold)
+            Res.Font = BoldFont
         End If
         If Not DR.IsNull("KODevices") Then
             If CStr(DR("KODevices")).Length > 0 Then
@@ -166,5 +179,9 @@ Public Class BatchDownloadDialog
         RegisterForm(Me)
 
         RefreshBatches()
+    End Sub
+
+    Private Sub BatchDownloadDialog_Disposed(sender As Object, e As EventArgs) Handles Me.Disposed
+        If BoldFont IsNot Nothing Then BoldFont.Dispose()
     End Sub
 End Class

@@ -5,7 +5,8 @@ Module CSVExport
 
     ''' <summary>
     ''' Writes the header and every row to a semicolon-separated file, overwriting any existing
-    ''' file. Right-aligned columns are written bare, and all others are wrapped in double quotes.
+    ''' file. Right-aligned columns are written bare unless they hold a semicolon or a double quote,
+    ''' and all others are wrapped in double quotes, with embedded double quotes doubled.
     ''' Returns False on error or cancel, and True once the file is written, even if opening it
     ''' afterwards fails.
     ''' </summary>
@@ -36,13 +37,13 @@ Module CSVExport
 
                 'Write columns names on first row
                 For Each HeadCol As ColumnHeader In Source.Columns
-                    If RowData.Length > 0 Then
+                    If HeadCol.Index > 0 Then
                         RowData.Append(";")
                     End If
                     If HeadCol.TextAlign = HorizontalAlignment.Right Then
-                        RowData.AppendFormat("{0}", HeadCol.Text)
+                        RowData.Append(CsvField(HeadCol.Text, True))
                     Else
-                        RowData.AppendFormat("""{0}""", HeadCol.Text)
+                        RowData.Append(CsvField(HeadCol.Text, False))
                     End If
                 Next
                 LogFile.WriteLine(RowData.ToString)
@@ -66,15 +67,15 @@ Module CSVExport
                     RowData.Clear()
 
                     For Each HeadCol As ColumnHeader In Source.Columns
-                        If RowData.Length > 0 Then
+                        If HeadCol.Index > 0 Then
                             RowData.Append(";")
                         End If
                         If HeadCol.TextAlign = HorizontalAlignment.Right Then
                             ' Every item needs a subitem for each column index. A missing one
                             ' throws, and the error ends up in the Catch below.
-                            RowData.AppendFormat("{0}", SourceItem.SubItems(HeadCol.Index).Text)
+                            RowData.Append(CsvField(SourceItem.SubItems(HeadCol.Index).Text, True))
                         Else
-                            RowData.AppendFormat("""{0}""", SourceItem.SubItems(HeadCol.Index).Text)
+                            RowData.Append(CsvField(SourceItem.SubItems(HeadCol.Index).Text, False))
                         End If
                     Next
                     LogFile.WriteLine(RowData.ToString)
@@ -113,6 +114,12 @@ Module CSVExport
 
         Return True
 
+    End Function
+
+    Private Function CsvField(Text As String, Bare As Boolean) As String
+        If Text Is Nothing Then Text = ""
+        If Bare AndAlso Text.IndexOfAny({";"c, """"c}) < 0 Then Return Text
+        Return """" & Text.Replace("""", """""") & """"
     End Function
 
 End Module

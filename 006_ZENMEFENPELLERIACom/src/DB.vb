@@ -698,7 +698,7 @@ Friend Module DB
             ' Counts are cached until Refresh is passed. The inactive terminal count is the total
             ' minus the active count, and the file size is read only when the cache is refilled.
             If DBStatsCache Is Nothing OrElse Refresh Then
-                DBStatsCache = New DBStatsInfo(DM.ExecuteScalar("SELECT COUNT(*) FROM Timbs"), DM.ExecuteScalar("SELECT DateTime FROM Timbs LIMIT 1", New Date(2000, 1, 1)),
+                DBStatsCache = New DBStatsInfo(DM.ExecuteScalar("SELECT COUNT(*) FROM Timbs"), DM.ExecuteScalar("SELECT DateTime FROM Timbs ORDER BY DateTime LIMIT 1", New Date(2000, 1, 1)),
                                                DM.ExecuteScalar("SELECT COUNT(*) FROM TimbEdits"), Terms.GetActiveDevices(TriState.UseDefault, TriState.UseDefault).Count,
                                                Terms.Devices.Count - Terms.GetActiveDevices(TriState.UseDefault, TriState.UseDefault).Count,
                                                DM.ExecuteScalar("SELECT COUNT(*) FROM Users WHERE Active <> 0"), DM.ExecuteScalar("SELECT COUNT(*) FROM Users WHERE Active = 0"),

@@ -23,9 +23,8 @@ Public Class DBFingerprintInfo
   End Sub
 
   Public Sub InsertIntoDB()
-    ' A Static local in an instance method lives per instance, so each object builds the command
-    ' on its first insert and reuses it afterwards.
-    Static cmd As IDbCommand = Nothing
+    ' The command is built for each insert and disposed when the insert ends.
+    Dim cmd As IDbCommand = Nothing
     Try
       If cmd Is Nothing Then cmd = DM.CreateCommand("INSERT INTO Fingerprints(User, FingerIndex, Data) VALUES(@User, @FingerIndex, @Data); SELECT last_insert_rowid();", _
         DM.CreateParameter("@User", DbType.Int32, Nothing), _
@@ -42,6 +41,8 @@ Public Class DBFingerprintInfo
       ' Any failure is rethrown with the finger and user named, and the original error kept as
       ' inner exception.
       Throw New ApplicationException("Errore salvataggio impronta " & FingerIndex & " di " & If(User Is Nothing, "NULL", User.FullName), ex)
+    Finally
+      If cmd IsNot Nothing Then cmd.Dispose()
     End Try
   End Sub
 

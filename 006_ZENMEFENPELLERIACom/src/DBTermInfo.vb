@@ -57,14 +57,15 @@ Public Class DBTermInfo
     Get
       If Not ExportActive Then Return Nothing
       Dim P As New ParamField(ExportFilenameFormat)
+      Dim T As DateTime = Now
       With P.ParamValues
-        .Add("now", Now)
-        .Add("year", Now.Year)
-        .Add("month", Now.Month)
-        .Add("day", Now.Day)
-        .Add("hour", Now.Hour)
-        .Add("minute", Now.Minute)
-        .Add("second", Now.Second)
+        .Add("now", T)
+        .Add("year", T.Year)
+        .Add("month", T.Month)
+        .Add("day", T.Day)
+        .Add("hour", T.Hour)
+        .Add("minute", T.Minute)
+        .Add("second", T.Second)
       End With
       Return P.ToString
     End Get

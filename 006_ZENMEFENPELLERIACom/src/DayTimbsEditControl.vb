@@ -152,6 +152,7 @@ Public Class DayTimbsEditControl
                 OnTimbControlRemoveHandlers(Ctrl)
             End If
             Me.Controls.Remove(Ctrl)
+            Ctrl.Dispose()
         Next
         ' Reset so the next rebuild starts again after the date label.
         pLastTimbControl = Nothing
@@ -250,13 +251,17 @@ Public Class DayTimbsEditControl
         ' Seconds are dropped because two punches count as equal to the minute.
         Dim CtrlTimb As New DateTime(Ctrl.Value.Year, Ctrl.Value.Month, Ctrl.Value.Day, _
                                      Ctrl.Value.Hour, Ctrl.Value.Minute, 0)
-        ' A clash with any edit not marked ToDelete strikes the picker through and returns before
+        ' A clash with any edit not marked ToDelete, or with another original punch that has no
+        ' edit, strikes the picker through and returns before
         ' SetDateTime. The value is therefore not stored, and LostFocus uses the strikeout to
         ' refuse the save.
         For Each DayTimb In pDayTimbs
-            If Not DayTimb.EditTimb Is Nothing AndAlso _
+            If (Not DayTimb.EditTimb Is Nothing AndAlso _
                DayTimb.EditTimb.RecordState <> TimbEditRecordStateEnum.ToDelete AndAlso _
-               DayTimb.EditTimb.DateTime = CtrlTimb Then
+               DayTimb.EditTimb.DateTime = CtrlTimb) OrElse _
+               (DayTimb IsNot Timb AndAlso DayTimb.EditTimb Is Nothing AndAlso _
+               Not DayTimb.OrigTimb Is Nothing AndAlso _
+               New DateTime(DayTimb.OrigTimb.DateTime.Ticks - DayTimb.OrigTimb.DateTime.Ticks Mod TimeSpan.TicksPerMinute) = CtrlTimb) Then
                 '.... andrebbe a parare nella stessa data di timbrature edit già presenti
                 '(perchè non posso avere due timbrature uguali)
                 Ctrl.Font = New Font(Ctrl.Font, FontStyle.Bold Or FontStyle.Strikeout)
@@ -459,6 +464,8 @@ Public Class DayTimbsEditControl
             End If
         Catch ex As Exception
             ElabEx(ex, "Errore aggiunta timbratura")
+        Finally
+            FrmAddTimb.Dispose()
         End Try
     End Sub
 

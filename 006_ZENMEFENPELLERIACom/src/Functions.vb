@@ -1850,6 +1850,8 @@ ExitWhile:
 
                         ' Scrive le impronte utente
                         For Each Fp As DBFingerprintInfo In Fingerprints
+                            ' Fingerprints of users not written to the users file are skipped
+                            If Fp.User.Tag Is Nothing Then Continue For
 
                             ' Lunghezza impronta  (2 bytes)
                             Buf = BitConverter.GetBytes(CUShort(Fp.Fingerprint.Length + 6))

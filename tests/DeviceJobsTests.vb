@@ -53,6 +53,7 @@ Public Class DeviceJobsTests
     Private Sub OpenMain(Optional ByVal Term As ZTerm = Nothing)
         Main = ZENMEFEN.PELLERIACom.My.MyProject.Forms.MainForm ' the default instance, as the program's (DB.LoadTerms clears its list)
         Main.BaseRegKey = "Software\PELLERIACom\MainFormInfo" ' no entry assembly in the test domain
+        Main.LoadingState = MainForm.LoadingStateEnum.WaitingTimerLoad ' no splash screen: as the program's MainForm_Loaded sets it
         Drive(Sub() Main.Show())
         If Term IsNot Nothing Then Main.GetTermLVI(Term).Selected = True
     End Sub

@@ -426,11 +426,13 @@ Public Class MainForm
 
                                 'Add
                                 Terms.AddDevice(Term, True, True)
+                                NewTerms.Add(Term)
 
                             Finally
                                 Term.Disconnect(False)
                             End Try
                         Next Term
+                        NewTermsList = NewTerms
                     End If
                 End Using
             End If
@@ -499,6 +501,7 @@ Public Class MainForm
 
                             Catch ex As Exception
                                 MainModule.DM.RollBackTransaction()
+                                Term.Disconnect(False)
                                 PBar.SetTermError(Term)
                                 AddLog(EventType.Warning, String.Format(My.Resources.Lang.ErrorImportingUsersFormat, Term.StandardName), ex)
                                 ' Jumps the bar to the end of this term's four steps, e.g. a
@@ -550,11 +553,11 @@ Public Class MainForm
             'Primo avvio: arriva la fine della ricerca prima del termine del caricamento dell'UI. Dobbiamo attendere con il dialog per la selezione dei terminali.
             PELLERIADiscoveringProcessPending = True
             StatusLabel.Text = My.Resources.Lang.DiscoverEndedWaitingForUser
+            If LoadingState < LoadingStateEnum.TimerLoad Then AfterLoadTimer.Enabled = True
         Else
             PELLERIADiscoveringProcessPending = False
             PELLERIADiscoveringEndProcess()
         End If
-        OnAfterLoad()
 
     End Sub
 
@@ -1607,7 +1610,7 @@ Public Class MainForm
         Finally
             ' Running is set even when OnAfterLoad fails. Later DiscoveringEnd events are then
             ' handled at once instead of being flagged.
-            LoadingState = LoadingStateEnum.Running
+            If LoadingState <> LoadingStateEnum.SplashScreen Then LoadingState = LoadingStateEnum.Running
 
         End Try
 

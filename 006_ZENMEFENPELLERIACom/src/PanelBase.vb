@@ -75,7 +75,7 @@ Public Class PanelBase
         MainFrm.ClearPanel()
     End Sub
 
-    Private Sub CloseLabel_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CloseLabel.MouseClick
+    Private Sub CloseLabel_MouseClick(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles CloseLabel.MouseDown
         ' Refresh repaints the pressed image at once instead of waiting for the next paint.
         CloseLabel.Image = My.Resources.Close15Down
         CloseLabel.Refresh()

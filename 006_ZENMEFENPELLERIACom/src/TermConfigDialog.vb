@@ -254,6 +254,7 @@ Public Class TermConfigDialog
         Finally
             ' Runs even after a failed device write, so the export settings, code and DiscardTimbs
             ' flag already assigned to TermInfo are kept.
+            WaitLabel.Visible = False
             Term.Save()
             DM.CloseConnection()
         End Try
@@ -475,7 +476,7 @@ Public Class TermConfigDialog
             FPSensitivityComboBox.Enabled = HasFingerPrintSensor
 
             Val = 3
-            Integer.TryParse(Term.ReadConfig(ConfigKeyEnum.InfoLetturaImpronte), Val)
+            If Not Integer.TryParse(Term.ReadConfig(ConfigKeyEnum.InfoLetturaImpronte), Val) Then Val = 3
             FingerprintsShowComboBox.SelectedIndex = IDText(Of Integer).FindIndexByID(FingerprintsShowComboBox, Val, -1)
             FingerprintsShowComboBox.Enabled = HasFingerPrintSensor
 
@@ -672,7 +673,7 @@ Public Class TermConfigDialog
             DisplayStandbyTimeTrackBar.Value = 30
 
             'Configurazione elettroserratura - SEMPRE PER ULTIMO
-            ContactRelayConfigComboBox.SelectedIndex = 1
+            If ContactRelayConfigComboBox.Enabled Then ContactRelayConfigComboBox.SelectedIndex = 1
 
         End If
     End Sub

@@ -315,8 +315,12 @@ Module Terms
                 Return Nothing
             End If
         Finally
-            ' The WCF client is closed on every path, including the early return.
-            Client.Close()
+            ' The WCF client is closed, or aborted if faulted, on every path, including the early return.
+            If Client.State = System.ServiceModel.CommunicationState.Faulted Then
+                Client.Abort()
+            Else
+                Client.Close()
+            End If
         End Try
 
     End Function

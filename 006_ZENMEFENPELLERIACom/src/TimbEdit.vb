@@ -155,8 +155,8 @@ Public Class TimbEditInfo
 			Return pEditDateTime
 		End Get
 		Set(ByVal Value As Date)
-			pEditDateTime = Value
 			OnDataChanged()
+			pEditDateTime = Value
 		End Set
 	End Property
 	Private pEditDateTime As Date

@@ -38,7 +38,7 @@ Public Class TimbsPanel
                                   MainToolStrip.Bottom)
 
             'Adatta dimensioni
-            .Size = New Size(MonthCalendar.Width * UI.GetScaleFactor(Me.FindForm), MonthCalendar.Height + CalendarCancelButton.Height + 5)
+            .Size = New Size(MonthCalendar.Width, MonthCalendar.Height + CalendarCancelButton.Height + 5)
 
             'Posiziona il buttone annullamento
             CalendarCancelButton.Location = New Point((.Width - CalendarCancelButton.Width) \ 2,

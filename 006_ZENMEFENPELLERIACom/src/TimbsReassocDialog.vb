@@ -59,7 +59,7 @@ Public Class TimbsReassocDialog
             For Each dr As DataRow In DM.GetDataTable("SELECT UserCode, COUNT(*) AS NumTimb, MIN(DateTime) AS MinDateTime, MAX(DateTime) AS MaxDateTime FROM Timbs WHERE UserCode IS NOT NULL GROUP BY UserCode ORDER BY UserCode").Rows
                 numericTotalTimbs += CInt(dr("NumTimb"))
 
-                Dim lvi As New ListViewItem(New String() {CStr(dr("UserCode")), CInt(dr("NumTimb")).ToString("N0"), CStr(CDate(dr("MinDateTime"))), CStr(CDate(dr("MaxDateTime")))})
+                Dim lvi As New ListViewItem(New String() {CStr(dr("UserCode")), CInt(dr("NumTimb")).ToString("N0"), CStr(CDate(dr("MinDateTime"))) & " - " & CStr(CDate(dr("MaxDateTime")))})
                 lvi.Tag = CStr(dr("UserCode"))
 
                 MainListView.Items.Add(lvi)

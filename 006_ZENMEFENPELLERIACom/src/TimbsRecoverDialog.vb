@@ -239,9 +239,9 @@ Public Class TimbsRecoverDialog
     Private Sub ReadBackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles ReadBackgroundWorker.RunWorkerCompleted
         ReadingLabel.Text = My.Resources.Lang.LoadingList : ReadingLabel.Refresh()
         SelectionPanel.Enabled = True
-        If e.Result.GetType Is GetType(BatchesList) Then
+        If e.Error Is Nothing AndAlso TypeOf e.Result Is BatchesList Then
             LoadBatches(e.Result)
-        ElseIf e.Result.GetType Is GetType(String) Then
+        ElseIf e.Error Is Nothing AndAlso TypeOf e.Result Is String Then
             OKBtn.Enabled = False
             MessageBox.Show(e.Result, My.Resources.Lang.ReadingError, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Else
@@ -310,6 +310,11 @@ Public Class TimbsRecoverDialog
             Dim oldBatchID As Integer = batchID
             Dim downloadBatch As New DownloadBatchInfo : downloadBatch.ID = batchID
             Do While Not sr.EndOfStream
+                If RecoverBackgroundWorker.CancellationPending Then
+                    m.RollBackTransaction()
+                    e.Cancel = True
+                    Return
+                End If
                 Dim Line As String = sr.ReadLine
                 If Line.StartsWith("#"c) Then
                     currentBatch = New BatchInfo(Line)
@@ -384,10 +389,10 @@ Public Class TimbsRecoverDialog
         Try
             If e.UserState.GetType Is GetType(RecoverProgressInfo) Then
                 Dim pref As RecoverProgressInfo = e.UserState
-                ' Value is set to TimbIndex + 1, and ProgressBar throws when Value exceeds
-                ' Maximum. The Catch only beeps, so a progress update never fails the handler.
+                ' Value is set to TimbIndex + 1, capped at Maximum, because ProgressBar throws when
+                ' Value exceeds Maximum. The Catch only beeps, so a progress update never fails the handler.
                 If Not (RecoverProgressBar.Maximum = pref.TimbCount) Then RecoverProgressBar.Maximum = pref.TimbCount
-                RecoverProgressBar.Value = pref.TimbIndex + 1
+                RecoverProgressBar.Value = Math.Min(pref.TimbIndex + 1, RecoverProgressBar.Maximum)
             End If
         Catch ex As Exception
             Beep()
@@ -395,7 +400,8 @@ Public Class TimbsRecoverDialog
     End Sub
     Private Sub RecoverBackgroundWorker_RunWorkerCompleted(sender As Object, e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles RecoverBackgroundWorker.RunWorkerCompleted
         RecoverProgressBar.Value = RecoverProgressBar.Maximum
-        If e.Result.GetType IsNot Nothing Then
+        If e.Cancelled Then Return
+        If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
             If e.Result.GetType Is GetType(RecoverResultInfo) Then
                 Dim res As RecoverResultInfo = e.Result
                 RecoveringLabel.Text = My.Resources.Lang.CompletedOperation
@@ -493,7 +499,7 @@ Public Class TimbsRecoverDialog
             FriendlyException.Show(ex, My.Resources.Lang.ErrorExecuting)
         Finally
             Loading = False
-            OKBtn.Enabled = (BatchesListView.SelectedIndices.Count > 0)
+            OKBtn.Enabled = (BatchesListView.CheckedItems.Count > 0)
         End Try
 
     End Sub
@@ -526,7 +532,7 @@ Public Class TimbsRecoverDialog
             FriendlyException.Show(ex, My.Resources.Lang.ErrorExecuting)
         Finally
             Loading = False
-            OKBtn.Enabled = (BatchesListView.SelectedIndices.Count > 0)
+            OKBtn.Enabled = (BatchesListView.CheckedItems.Count > 0)
         End Try
 
     End Sub
@@ -556,7 +562,7 @@ Public Class TimbsRecoverDialog
             FriendlyException.Show(ex, My.Resources.Lang.ErrorExecuting)
         Finally
             Loading = False
-            OKBtn.Enabled = (BatchesListView.SelectedIndices.Count > 0)
+            OKBtn.Enabled = (BatchesListView.CheckedItems.Count > 0)
         End Try
 
     End Sub

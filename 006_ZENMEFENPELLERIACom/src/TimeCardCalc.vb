@@ -85,7 +85,7 @@ Public Class TimeCardCalc
             If Me.UserID = 0 AndAlso Not Me.UserGroupCode Is Nothing Then
                 Return String.Format("Selezione per gruppo cod {0}, anche licenziati: {1}, mese: {2:yyyy-MM}, mostra timb.orig: {3}, arrotondamento: {4}, raggruppa per term: {5}, nascondi cartellini vuoti: {6}", _
                     Me.UserGroupCode, Me.FiredUsersToo, Me.Month, Me.ShowOrigTimbs, Me.Arrotondamento, Me.GroupByTerm, Me.HideEmpty)
-            ElseIf Me.UserID <> 0 Then
+            ElseIf Me.UserID <> 0 AndAlso If(Me.UserGroupCode, "").Length = 0 Then
                 Return String.Format("Selezione per utente id {0}, mese: {1:yyyy-MM}, mostra timb.orig: {2}, arrotondamento: {3}, raggruppa per term: {4}, nascondi cartellini vuoti: {5}", _
                     Me.UserID, Me.Month, Me.ShowOrigTimbs, Me.Arrotondamento, Me.GroupByTerm, Me.HideEmpty)
             ElseIf Me.UserID = 0 AndAlso Me.UserGroupCode Is Nothing Then
@@ -301,10 +301,10 @@ Public Class TimeCardCalc
     End Sub
 
     Protected Overridable Sub OnCartellinoSubreportProcessing(ByVal e As SubreportProcessingEventArgs)
-        ' From a thread other than the form's own, the event is posted with BeginInvoke and this
-        ' returns without waiting for the handlers. Otherwise it is raised directly.
+        ' From a thread other than the form's own, the event is marshalled with Invoke and this
+        ' waits for the handlers to finish. Otherwise it is raised directly.
         If SynchronizingForm IsNot Nothing AndAlso SynchronizingForm.InvokeRequired Then
-            SynchronizingForm.BeginInvoke(OnCartellinoSubreportProcessingMarshaller, e)
+            SynchronizingForm.Invoke(OnCartellinoSubreportProcessingMarshaller, e)
         Else
             RaiseEvent CartellinoSubreportProcessing(Me, e)
         End If

@@ -457,11 +457,11 @@ Friend Module UI
         End If
 
         If Frm.Bottom > WA.Bottom Then
-            Frm.Top = WA.Bottom - Frm.Height + WA.Top
+            Frm.Top = WA.Bottom - Frm.Height
         End If
 
         If Frm.Right > WA.Right Then
-            Frm.Left = WA.Right - Frm.Width + WA.Left
+            Frm.Left = WA.Right - Frm.Width
         End If
 
         ' The final clamps keep the top-left corner, and with it the title bar, inside the working

@@ -14,6 +14,7 @@ Public Class UsersGroupEditDialog
         Me.CodeTextBox.Text = Groups.GetNewCode()
         Me.NameTextBox.Text = "Nuovo gruppo"
         LoadTerms()
+        SetTermsChecked()
 
     End Sub
 
@@ -102,7 +103,7 @@ Public Class UsersGroupEditDialog
                 Exit Sub
             End If
 
-            If NameTextBox.Text = "Nuovo gruppo" Then
+            If NameTextBox.Text = "Nuovo gruppo" OrElse NameTextBox.Text = "" Then
                 NameTextBox.Focus()
                 MessageBox.Show(Me, "Non hai inserito un nome per questo gruppo", "Nome gruppo non inserito", MessageBoxButtons.OK, MessageBoxIcon.Warning)
                 Exit Sub

@@ -69,6 +69,7 @@ Public Class UsersPanel
     Private Sorter As New UserItemSorter
     Private Groups As UsersGroupsList
     Private GroupsMenuWasCreated As Boolean = False
+    Private GroupsMenuItems As New List(Of ToolStripMenuItem)
 
     Public Sub New()
         ' Chiamata obbligatoria per il designer.
@@ -373,8 +374,9 @@ Public Class UsersPanel
             MessageBox.Show(appEx.Message, String.Format(Lang.ErrorDeletingUserFormat, UName) & ": " & Lang.CancelledOperation, MessageBoxButtons.OK, MessageBoxIcon.Warning)
             RefreshData()
         Catch ex As Exception
+            DM.RollBackTransaction()
             ElabEx(ex, String.Format(Lang.ErrorDeletingUserFormat, UName) & " (ID=" & UID & "): " & Lang.CancelledOperation)
-            RefreshData()
+            RefreshData(True)
         Finally
             DM.CloseConnection()
         End Try
@@ -569,7 +571,7 @@ Public Class UsersPanel
         Dim Status As Boolean = sender Is AttivaToolStripMenuItem
 
         Try
-            ' All saves share one transaction. After a failure the list is rebuilt from the cache.
+            ' All saves share one transaction. After a failure the users are reloaded from the database.
             DM.CreateTransaction()
 
             For Each LVI In UsersListView.SelectedItems
@@ -584,7 +586,7 @@ Public Class UsersPanel
         Catch ex As Exception
             DM.RollBackTransaction()
             ElabEx(ex, Lang.ErrorActivatingDeactivatingUsers)
-            RefreshData()
+            RefreshData(True)
 
         Finally
             DM.CloseConnection()
@@ -806,6 +808,7 @@ Public Class UsersPanel
 
         Catch ex As Exception
             DM.RollBackTransaction()
+            ElabEx(ex, Lang.DeleteFingerprints)
             RefreshData(True)
 
         Finally
@@ -842,6 +845,12 @@ Public Class UsersPanel
 
         ' Aggiorno gruppi
         ReloadGroups()
+        For Each OldMI As ToolStripMenuItem In GroupsMenuItems
+            ImpostaGruppoToolStripMenuItem.DropDownItems.Remove(OldMI)
+            OldMI.Dispose()
+        Next
+        GroupsMenuItems.Clear()
+        GroupsMenuWasCreated = False
         ' Group names or assignments may change in the dialog, so both the groups and the users
         ' are reloaded.
         RefreshData(True)
@@ -911,7 +920,7 @@ Public Class UsersPanel
         Dim SubMI As ToolStripMenuItem
 
         ' The submenu is filled only at the first opening, from AllUsers.Groups. Later openings
-        ' reuse those items.
+        ' reuse those items until the groups dialog is used.
         If GroupsMenuWasCreated Then Exit Sub
 
         ' Modifica
@@ -919,6 +928,7 @@ Public Class UsersPanel
             ' The Tag holds the group ID read by SetGroupToolStripMenuItem_Click.
             SubMI = New ToolStripMenuItem(UGI.Code & " " & UGI.Name) With {.Tag = UGI.ID}
             MI.DropDownItems.Add(SubMI)
+            GroupsMenuItems.Add(SubMI)
 
             AddHandler SubMI.Click, AddressOf SetGroupToolStripMenuItem_Click
         Next

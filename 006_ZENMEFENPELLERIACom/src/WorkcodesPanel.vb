@@ -393,12 +393,13 @@ Public Class WorkcodesPanel
     ''' Gestione ricezione da terminali
     ''' </summary>
     Private Sub ReceiveFromDeviceToolStripButton_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ReceiveFromDeviceToolStripButton.Click
+        Dim Term As ZTerm = Nothing
         Try
             'Chiedo terminale da cui ricevere i workcodes
-            Dim dlg As New DevicesDialog(Terms.GetActiveDevices(TriState.False, TriState.True), My.Resources.Lang.WorkcodeReceiveFrom_Title, My.Resources.Lang.WorkcodeReceiveFrom_Description, False, True, DevicesDialog.PreferredNetworkProtocolEnum.Auto)
+            Using dlg As New DevicesDialog(Terms.GetActiveDevices(TriState.False, TriState.True), My.Resources.Lang.WorkcodeReceiveFrom_Title, My.Resources.Lang.WorkcodeReceiveFrom_Description, False, True, DevicesDialog.PreferredNetworkProtocolEnum.Auto)
             If dlg.ShowDialog = Windows.Forms.DialogResult.OK Then
                 'Scarico un terminale
-                Dim Term As ZTerm = dlg.SelectedDevice
+                Term = dlg.SelectedDevice
 
                 AddLog(EventType.Info, Term, "Connessione a terminale...")
 
@@ -433,10 +434,13 @@ Public Class WorkcodesPanel
                 'Messaggio di conferma
                 AddLog(EventType.Info, Term, "Workcodes ricevuti")
             End If
+            End Using
         Catch ex As Exception
             DM.RollBackTransaction()
             ElabEx(ex, My.Resources.Lang.ErrorReceivingWorkcodesFromDevice)
         Finally
+            'Disconnetto il terminale
+            If Term IsNot Nothing Then Term.Disconnect(False)
             DM.CloseConnection()
         End Try
     End Sub

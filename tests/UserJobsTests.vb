@@ -436,6 +436,29 @@ Public Class UserJobsTests
     End Sub
 
     <Fact>
+    Public Sub PenDrive_LeavesOutTheFingerprintsOfAUserWhoseCodeTheFileCannotHold()
+        Assert.True(TestEnv.StartProgram())
+        Dim LongCode As DBUserInfo = AddUser("1234567890", "Lunghi")
+        LongCode.Fingerprints.Add(LongCode, New Byte() {1, 2})
+        LongCode.Save()
+        Dim U As DBUserInfo = AddUser("2001", "Rossi")
+        U.Fingerprints.Add(U, New Byte() {9, 8, 7})
+        U.Save()
+        Dim Dir As String = TestEnv.NewFolder()
+        Dim ToFolder As Func(Of Form, Action) = Function(F)
+                                                    Dim D As Object = F.GetType.GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(F)
+                                                    If Not TypeOf D Is FolderBrowserDialog Then Return Nothing
+                                                    CType(D, FolderBrowserDialog).SelectedPath = Dir
+                                                    Return Sub() F.DialogResult = DialogResult.OK
+                                                End Function
+        Dim P As New UsersPanel
+        Using Host(P)
+            Answering(Sub() P.CaricaSuPendriveToolStripButton.PerformClick(), ToFolder)
+        End Using
+        Assert.Equal(New Byte() {9, 0, 4, 0, 0, 1, 9, 8, 7}, File.ReadAllBytes(Path.Combine(Dir, "template.fp10.1")))
+    End Sub
+
+    <Fact>
     Public Sub FingerEnroll_EnrolsFromTheReaderAndTheListSavesIt()
         Assert.True(TestEnv.StartProgram())
         MainModule.Config.ShowAdvancedControls = True

@@ -280,6 +280,21 @@ Public Class TimeCardTests
     End Sub
 
     <Fact>
+    Public Sub Corrections_AChangeOntoTheMinuteOfAnotherOriginalPunchIsRefused()
+        Start()
+        OpenMain()
+        Main.TimbEditToolStripButton.PerformClick()
+        Dim P = Main.ContentPanel.Controls.OfType(Of TimbEditPanel).Single()
+        P.CurrentUserID = Rossi
+        P.CurrentMonth = March
+        Dim Pk = Picker(P, 4, #3/4/2024 1:00PM#)
+        Pk.Value = #3/4/2024 12:02#
+        Drive(Sub() DayControl(P, 4).TimbControl_LostFocus(Pk, EventArgs.Empty))
+        Assert.True(Pk.Font.Strikeout)
+        Assert.Equal("", Edits())
+    End Sub
+
+    <Fact>
     Public Sub Rules_RoundingAndPairingAcrossTheVirtualMidnightAndOver16HoursMonthSummary()
         Start()
         MainModule.Config.VirtualMidnightTime = New TimeSpan(4, 0, 0)

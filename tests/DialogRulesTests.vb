@@ -130,6 +130,18 @@ Public Class DialogRulesTests
     End Function
 
     <Fact>
+    Public Sub PinDialog_RefusesAPinBeyondTheIntegerRange()
+        Using Dlg As New PinDialog("T1")
+            Dlg.Show()
+            Find(Of TextBox)(Dlg, "PinTextbox").Text = "99999999999"
+            Assert.Equal(DialogResult.None, ClickOK(Dlg))
+            Find(Of TextBox)(Dlg, "PinTextbox").Text = "1234"
+            Assert.Equal(DialogResult.OK, ClickOK(Dlg))
+            Assert.Equal(1234, Dlg.SelectedPin)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InputBox2_TakesOnlyTheCharactersItsOptionsAllow()
         Dim Sep As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
         Options.TouchFriendlyInterface = True

@@ -65,6 +65,36 @@ Public Class BaseLibraryTests
     End Sub
 
     <Fact>
+    Public Sub INIFilePermanentMemory_PerformancePrioritySavesOnDispose()
+        Dim FileName As String = TempFile("perf.ini")
+        Dim Mem As New TestMemory(FileName, Config.PermanentMemoryPriority.Performance)
+        Mem.Put("Net.Port", "4370")
+        Assert.True(Mem.Changed)
+        Mem.Dispose()
+        Dim Ini As New INIFile(FileName)
+        Assert.Equal("4370", Ini("Net", "Port"))
+    End Sub
+
+    <Fact>
+    Public Sub ThreadSafeLogFile_WritesAgainAfterClose()
+        Dim FileName As String = TempFile("ts.log")
+        Dim Log As New ThreadSafe.ThreadSafeLogFile(FileName)
+        Log.Write("first line")
+        Log.Close()
+        Log.Write("second line")
+        Log.Close()
+        Dim Text As String = File.ReadAllText(FileName)
+        Assert.Contains("first line", Text)
+        Assert.Contains("second line", Text)
+    End Sub
+
+    <Fact>
+    Public Sub HumanSerializer_ColorRoundTripsWithAlpha()
+        Dim Col As Color = Color.FromArgb(128, 255, 0, 0)
+        Assert.Equal(Col.ToArgb, HumanSerializer.DeserializeColor(HumanSerializer.Serialize(Col)).ToArgb)
+    End Sub
+
+    <Fact>
     Public Sub CRC_KnownCheckValues()
         Dim Data As Byte() = Text.Encoding.ASCII.GetBytes("123456789")
         Assert.Equal(&HCBF43926UI, New CRC.CRC32().GetUInteger(Data))

@@ -96,6 +96,21 @@ Public Class DataLibraryTests
         Assert.Throws(Of DBUpgrade.DBUpgradeException)(Function() DBUpgrade.GetLatestUpgradeVer(Folder))
     End Sub
 
+    <Fact>
+    Public Sub DBUpgrade_StartsAgainOnTheSameInstanceAfterAFailedScriptIsFixed()
+        Dim Folder As String = TestEnv.NewFolder()
+        File.WriteAllText(Path.Combine(Folder, "1.1.Schema.sql"), "CREATE TABLE DBUpgrades (VersioneDB int); INSERT INTO DBUpgrades VALUES (1);")
+        File.WriteAllText(Path.Combine(Folder, "2.1.Extra.sql"), "INSERT INTO Missing VALUES (1);")
+        Dim Up As DBUpgrade = Nothing, Result As Boolean
+        Assert.False(RunUpgrade(Folder, DBUpgrade.TransactionsLevelEnum.SingleVersions, Up))
+        File.WriteAllText(Path.Combine(Folder, "2.1.Extra.sql"), "CREATE TABLE Extra (X int); INSERT INTO DBUpgrades VALUES (2);")
+        Dim Title As String = "zmtests-" & Guid.NewGuid.ToString("N")
+        TestEnv.ConfirmDialogs(Sub() Result = Up.Start(Title, DBUpgrade.TransactionsLevelEnum.SingleVersions))
+        File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.MyDocuments), Title & ".log"))
+        Assert.True(Result)
+        Assert.Equal(2, Up.GetStandardDBVersion())
+    End Sub
+
     Private Shared Function SampleTable() As DataTable
         Dim DT As New DataTable("Persone")
         DT.Columns.Add("Code", GetType(String))
@@ -157,6 +172,16 @@ Public Class DataLibraryTests
     End Sub
 
     <Fact>
+    Public Sub Export_DataTableHoldingADeletedRowNotYetAccepted()
+        Dim Folder As String = TestEnv.NewFolder()
+        Dim DT As DataTable = SampleTable()
+        DT.AcceptChanges()
+        DT.Rows(0).Delete()
+        Export.ToFile(DT, Path.Combine(Folder, "d.csv"))
+        Assert.Equal(3, File.ReadAllLines(Path.Combine(Folder, "d.csv")).Length)
+    End Sub
+
+    <Fact>
     Public Sub Import_CsvAndXlsxPreviewAndDefinition()
         Dim Folder As String = TestEnv.NewFolder()
         Dim Csv As String = Path.Combine(Folder, "in.csv")
@@ -193,6 +218,18 @@ Public Class DataLibraryTests
             Assert.Equal({"1001", "7.5"}, Preview.Rows(1).ItemArray.Select(Function(V) Convert.ToString(V, Globalization.CultureInfo.InvariantCulture)))
         End Using
         Assert.Throws(Of ApplicationException)(Function() Import.GetSpreadsheetFile(Path.Combine(Folder, "in.xml")))
+    End Sub
+
+    <Fact>
+    Public Sub Import_DefinitionSavedToAFileLoadsBack()
+        Dim Folder As String = TestEnv.NewFolder()
+        Dim Def As New Import.ImportDefinition With {.Filename = Path.Combine(Folder, "in.csv")}
+        Def.Fields.Add(New Import.FieldDefinition("Hours|System.Decimal|Ore|1|7.5|1|0"))
+        Assert.Equal(7.5D, Def.Fields("Hours").FixedValue)
+        Def.SaveFile(Path.Combine(Folder, "p.ImportProfile"))
+        Dim Loaded As New Import.ImportDefinition(Path.Combine(Folder, "p.ImportProfile"))
+        Assert.Equal(Def.Filename, Loaded.Filename)
+        Assert.Equal("Ore", Loaded.Fields("Hours").ImportColumnName)
     End Sub
 
 End Class

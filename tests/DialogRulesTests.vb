@@ -154,4 +154,38 @@ Public Class DialogRulesTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MessageBox2_TouchAbortButtonAnswersAbort()
+        Options.TouchFriendlyInterface = True
+        Try
+            Using T As New Timer With {.Interval = 200}
+                AddHandler T.Tick, Sub()
+                                       Dim Dlg As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal)
+                                       If Dlg Is Nothing Then Return
+                                       T.Stop()
+                                       Dlg.Controls.OfType(Of Button).First(Function(B) B.Text = "Annulla").PerformClick()
+                                   End Sub
+                T.Start()
+                Assert.Equal(DialogResult.Abort, MessageBox2.Show("Copia non riuscita", "Copia", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Warning))
+            End Using
+        Finally
+            Options.TouchFriendlyInterface = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ParamFieldUserParamControl_GivesTheTypedTextOfAPlainParameter()
+        Using C As New ParamFieldUserParamControl(New ZENMEFEN.ParamField.ParamDefinition("Code", New ZENMEFEN.ParamField.OptionsInfo))
+            C.EditControl.Text = "1002"
+            Assert.Equal("1002", C.GetValue())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TimeLineBarStyle_ReadsBackTheTextItWrites()
+        Dim Style As New TimeLine.BarStyle(200, Color.Red, Color.Blue, TimeLine.Bar.FillStyleEnum.Solid, Color.Black, Color.White, 2)
+        Dim Conv As System.ComponentModel.TypeConverter = System.ComponentModel.TypeDescriptor.GetConverter(GetType(TimeLine.BarStyle))
+        Assert.Equal(Style.ToString, Conv.ConvertFromString(Conv.ConvertToString(Style)).ToString)
+    End Sub
+
 End Class

@@ -279,6 +279,20 @@ Public Class UserJobsTests
         End Using
     End Sub
 
+    ' A group needs a name: an emptied name box is refused and nothing is saved
+    <Fact>
+    Public Sub UsersGroups_AnEmptyNameIsRefused()
+        Assert.True(TestEnv.StartProgram())
+        Using ED As New UsersGroupEditDialog(DB.LoadUsersGroups())
+            Answering(Sub() ED.Show())
+            Answering(Sub()
+                          ED.NameTextBox.Text = " "
+                          ED.OKBtn.PerformClick()
+                      End Sub)
+            Assert.Empty(DB.LoadUsersGroups())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub UsersGroups_AddEditDeleteAndSetTheGroupOfSelectedUsers()
         Using S As StandIn = Start("127.0.3.5")

@@ -123,6 +123,25 @@ Public Class BaseLibraryTests
     End Sub
 
     <Fact>
+    Public Sub SHA_TimeSpanFormatShowsMilliseconds()
+        Assert.Equal("02:05:03.250", SHA.TimeSpanFormat(New TimeSpan(0, 2, 5, 3, 250)))
+    End Sub
+
+    <Fact>
+    Public Sub Version_EqualsSystemVersionWithSameParts()
+        Assert.Equal(0, New ZENMEFEN.Version(1, 2, 3, 4).CompareTo(New System.Version(1, 2, 3, 4)))
+    End Sub
+
+    <Fact>
+    Public Sub Subnet_PrefixChangeAndTopRange()
+        Dim S As New Networking.Subnet("192.168.1.10/24")
+        S.SlashNotationSubnetmask = 16
+        Assert.True(S.IsInside(Net.IPAddress.Parse("192.168.2.5")))
+        Dim Top As Net.IPAddress() = Networking.IPAddressRange.Parse("255.255.255.254-255.255.255.255").GetRangeList
+        Assert.Equal("255.255.255.255", Top(1).ToString)
+    End Sub
+
+    <Fact>
     Public Sub Crypt_RoundTripsTaggedValuesInsideText()
         Dim Enc As String = Crypt.GetEncryptedString("secret", "PWS", True)
         Assert.DoesNotContain("secret", Enc)

@@ -65,6 +65,36 @@ Public Class BaseLibraryTests
     End Sub
 
     <Fact>
+    Public Sub INIFilePermanentMemory_PerformancePrioritySavesOnDispose()
+        Dim FileName As String = TempFile("perf.ini")
+        Dim Mem As New TestMemory(FileName, Config.PermanentMemoryPriority.Performance)
+        Mem.Put("Net.Port", "4370")
+        Assert.True(Mem.Changed)
+        Mem.Dispose()
+        Dim Ini As New INIFile(FileName)
+        Assert.Equal("4370", Ini("Net", "Port"))
+    End Sub
+
+    <Fact>
+    Public Sub ThreadSafeLogFile_WritesAgainAfterClose()
+        Dim FileName As String = TempFile("ts.log")
+        Dim Log As New ThreadSafe.ThreadSafeLogFile(FileName)
+        Log.Write("first line")
+        Log.Close()
+        Log.Write("second line")
+        Log.Close()
+        Dim Text As String = File.ReadAllText(FileName)
+        Assert.Contains("first line", Text)
+        Assert.Contains("second line", Text)
+    End Sub
+
+    <Fact>
+    Public Sub HumanSerializer_ColorRoundTripsWithAlpha()
+        Dim Col As Color = Color.FromArgb(128, 255, 0, 0)
+        Assert.Equal(Col.ToArgb, HumanSerializer.DeserializeColor(HumanSerializer.Serialize(Col)).ToArgb)
+    End Sub
+
+    <Fact>
     Public Sub CRC_KnownCheckValues()
         Dim Data As Byte() = Text.Encoding.ASCII.GetBytes("123456789")
         Assert.Equal(&HCBF43926UI, New CRC.CRC32().GetUInteger(Data))
@@ -90,6 +120,25 @@ Public Class BaseLibraryTests
         Assert.Equal("7", SHA.IsNull(DBNull.Value, "7"))
         Assert.Equal("02:05", SHA.TimeSpanFormat(New TimeSpan(2, 5, 0), SHA.TimeSpanSymbols.HH_MM, SHA.TimeSpanPart.Hours, SHA.TimeSpanPart.Minutes))
         Assert.Equal(New String() {"a", "{b;c}", "d"}, SHA.SplitParametricString("a;{b;c};d", ";", "{", "}"))
+    End Sub
+
+    <Fact>
+    Public Sub SHA_TimeSpanFormatShowsMilliseconds()
+        Assert.Equal("02:05:03.250", SHA.TimeSpanFormat(New TimeSpan(0, 2, 5, 3, 250)))
+    End Sub
+
+    <Fact>
+    Public Sub Version_EqualsSystemVersionWithSameParts()
+        Assert.Equal(0, New ZENMEFEN.Version(1, 2, 3, 4).CompareTo(New System.Version(1, 2, 3, 4)))
+    End Sub
+
+    <Fact>
+    Public Sub Subnet_PrefixChangeAndTopRange()
+        Dim S As New Networking.Subnet("192.168.1.10/24")
+        S.SlashNotationSubnetmask = 16
+        Assert.True(S.IsInside(Net.IPAddress.Parse("192.168.2.5")))
+        Dim Top As Net.IPAddress() = Networking.IPAddressRange.Parse("255.255.255.254-255.255.255.255").GetRangeList
+        Assert.Equal("255.255.255.255", Top(1).ToString)
     End Sub
 
     <Fact>

@@ -130,6 +130,18 @@ Public Class DialogRulesTests
     End Function
 
     <Fact>
+    Public Sub PinDialog_RefusesAPinBeyondTheIntegerRange()
+        Using Dlg As New PinDialog("T1")
+            Dlg.Show()
+            Find(Of TextBox)(Dlg, "PinTextbox").Text = "99999999999"
+            Assert.Equal(DialogResult.None, ClickOK(Dlg))
+            Find(Of TextBox)(Dlg, "PinTextbox").Text = "1234"
+            Assert.Equal(DialogResult.OK, ClickOK(Dlg))
+            Assert.Equal(1234, Dlg.SelectedPin)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub InputBox2_TakesOnlyTheCharactersItsOptionsAllow()
         Dim Sep As String = Globalization.CultureInfo.CurrentCulture.NumberFormat.NumberDecimalSeparator
         Options.TouchFriendlyInterface = True
@@ -140,6 +152,40 @@ Public Class DialogRulesTests
         Finally
             Options.TouchFriendlyInterface = False
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub MessageBox2_TouchAbortButtonAnswersAbort()
+        Options.TouchFriendlyInterface = True
+        Try
+            Using T As New Timer With {.Interval = 200}
+                AddHandler T.Tick, Sub()
+                                       Dim Dlg As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal)
+                                       If Dlg Is Nothing Then Return
+                                       T.Stop()
+                                       Dlg.Controls.OfType(Of Button).First(Function(B) B.Text = "Annulla").PerformClick()
+                                   End Sub
+                T.Start()
+                Assert.Equal(DialogResult.Abort, MessageBox2.Show("Copia non riuscita", "Copia", MessageBoxButtons.AbortRetryIgnore, MessageBoxIcon.Warning))
+            End Using
+        Finally
+            Options.TouchFriendlyInterface = False
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ParamFieldUserParamControl_GivesTheTypedTextOfAPlainParameter()
+        Using C As New ParamFieldUserParamControl(New ZENMEFEN.ParamField.ParamDefinition("Code", New ZENMEFEN.ParamField.OptionsInfo))
+            C.EditControl.Text = "1002"
+            Assert.Equal("1002", C.GetValue())
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub TimeLineBarStyle_ReadsBackTheTextItWrites()
+        Dim Style As New TimeLine.BarStyle(200, Color.Red, Color.Blue, TimeLine.Bar.FillStyleEnum.Solid, Color.Black, Color.White, 2)
+        Dim Conv As System.ComponentModel.TypeConverter = System.ComponentModel.TypeDescriptor.GetConverter(GetType(TimeLine.BarStyle))
+        Assert.Equal(Style.ToString, Conv.ConvertFromString(Conv.ConvertToString(Style)).ToString)
     End Sub
 
 End Class

@@ -279,6 +279,20 @@ Public Class UserJobsTests
         End Using
     End Sub
 
+    ' A group needs a name: an emptied name box is refused and nothing is saved
+    <Fact>
+    Public Sub UsersGroups_AnEmptyNameIsRefused()
+        Assert.True(TestEnv.StartProgram())
+        Using ED As New UsersGroupEditDialog(DB.LoadUsersGroups())
+            Answering(Sub() ED.Show())
+            Answering(Sub()
+                          ED.NameTextBox.Text = " "
+                          ED.OKBtn.PerformClick()
+                      End Sub)
+            Assert.Empty(DB.LoadUsersGroups())
+        End Using
+    End Sub
+
     <Fact>
     Public Sub UsersGroups_AddEditDeleteAndSetTheGroupOfSelectedUsers()
         Using S As StandIn = Start("127.0.3.5")
@@ -433,6 +447,29 @@ Public Class UserJobsTests
             Answering(Sub() P.CaricaSuPendriveToolStripButton.PerformClick(), ToFolder)
             Assert.False(File.Exists(Path.Combine(Dir, "template.fp10.1")))
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub PenDrive_LeavesOutTheFingerprintsOfAUserWhoseCodeTheFileCannotHold()
+        Assert.True(TestEnv.StartProgram())
+        Dim LongCode As DBUserInfo = AddUser("1234567890", "Lunghi")
+        LongCode.Fingerprints.Add(LongCode, New Byte() {1, 2})
+        LongCode.Save()
+        Dim U As DBUserInfo = AddUser("2001", "Rossi")
+        U.Fingerprints.Add(U, New Byte() {9, 8, 7})
+        U.Save()
+        Dim Dir As String = TestEnv.NewFolder()
+        Dim ToFolder As Func(Of Form, Action) = Function(F)
+                                                    Dim D As Object = F.GetType.GetField("owner", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.GetValue(F)
+                                                    If Not TypeOf D Is FolderBrowserDialog Then Return Nothing
+                                                    CType(D, FolderBrowserDialog).SelectedPath = Dir
+                                                    Return Sub() F.DialogResult = DialogResult.OK
+                                                End Function
+        Dim P As New UsersPanel
+        Using Host(P)
+            Answering(Sub() P.CaricaSuPendriveToolStripButton.PerformClick(), ToFolder)
+        End Using
+        Assert.Equal(New Byte() {9, 0, 4, 0, 0, 1, 9, 8, 7}, File.ReadAllBytes(Path.Combine(Dir, "template.fp10.1")))
     End Sub
 
     <Fact>

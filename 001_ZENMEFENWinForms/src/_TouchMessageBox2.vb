@@ -136,7 +136,7 @@ Partial Class _TouchMessageBox2
         Select Case DlgButtons
             Case MessageBoxButtons.AbortRetryIgnore
                 Btn = New Button() {New Button, New Button, New Button}
-                Btn1 = Btn(0) : Btn1.Text = "Annulla" : Btn1.Tag = DialogResult.Cancel : Btn1.Image = Forbidden : Me.CancelButton = Btn1
+                Btn1 = Btn(0) : Btn1.Text = "Annulla" : Btn1.Tag = DialogResult.Abort : Btn1.Image = Forbidden : Me.CancelButton = Btn1
                 Btn1 = Btn(1) : Btn1.Text = "Riprova" : Btn1.Tag = DialogResult.Retry
                 Btn1 = Btn(2) : Btn1.Text = "Ignora" : Btn1.Tag = DialogResult.Ignore
             Case MessageBoxButtons.OK
@@ -204,7 +204,9 @@ Partial Class _TouchMessageBox2
             Dim G As Graphics = Me.CreateGraphics
             Try
                 ' Text height plus 16 pixels of padding, or 8 on screens up to 240 wide.
-                pButtonHeight = G.MeasureString("AaWg", New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Regular)).Height + IIf(currentScreen.Bounds.Width > 240, 16, 8)
+                Using MeasureFont As New Font(Me.Font.FontFamily.Name, FontSize, FontStyle.Regular)
+                    pButtonHeight = G.MeasureString("AaWg", MeasureFont).Height + IIf(currentScreen.Bounds.Width > 240, 16, 8)
+                End Using
             Finally
                 G.Dispose()
             End Try
@@ -326,7 +328,7 @@ Partial Class _TouchMessageBox2
                     End If
             End Select
 
-            Me.Location = New Drawing.Point((currentScreen.WorkingArea.Width - Me.Width) / 2, (currentScreen.WorkingArea.Height - Me.Height) / 2)
+            Me.Location = New Drawing.Point(currentScreen.WorkingArea.Left + (currentScreen.WorkingArea.Width - Me.Width) / 2, currentScreen.WorkingArea.Top + (currentScreen.WorkingArea.Height - Me.Height) / 2)
 
             ' A default button index past the number of buttons leaves DefaultButton unchanged.
             Select Case DlgDefaultButton

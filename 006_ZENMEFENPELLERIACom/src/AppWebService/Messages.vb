@@ -6,7 +6,7 @@ Imports System
 Namespace AppWebService
 
     ' Message contracts of the AppWebServiceSoap operations: each request and response carries its
-    ' Body (the data contract below or in Reference.vb / Reference.2.vb) as the SOAP body element
+    ' Body (the data contract below or in Reference.vb / Reference.MessageBodies.vb) as the SOAP body element
     ' <Operation> / <Operation>Response in the service namespace.
 
     <System.ServiceModel.MessageContractAttribute(IsWrapped:=false)>  _

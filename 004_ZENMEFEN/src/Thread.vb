@@ -7,7 +7,7 @@ Partial Public Class ThreadBase
     ''' The worker thread object. Each Start replaces it, so a reference taken before Start points
     ''' to the old thread.
     ''' </summary>
-    Public ac As System.Threading.Thread
+    Public pThread As System.Threading.Thread
 #Region "Token"
     Private TokenSource As CancellationTokenSource
     Friend Token As CancellationToken
@@ -20,7 +20,7 @@ Partial Public Class ThreadBase
         Token = TokenSource.Token
         ' A thread exists from construction so constructors and setters have one to configure; the
         ' p fields carry those settings to the threads Start creates later.
-        ac = New System.Threading.Thread(AddressOf MainThreadProc)
+        pThread = New System.Threading.Thread(AddressOf MainThreadProc)
     End Sub
 
     'Protected constructors that initialize sync only and priority only
@@ -32,24 +32,24 @@ Partial Public Class ThreadBase
     Protected Sub New(ByVal ThreadPriority As ThreadPriority)
         Me.New()
         pThreadPriority = ThreadPriority
-        ac.Priority = ThreadPriority
+        pThread.Priority = ThreadPriority
     End Sub
 
     Protected Sub New(ByVal ThreadPriority As ThreadPriority, ByVal IsBackground As Boolean)
         Me.New()
         pThreadPriority = ThreadPriority
-        ac.Priority = ThreadPriority
+        pThread.Priority = ThreadPriority
         pThreadBackground = IsBackground
-        ac.IsBackground = IsBackground
+        pThread.IsBackground = IsBackground
     End Sub
 
     'Complete constructor with extended parameters
     Protected Sub New(ByVal ThreadPriority As ThreadPriority, ByVal IsBackground As Boolean, ByVal SynchronizingForm As Form)
         Me.New()
         pThreadPriority = ThreadPriority
-        ac.Priority = ThreadPriority
+        pThread.Priority = ThreadPriority
         pThreadBackground = IsBackground
-        ac.IsBackground = IsBackground
+        pThread.IsBackground = IsBackground
         Me.SynchronizingForm = SynchronizingForm
     End Sub
 
@@ -57,9 +57,9 @@ Partial Public Class ThreadBase
     Public Sub New(ByVal ExtThreadProc As ThreadProcDelegate, Optional ByVal ThreadPriority As ThreadPriority = ThreadPriority.Normal, Optional ByVal IsBackground As Boolean = True, Optional ByVal SynchronizingForm As Form = Nothing)
         Me.New()
         pThreadPriority = ThreadPriority
-        ac.Priority = ThreadPriority
+        pThread.Priority = ThreadPriority
         pThreadBackground = IsBackground
-        ac.IsBackground = IsBackground
+        pThread.IsBackground = IsBackground
         Me.ExtThreadProc = ExtThreadProc
         Me.SynchronizingForm = SynchronizingForm
     End Sub
@@ -71,29 +71,29 @@ Partial Public Class ThreadBase
         ' Cleared so a Stop request left from the previous run does not end the new run at once.
         EndRequest = False
         ' A Thread object can be started only once, so every Start builds a fresh one.
-        ac = New System.Threading.Thread(AddressOf MainThreadProc)
-        ac.Priority = pThreadPriority
-        ac.IsBackground = pThreadBackground
+        pThread = New System.Threading.Thread(AddressOf MainThreadProc)
+        pThread.Priority = pThreadPriority
+        pThread.IsBackground = pThreadBackground
     End Sub
 
     Public Overridable Sub Start()
         CreateNewThread()
-        ac.Start()
+        pThread.Start()
     End Sub
 
     Public Overridable Sub Start(ByVal Priority As ThreadPriority)
         CreateNewThread()
         ' This priority applies to this run only. pThreadPriority is unchanged, so a later Start()
         ' goes back to the stored priority.
-        ac.Priority = Priority
-        ac.Start()
+        pThread.Priority = Priority
+        pThread.Start()
     End Sub
 
     Public Overridable Sub Start(ByVal Priority As ThreadPriority, ByVal IsBackground As Boolean)
         CreateNewThread()
-        ac.Priority = Priority
-        ac.IsBackground = IsBackground
-        ac.Start()
+        pThread.Priority = Priority
+        pThread.IsBackground = IsBackground
+        pThread.Start()
     End Sub
 
     '**************************************
@@ -253,8 +253,8 @@ Partial Public Class ThreadBase
         End Get
         Set(ByVal value As ThreadPriority)
             pThreadPriority = value
-            If ac IsNot Nothing AndAlso (ac.ThreadState And System.Threading.ThreadState.Stopped) = 0 AndAlso ac.Priority <> value Then
-                ac.Priority = value
+            If pThread IsNot Nothing AndAlso (pThread.ThreadState And System.Threading.ThreadState.Stopped) = 0 AndAlso pThread.Priority <> value Then
+                pThread.Priority = value
             End If
         End Set
     End Property
@@ -265,8 +265,8 @@ Partial Public Class ThreadBase
         End Get
         Set(ByVal value As Boolean)
             pThreadBackground = value
-            If ac IsNot Nothing AndAlso (ac.ThreadState And System.Threading.ThreadState.Stopped) = 0 AndAlso ac.IsBackground <> value Then
-                ac.IsBackground = value
+            If pThread IsNot Nothing AndAlso (pThread.ThreadState And System.Threading.ThreadState.Stopped) = 0 AndAlso pThread.IsBackground <> value Then
+                pThread.IsBackground = value
             End If
         End Set
     End Property
@@ -325,7 +325,7 @@ Partial Public Class ThreadBase
         Dim EndTime As Date = Now().AddMilliseconds(msTimeout)
         Dim Timeout As Boolean = False
         If IsRunning Then
-            While Not ac.Join(100) OrElse IsRunning
+            While Not pThread.Join(100) OrElse IsRunning
                 'while thread is waiting
                 'give it a little bit to process event handling
                 If DoEventsWhileWaiting Then
@@ -361,26 +361,26 @@ Partial Public Class ThreadBase
             If pRunning = True Then
                 Dim syncForm As Form = pSynchronizingForm
                 If syncForm IsNot Nothing AndAlso Not syncForm.InvokeRequired Then
-                    While Not ac.Join(100)
+                    While Not pThread.Join(100)
                         Application.DoEvents()
                     End While
                 Else
-                    ac.Join()
+                    pThread.Join()
                 End If
             End If
         Else
             EndRequest = True
             If pRunning = True Then
-                If Not ac.Join(msTimeout) Then
+                If Not pThread.Join(msTimeout) Then
                     ' The worker did not end within msTimeout, so it is forced to stop.
-                    ac.Abort()
+                    pThread.Abort()
                 End If
             End If
         End If
     End Sub
 
     Protected Overridable Sub OnAbort()
-        ac.Abort()
+        pThread.Abort()
     End Sub
 
     Protected Overridable Sub OnThreadStart()

@@ -7,7 +7,7 @@ Partial Public Class ThreadBase
     ''' <summary>The current worker thread</summary>
     Public ReadOnly Property Thread As System.Threading.Thread
         Get
-            Return ac
+            Return pThread
         End Get
     End Property
 

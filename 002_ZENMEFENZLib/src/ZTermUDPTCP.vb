@@ -486,7 +486,7 @@ Public Class ZTermTCP
     End Property
 
     Protected Overrides Function OnClone() As Object
-        Return New ZTermTCP(CType(Me, ZTerm))
+        Return New ZTermTCP(Me)
     End Function
 
 End Class
@@ -800,7 +800,7 @@ Public Class ZTermUDP
     End Property
 
     Protected Overrides Function OnClone() As Object
-        Return New ZTermUDP(CType(Me, ZTerm))
+        Return New ZTermUDP(Me)
     End Function
 
     Public Overrides Property SynchroForm As System.Windows.Forms.Form

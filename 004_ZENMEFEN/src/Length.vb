@@ -204,7 +204,7 @@ Public Structure Length
 
     Public ReadOnly Property IsZero() As Boolean
         Get
-            Return CBool(nm = 0)
+            Return nm = 0
         End Get
     End Property
 

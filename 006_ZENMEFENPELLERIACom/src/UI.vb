@@ -174,10 +174,7 @@ Friend Module UI
 
     Public Function GetScaleFactor(Optional Form As Form = Nothing) As Single
 
-        Dim SF As Single = 1
-
-
-        Return SF
+        Return 1
 
     End Function
 

@@ -36,7 +36,7 @@ Public Class ZTermsDiscoverer
     ''' Crea un nuovo oggetto per la scoperta dei terminali
     ''' </summary>
     ''' <param name="SynchroForm">Form utilizzata per sincronizzare le chrimate agli eventi con il thread della form</param>
-    Public Sub New(Optional ByVal SynchroForm As Form = Nothing, Optional ByVal Port As Integer = 4370)
+    Public Sub New(Optional ByVal SynchroForm As Form = Nothing, Optional ByVal Port As Integer = ZTermUDP.StandardPort)
         pPort = Port
         Me.SynchroForm = SynchroForm
     End Sub

@@ -13,7 +13,7 @@ Public Class IPAddressChangeDialog
     ''' TermName fills the {0} placeholder in the title label.
     ''' </summary>
     Public Sub New(ByVal TermName As String,
-                   Optional ByVal PreviousDHCPEnabled As TriState = TriState.UseDefault, Optional ByVal PreviousIPAddress As IPAddress = Nothing, Optional ByVal ShowUpdateTermFlag As Boolean = True, Optional ByVal PreviousSubnetMask As IPAddress = Nothing, Optional ByVal PreviousGateway As IPAddress = Nothing, Optional ByVal PreviousUDPPort As Integer = 4370, Optional ByVal PreviousTCPPort As Integer = 4370)
+                   Optional ByVal PreviousDHCPEnabled As TriState = TriState.UseDefault, Optional ByVal PreviousIPAddress As IPAddress = Nothing, Optional ByVal ShowUpdateTermFlag As Boolean = True, Optional ByVal PreviousSubnetMask As IPAddress = Nothing, Optional ByVal PreviousGateway As IPAddress = Nothing, Optional ByVal PreviousUDPPort As Integer = ZENMEFEN.ZLib.ZTermUDP.StandardPort, Optional ByVal PreviousTCPPort As Integer = ZENMEFEN.ZLib.ZTermTCP.StandardPort)
 
         ' Chiamata richiesta da progettazione.
         InitializeComponent()

@@ -7,7 +7,7 @@ Public Class ArchiveInfo
     ''' Indexed by Format, so the order must follow ArchiveFormat's numeric values. Each record is
     ''' 55 bytes plus the edit record for that format.
     ''' </summary>
-    Public Shared FileRecordLengths() As Integer = {55, 55 + TimbEditInfo.RecordLen(1), 55 + TimbEditInfo.RecordLen(2)}
+    Public Shared FileRecordLengths() As Integer = {TimbInfo.RecordLen, TimbInfo.RecordLen + TimbEditInfo.RecordLen(1), TimbInfo.RecordLen + TimbEditInfo.RecordLen(2)}
     Public IsCorruptedLength As Boolean
 
     Public Sub New(DR As DataRow)

@@ -125,7 +125,7 @@ Module Extensions
         If Info(Term).MACAddress Is Nothing OrElse Info(Term).MACAddress.Equals(PhysicalAddress.None) Then Return False 'il MAC address DEVE essere impostato, altrimenti non può neppure tentare di rilevare il nuovo IP
         Dim MAC As PhysicalAddress = Nothing
         ' Without a real stored MAC there is nothing to match the discovered devices against.
-        Using Disc As New ZTermsDiscoverer(Nothing, 4370)
+        Using Disc As New ZTermsDiscoverer(Nothing, ZTermUDP.StandardPort)
             AddLog(EventType.Info, Term, "Tentativo di acquisizione del nuovo indirizzo IP del terminale MAC: " & Info(Term).MACAddress.ToString)
             AddLog(EventType.Info, "Inizio rilevazione dispositivi presenti nella subnet...")
             ' Replaces DiscoveredDevices with this scan's result.

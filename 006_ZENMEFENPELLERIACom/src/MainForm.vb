@@ -231,7 +231,7 @@ Public Class MainForm
             If MainModule.PELLERIA IsNot Nothing Then
                 Me.PELLERIA = MainModule.PELLERIA
             Else
-                Me.PELLERIA = New ZTermsDiscoverer(Me, 4370)
+                Me.PELLERIA = New ZTermsDiscoverer(Me, ZTermUDP.StandardPort)
             End If
             ' When discovery is not started here, the pending flag and the timer hand any devices
             ' the discoverer already holds to OnAfterLoad.
@@ -1158,8 +1158,8 @@ Public Class MainForm
                     Else
                         'ZTermRS232/485...
                         IPAddress = Net.IPAddress.Parse(Term.Address)
-                        UDPPort = 4370
-                        TCPPort = 4370
+                        UDPPort = ZTermUDP.StandardPort
+                        TCPPort = ZTermTCP.StandardPort
                     End If
 
                     'Connect and read values
@@ -1274,9 +1274,9 @@ Public Class MainForm
                             If Term.GetType Is GetType(ZTermUDP) Then
                                 ' Port 4370 is left out of the address. For example, the IP with
                                 ' UDP port 4370 gives just "IP", while port 5005 gives "IP:5005".
-                                Term.Address = Dlg.SelectedIPAddress.ToString & If(Dlg.SelectedUDPPort <> 4370, ":" & Dlg.SelectedUDPPort, "")
+                                Term.Address = Dlg.SelectedIPAddress.ToString & If(Dlg.SelectedUDPPort <> ZTermUDP.StandardPort, ":" & Dlg.SelectedUDPPort, "")
                             ElseIf Term.GetType Is GetType(ZTermTCP) Then
-                                Term.Address = Dlg.SelectedIPAddress.ToString & If(Dlg.SelectedTCPPort <> 4370, ":" & Dlg.SelectedTCPPort, "")
+                                Term.Address = Dlg.SelectedIPAddress.ToString & If(Dlg.SelectedTCPPort <> ZTermTCP.StandardPort, ":" & Dlg.SelectedTCPPort, "")
                             Else
                                 Term.Address = Dlg.SelectedIPAddress.ToString
                             End If

@@ -101,7 +101,7 @@ Public Class UsersPanel
         ' An RFID of zero or less is shown blank.
         LVI.SubItems(3).Text = If(U.RFID > 0, CStr(U.RFID), "")
         LVI.SubItems(4).Text = If(U.Password Is Nothing, Lang.No, Lang.Yes)
-        LVI.SubItems(5).Text = If(U.Type = 0, Lang.User, Lang.Administrator)
+        LVI.SubItems(5).Text = If(U.Type = UserPrivileges.User, Lang.User, Lang.Administrator)
         ' Users with no fingerprints show "-".
         LVI.SubItems(6).Text = If(U.Fingerprints.Count <> 0, CStr(U.Fingerprints.Count), "-")
         LVI.SubItems(7).Text = If(U.Group Is Nothing, "", U.Group.Name)
@@ -146,7 +146,7 @@ Public Class UsersPanel
         LVI.Tag = U
         ' The "I_" prefix picks the faded images added in UsersPanel_Load. Type 0 is User, and any
         ' other value is Administrator.
-        LVI.ImageKey = If(U.Active, "", "I_") & If(U.Type = 0, "User", "Administrator")
+        LVI.ImageKey = If(U.Active, "", "I_") & If(U.Type = UserPrivileges.User, "User", "Administrator")
         ' Inactive users get a colour mixed from the window text and the window background, so
         ' they look greyed.
         LVI.ForeColor = If(U.Active, SystemColors.WindowText, Drawing2.Colors.Mix(SystemColors.WindowText, SystemColors.Window, 0.8F))

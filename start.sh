@@ -15,4 +15,4 @@ mono stubs/ZTermStub/bin/Debug/net48/ZTermStub.exe stubs/ZTermStub/terminal1.txt
 trap 'kill $stubs 2>/dev/null' EXIT
 sleep 2
 run=(); [ -n "${DISPLAY:-}" ] || run=(xvfb-run -a)
-"${run[@]}" mono 006_ZENMEFENPELLERIACom/src/bin/Debug/net48/PELLERIACom.exe "$@"
+"${run[@]}" mono ZENMEFEN.PELLERIACom/src/bin/Debug/net48/PELLERIACom.exe "$@"

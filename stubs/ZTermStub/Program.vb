@@ -1,6 +1,6 @@
 ' ZTermStub: stand-in for an attendance terminal (a device that can't be had here).
 ' Console program answering on a loopback address, over UDP and TCP, the terminal protocol that
-' 002_ZENMEFENZLib's ZTerm speaks. Usage and data file format: see Usage below and terminal1.txt.
+' ZENMEFEN.ZLib's ZTerm speaks. Usage and data file format: see Usage below and terminal1.txt.
 Imports System.IO
 Imports System.Net
 Imports System.Net.Sockets

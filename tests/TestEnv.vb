@@ -83,6 +83,8 @@ Public Module TestEnv
     ''' Dialogs are confirmed. Returns what the start returns (True = the main window would follow).
     ''' </summary>
     Public Function StartProgram(Optional ByVal DataFolder As String = Nothing, Optional ByVal FunctionalityLevel As Integer = 0, Optional ByVal Args As String() = Nothing) As Boolean
+        ' Mono's file dialog opens in the folder it used last, else on the Desktop; a missing Desktop stops it with a message
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         DataPath = If(DataFolder, NewFolder())
         Environment.SetEnvironmentVariable(ProgramStart.DataPathVariable, DataPath)
         Environment.SetEnvironmentVariable("ZTERM_DISCOVERY_ADDRESS", "127.0.0.1")

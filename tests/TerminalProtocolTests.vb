@@ -88,6 +88,19 @@ Public Class TerminalProtocolTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Tcp_TerminalClosingTheConnectionDisconnects()
+        Dim S As New StandIn("127.0.0.41", ExtraArgs:="-q")
+        Using T As ZTerm = Connected("TCP://127.0.0.41")
+            S.Dispose() ' the terminal's end of the connection closes
+            For I As Integer = 1 To 50
+                If Not T.Connected Then Exit For
+                Thread.Sleep(100)
+            Next
+            Assert.False(T.Connected)
+        End Using
+    End Sub
+
     ''' <summary>The record of a punch given on the stand-in's console, once it is in the log</summary>
     Private Shared Function WaitForPunch(ByVal T As ZTerm, ByVal Code As String) As AttendanceRecord
         For I As Integer = 1 To 50

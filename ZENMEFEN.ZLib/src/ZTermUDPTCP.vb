@@ -300,7 +300,11 @@ Public Class ZTermTCP
 
             '--- Rileva quanti dati ha ricevuto e li aggiunge al buffer dei dati da leggere
             BytesReceived = Socket.EndReceive(ar)
-            If BytesReceived = 0 Then Exit Sub
+            '--- Zero byte su TCP: il terminale ha chiuso la connessione
+            If BytesReceived = 0 Then
+                Disconnect(True)
+                Exit Sub
+            End If
             ' New bytes were written at RXOffset by the previous BeginReceive, so they follow on
             ' from any partial frame.
             ZTermSocketAsyncState.RXOffset += BytesReceived

@@ -207,6 +207,24 @@ Public Class TerminalProtocolTests
     End Sub
 
     <Fact>
+    Public Sub Connect_PinAskedButAuthNotAnsweredFails()
+        Dim AuthRefusals As Integer = 0 ' Auth packets refused before the terminal goes silent
+        Dim T As New ScriptedTerm(Function(P)
+                                      If P.Command = ZPacket.CommandEnum.Auth Then
+                                          If AuthRefusals = 0 Then Return {}
+                                          AuthRefusals -= 1
+                                      End If
+                                      Return {Reply(ZPacket.CommandEnum.Reply_Unauthorized, P.ReplyID)}
+                                  End Function)
+        Assert.Equal(ConnectResult.Failed, T.Connect(1234))
+        ' The same once the stored PIN is refused and PinRequest gives another
+        AuthRefusals = 1
+        AddHandler T.PinRequest, Sub(s, e) e.Pin = 4321
+        Assert.Equal(ConnectResult.Failed, T.Connect(1234))
+        Assert.False(T.Connected)
+    End Sub
+
+    <Fact>
     Public Sub ZPacket_ChecksumAndFraming()
         Assert.Equal({&HE8, &H3, &H16, &HFC, 0, 0, 1, 0}, New ZPacket(ZPacket.CommandEnum.Connect, 0, 1).GetRawBuf().Select(Function(B) CInt(B)))
         ' Odd last byte as its own low byte; end-around carry

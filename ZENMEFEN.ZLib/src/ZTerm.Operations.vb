@@ -810,6 +810,7 @@ Partial Public MustInherit Class ZTerm
                         Case CommandEnum.Reply_Unauthorized
                             ' PIN requested
                             ReplyPacket = Me.SendAndWaitReply(CommandEnum.Auth, MakeKey(ReplyPacket.SessionID, pPin))
+                            If ReplyPacket Is Nothing Then Return ConnectResult.Failed
                             If ReplyPacket.Command = CommandEnum.Reply_OK Then
                                 If pPin = Nothing Then pNewProtocol = True
                                 Return ConnectResult.Connected
@@ -829,6 +830,7 @@ Partial Public MustInherit Class ZTerm
                                     pPin = e.Pin
 
                                     ReplyPacket = Me.SendAndWaitReply(CommandEnum.Auth, MakeKey(ReplyPacket.SessionID, pPin))
+                                    If ReplyPacket Is Nothing Then Return ConnectResult.Failed
                                     If ReplyPacket.Command = CommandEnum.Reply_OK Then
                                         Return ConnectResult.Connected
                                     Else

@@ -94,14 +94,15 @@ Public Class ZTermTCP
                 Port = StandardPort
             End If
 
-            ' A host name is looked up through DNS on every read and the first returned address is
-            ' used. Each Port or IPAddress access can therefore block on DNS.
+            ' A host name is looked up through DNS on every read and the first returned IPv4 address
+            ' is used. Each Port or IPAddress access can therefore block on DNS.
             If Not System.Net.IPAddress.TryParse(Address, IP) Then
                 Dim Entry As IPHostEntry = Dns.GetHostEntry(Address)
-                If Entry.AddressList Is Nothing OrElse Entry.AddressList.Length = 0 Then
+                ' The socket is IPv4 only, so the first IPv4 address is taken
+                If Entry.AddressList IsNot Nothing Then IP = Entry.AddressList.FirstOrDefault(Function(A) A.AddressFamily = AddressFamily.InterNetwork)
+                If IP Is Nothing Then
                     Throw New ArgumentException("Address """ & Address & """ cannot be resolved to an IP address")
                 End If
-                IP = Entry.AddressList(0)
             End If
             Return New System.Net.IPEndPoint(IP, Port)
         End Get

@@ -576,10 +576,11 @@ Public Class ZTermUDP
 
             If Not System.Net.IPAddress.TryParse(Address, IP) Then
                 Dim Entry As IPHostEntry = Dns.GetHostEntry(Address)
-                If Entry.AddressList Is Nothing OrElse Entry.AddressList.Length = 0 Then
+                ' The socket is IPv4 only, so the first IPv4 address is taken
+                If Entry.AddressList IsNot Nothing Then IP = Entry.AddressList.FirstOrDefault(Function(A) A.AddressFamily = AddressFamily.InterNetwork)
+                If IP Is Nothing Then
                     Throw New ArgumentException("Address """ & Address & """ cannot be resolved to an IP address")
                 End If
-                IP = Entry.AddressList(0)
             End If
             Return New System.Net.IPEndPoint(IP, Port)
         End Get

@@ -148,4 +148,40 @@ Public Class BaseLibraryTests
         Assert.Equal("Password=secret;", Crypt.DecryptAll("Password=" & Enc & ";"))
         Assert.Equal(Enc, Crypt.GetEncryptedString("secret", "PWS", True))
     End Sub
+
+    ''' <summary>
+    ''' Runs C# statements with mono's csharp in a process of its own and returns what they printed.
+    ''' Unlike the test host, such a process ends on an exception left on a thread-pool thread.
+    ''' </summary>
+    Private Shared Function RunInOwnProcess(ByVal Code As String) As String
+        Dim Script As String = TempFile("run.cs")
+        File.WriteAllText(Script, Code)
+        Dim Info As New ProcessStartInfo("csharp", String.Format("-r:""{0}"" ""{1}""", Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "ZENMEFEN.dll"), Script)) With {
+            .UseShellExecute = False, .RedirectStandardOutput = True}
+        Using P As Process = Process.Start(Info)
+            Dim Output As String = P.StandardOutput.ReadToEnd()
+            P.WaitForExit()
+            Return Output
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub ServerConnection_DataReceivedHandlerErrorIsReportedAndReadingGoesOn()
+        Dim Output As String = RunInOwnProcess(<![CDATA[
+var Errors = new System.Threading.SemaphoreSlim(0);
+var Received = new System.Collections.Concurrent.BlockingCollection<string>();
+var Server = new ZENMEFEN.TCPServer(System.Net.IPAddress.Parse("127.0.0.52"), 4380);
+Server.Exception += (s, e) => Errors.Release();
+Server.DataReceived += (ref ZENMEFEN.ServerConnection c) => { var d = c.ReceivedString; if (d == "first") throw new InvalidOperationException("handler"); Received.Add(d); };
+var Client = new System.Net.Sockets.TcpClient("127.0.0.52", 4380);
+Client.GetStream().Write(System.Text.Encoding.ASCII.GetBytes("first"), 0, 5);
+Console.WriteLine("error reported: " + Errors.Wait(5000));
+System.Threading.Thread.Sleep(500);
+Client.GetStream().Write(System.Text.Encoding.ASCII.GetBytes("second"), 0, 6);
+string Got; Received.TryTake(out Got, 5000);
+Console.WriteLine("then received: " + Got);
+]]>.Value)
+        Assert.Contains("error reported: True", Output)
+        Assert.Contains("then received: second", Output)
+    End Sub
 End Class

@@ -130,13 +130,13 @@ Public Class ServerConnection
             End If
         Catch OdEx As ObjectDisposedException
         Catch Ex As Exception
-            ' A handler sets CancelError to suppress the rethrow. SocketException and
+            ' The exception is reported only: this callback runs on a thread-pool thread with no
+            ' caller, where a rethrow would end the process. SocketException and
             ' ObjectDisposedException are dropped without raising this event.
             Dim e As New ExceptionEventArgs(Ex)
             RaiseEvent ExceptionThrown(Me, e)
-            If Not e.CancelError Then Throw Ex
         Finally
-            ' A read is re-armed only when bytes arrived, even if a handler threw and cancelled.
+            ' A read is re-armed only when bytes arrived, even if a handler threw.
             ' Zero, or a failure before EndReceive returned, disposes the connection.
             If BufLen > 0 Then
                 InitReadRecursion()                    'Chiamata ricorsiva

@@ -184,4 +184,23 @@ Console.WriteLine("then received: " + Got);
         Assert.Contains("error reported: True", Output)
         Assert.Contains("then received: second", Output)
     End Sub
+
+    <Fact>
+    Public Sub TCPServer_ConnectionOpenHandlerErrorIsReportedAndAcceptingGoesOn()
+        Dim Errors As New Concurrent.BlockingCollection(Of Exception)
+        Dim Opened As New Concurrent.BlockingCollection(Of ServerConnection)
+        Using Server As New TCPServer(Net.IPAddress.Parse("127.0.0.52"), 4381) With {.ThrowExceptions = True}
+            AddHandler Server.Exception, Sub(s, e) Errors.Add(e.Exception)
+            AddHandler Server.ConnectionOpen, Sub(ByRef c As ServerConnection)
+                                                  Opened.Add(c)
+                                                  If Opened.Count = 1 Then Throw New InvalidOperationException("handler")
+                                              End Sub
+            Using First As New Net.Sockets.TcpClient("127.0.0.52", 4381), Second As New Net.Sockets.TcpClient("127.0.0.52", 4381)
+                Dim Ex As Exception = Nothing
+                Assert.True(Errors.TryTake(Ex, 5000))
+                Assert.Equal("handler", Ex.Message)
+                Assert.True(Opened.TryTake(Nothing, 5000) AndAlso Opened.TryTake(Nothing, 5000))
+            End Using
+        End Using
+    End Sub
 End Class

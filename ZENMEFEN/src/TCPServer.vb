@@ -100,8 +100,8 @@ Public Class TCPServer
     Protected prvCreateConnection As CreateConnection
 
     ''' <summary>
-    ''' When True, exceptions raised while announcing a new connection are rethrown to the
-    ''' caller instead of being sent to the Exception event.
+    ''' Exceptions raised while announcing a new connection go to the Exception event whatever
+    ''' this is set to: they arise on a thread-pool thread, where no caller could catch them.
     ''' </summary>
     Public ThrowExceptions As Boolean = False
 
@@ -235,8 +235,8 @@ Public Class TCPServer
         ' The key is the client's remote endpoint. OnDisconnection removes the entry using
         ' GetRemoteEndPoint, so both must give equal endpoints for the entry to leave Clients.
         Clients.Add(CType(clientSock.RemoteEndPoint, IPEndPoint), clientConnection)
-        ' When ThrowExceptions is False, an exception from a ConnectionOpen handler is
-        ' reported through the Exception event.
+        ' An exception from a ConnectionOpen handler is reported through the Exception event and
+        ' not rethrown: this callback runs on a thread-pool thread with no caller.
         Try
             RaiseEvent ConnectionOpen(clientConnection)
             ' Accepting is re-armed only after ConnectionOpen returns, so a slow handler
@@ -244,7 +244,6 @@ Public Class TCPServer
             ' backlog.
             InitAcceptRecursion()
         Catch ex As Exception
-            If ThrowExceptions Then Throw ex
             RaiseEvent Exception(Me, New ExceptionEventArgs(ex))
             If Not IsDisposed Then InitAcceptRecursion()
         End Try

@@ -203,4 +203,9 @@ Console.WriteLine("then received: " + Got);
             End Using
         End Using
     End Sub
+
+    <Fact>
+    Public Sub GeoDD_KeepsTheFractionOfTheDegrees()
+        Assert.Equal(String.Format("S {0:N6}°", 45.464211), New Geo.DD(-45.464211, Geo.CoordinateEnum.Latitude).ToString(Geo.HemisphereRepresentationEnum.Hemisphere, 6))
+    End Sub
 End Class

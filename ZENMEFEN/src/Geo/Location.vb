@@ -6,10 +6,10 @@ Namespace Geo
     ''' Contiene un valore in coordinata decimale/decimale (DD)
     ''' </summary>
     Public Structure DD
-        Public Degrees As Short
+        Public Degrees As Double
         Public Coordinate As CoordinateEnum
         Public Sub New(ByVal Degrees As Double, ByVal Coordinate As CoordinateEnum)
-            MyClass.Degrees = CShort(Degrees)
+            MyClass.Degrees = Degrees
             MyClass.Coordinate = Coordinate
         End Sub
 

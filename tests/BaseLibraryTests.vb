@@ -208,4 +208,10 @@ Console.WriteLine("then received: " + Got);
     Public Sub GeoDD_KeepsTheFractionOfTheDegrees()
         Assert.Equal(String.Format("S {0:N6}°", 45.464211), New Geo.DD(-45.464211, Geo.CoordinateEnum.Latitude).ToString(Geo.HemisphereRepresentationEnum.Hemisphere, 6))
     End Sub
+
+    <Fact>
+    Public Sub Length_NanometersOfOneMillimeter()
+        Assert.Equal(1000000L, Length.FromMm(1).Nanometers)
+        Assert.Equal(1D, New Length With {.Nanometers = 1000000}.Millimeters)
+    End Sub
 End Class

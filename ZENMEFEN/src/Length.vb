@@ -13,8 +13,8 @@ Public Structure Length
     Friend nm As Int64
 
     ''' <summary>
-    ''' By these factors one base unit is a tenth of a micrometer: 1 mm is 100 units, 1 m is 100000
-    ''' units and 1 km is 100000000 units.
+    ''' By these factors one base unit is a hundredth of a millimeter: 1 mm is 100 units, 1 m is
+    ''' 100000 units and 1 km is 100000000 units.
     ''' </summary>
     Public Const NmPerKm As Int64 = 100000000
     Public Const NmPerHm As Int64 = 10000000
@@ -121,10 +121,11 @@ Public Structure Length
 
     Public Property Nanometers() As Int64
         Get
-            Return nm
+            ' One base unit is a hundredth of a millimeter, 1000000 \ NmPerMm = 10000 nanometers.
+            Return nm * (1000000 \ NmPerMm)
         End Get
         Set(ByVal Nanometers As Int64)
-            nm = Nanometers
+            nm = CLng(CDec(Nanometers) / (1000000 \ NmPerMm))
         End Set
     End Property
 

@@ -214,4 +214,11 @@ Console.WriteLine("then received: " + Got);
         Assert.Equal(1000000L, Length.FromMm(1).Nanometers)
         Assert.Equal(1D, New Length With {.Nanometers = 1000000}.Millimeters)
     End Sub
+
+    <Fact>
+    Public Sub Measures_RectanglesCrossingLikeAPlusAreTouching()
+        Assert.True(Drawing2.Measures.AreRectTouching(New Rectangle(0, 10, 30, 10), New Rectangle(10, 0, 10, 30)))
+        Assert.True(Drawing2.Measures.AreRectTouching(New RectangleF(0, 10, 30, 10), New RectangleF(10, 0, 10, 30)))
+        Assert.False(Drawing2.Measures.AreRectTouching(New Rectangle(0, 10, 30, 10), New Rectangle(31, 0, 10, 30)))
+    End Sub
 End Class

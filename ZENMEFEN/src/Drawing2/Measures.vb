@@ -215,8 +215,9 @@ Namespace Drawing2
         End Function
 
         ''' <summary>
-        ''' True when any corner of either rectangle lies within the other, edges included.
-        ''' Rectangles that only share an edge or a single corner therefore count as touching.
+        ''' True when the rectangles overlap, edges included: when a corner of either lies within
+        ''' the other, or when they cross with no corner inside. Rectangles that only share an edge
+        ''' or a single corner therefore count as touching.
         ''' </summary>
         Public Overloads Shared Function AreRectTouching(ByVal R1 As Rectangle, ByVal R2 As Rectangle) As Boolean
             Dim R1V(3) As Point, R2V(3) As Point
@@ -231,7 +232,7 @@ Namespace Drawing2
                 End If
             Next
 
-            Return False
+            Return R1.Left <= R2.Right AndAlso R2.Left <= R1.Right AndAlso R1.Top <= R2.Bottom AndAlso R2.Top <= R1.Bottom
         End Function
 
         ''' <summary>
@@ -250,7 +251,7 @@ Namespace Drawing2
                 End If
             Next
 
-            Return False
+            Return R1.Left <= R2.Right AndAlso R2.Left <= R1.Right AndAlso R1.Top <= R2.Bottom AndAlso R2.Top <= R1.Bottom
         End Function
 
 #End Region

@@ -221,4 +221,10 @@ Console.WriteLine("then received: " + Got);
         Assert.True(Drawing2.Measures.AreRectTouching(New RectangleF(0, 10, 30, 10), New RectangleF(10, 0, 10, 30)))
         Assert.False(Drawing2.Measures.AreRectTouching(New Rectangle(0, 10, 30, 10), New Rectangle(31, 0, 10, 30)))
     End Sub
+
+    <Fact>
+    Public Sub Length_MicrometersAgreeWithMillimeters()
+        Assert.Equal(1000D, Length.FromMm(1).Micrometers)
+        Assert.Equal(1D, Length.Fromμm(1000).Millimeters)
+    End Sub
 End Class

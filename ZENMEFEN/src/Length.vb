@@ -23,7 +23,7 @@ Public Structure Length
     Public Const NmPerDm As Int64 = 10000
     Public Const NmPerCm As Int64 = 1000
     Public Const NmPerMm As Int64 = 100
-    Public Const NmPerμm As Int64 = 10
+    Public Const NmPerμm As Decimal = 0.1D
 
     Public Shared ReadOnly Zero As New Length(0)
     Public Shared ReadOnly MaxValue As New Length(System.Int64.MaxValue)
@@ -131,11 +131,11 @@ Public Structure Length
 
     Public Property Micrometers() As Decimal
         Get
-            ' Decimal division is exact here: a count of 12345 gives 1234.5 μm.
+            ' Decimal division is exact here: a count of 12345 gives 123450 μm.
             Return CDec(nm) / NmPerμm
         End Get
         Set(ByVal Micrometers As Decimal)
-            ' Setters round to whole units with ties to even, so 0.05 μm (0.5 units) stores 0.
+            ' Setters round to whole units with ties to even, so 5 μm (0.5 units) stores 0.
             nm = CLng(Micrometers * NmPerμm)
         End Set
     End Property
@@ -216,8 +216,9 @@ Public Structure Length
     Public Overloads Function GetValue(ByVal Unit As LengthUnit) As Decimal
         Select Case Unit
             Case LengthUnit.nm : Return nm
-            ' Dividing two Int64 values with / gives a Double, so this path keeps only Double
-            ' precision before CDec. The properties above divide in Decimal instead.
+            ' The μm factor is a Decimal, so that path divides in Decimal. The others divide two
+            ' Int64 values with /, which gives a Double, so they keep only Double precision before
+            ' CDec. The properties above divide in Decimal instead.
             Case LengthUnit.μm : Return CDec(nm / NmPerμm)
             Case LengthUnit.mm : Return CDec(nm / NmPerMm)
             Case LengthUnit.cm : Return CDec(nm / NmPerCm)
@@ -432,13 +433,13 @@ Public Structure Length
 #Region " ToString "
 
     Public Overrides Function ToString() As String
-        ' The branches compare the count against the factors: 1234 units shows as 123.4 μm and
+        ' The branches compare the count against the factors: 1234 units shows as 12,340.0 μm and
         ' 250000 as 250.00 cm. Every negative length falls into this first branch and is shown in
         ' micrometers.
         If (nm < NmPerCm) Then
-            Return ToString(LengthUnit.μm, 1)        ' 0,0..99,9 μm
+            Return ToString(LengthUnit.μm, 1)        ' 0,0..9.990,0 μm
         ElseIf (nm < NmPerDm) Then
-            Return ToString(LengthUnit.μm, 1)       ' 1,0..999,9 μm
+            Return ToString(LengthUnit.μm, 1)       ' 10.000,0..99.990,0 μm
         ElseIf (nm < NmPerM) Then
             Return ToString(LengthUnit.mm, 2)       ' 1,00..999,99 mm
         ElseIf (nm < NmPerDam) Then

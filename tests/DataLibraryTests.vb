@@ -221,6 +221,20 @@ Public Class DataLibraryTests
     End Sub
 
     <Fact>
+    Public Sub Import_ARowWithAValueNotOfTheColumnTypeIsSkippedWhenIgnoringRowsWithErrors()
+        Dim Csv As String = Path.Combine(TestEnv.NewFolder(), "in.csv")
+        File.WriteAllLines(Csv, {"Codice;Ore", "1001;7", "1002;", "1003;8"})
+        Dim Def As New Import.ImportDefinition
+        Def.Fields.Add(New Import.FieldDefinition("Code|System.String|Codice|0|NULL|1|1"))
+        Def.Fields.Add(New Import.FieldDefinition("Hours|System.Decimal|Ore|0|NULL|1|0"))
+        Using F As Import.SpreadsheetFileBase = Import.GetSpreadsheetFile(Csv)
+            Assert.Equal({"1001", "1003"}, F.ExportToDataTable(Def).Rows.Cast(Of DataRow).Select(Function(R) CStr(R("Code"))))
+            Def.IgnoreRowsWithErrors = False
+            Assert.Throws(Of ApplicationException)(Function() F.ExportToDataTable(Def))
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Import_DefinitionSavedToAFileLoadsBack()
         Dim Folder As String = TestEnv.NewFolder()
         Dim Def As New Import.ImportDefinition With {.Filename = Path.Combine(Folder, "in.csv")}

@@ -789,7 +789,14 @@ Public Class Import
                                 ' export, not just this row.
                                 If Not ColumnNames.ContainsKey(FieldDef.ImportColumnName) Then Throw New ApplicationException("Colonna configurata per il campo " & FieldDef.FieldName & " """ & FieldDef.ImportColumnName & """ non presente")
                                 FieldImportIndex = ColumnNames(FieldDef.ImportColumnName)
-                                DR(FieldDef.FieldName) = OnGetFieldValue(FieldImportIndex)
+                                ' A value that does not convert to the column type drops the row
+                                ' when IgnoreRowsWithErrors is set, otherwise aborts the export.
+                                Try
+                                    DR(FieldDef.FieldName) = OnGetFieldValue(FieldImportIndex)
+                                Catch ex As ArgumentException When Definition.IgnoreRowsWithErrors
+                                    Escluso = True
+                                    Exit For
+                                End Try
                             End If
                             ' A row whose mandatory field is null is dropped without any message.
                             ' The remaining fields are not filled because the row is discarded. An

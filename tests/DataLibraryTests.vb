@@ -42,6 +42,29 @@ Public Class DataLibraryTests
         Assert.Equal(3L, CLng(NewDM(Folder).ExecuteScalar("SELECT COUNT(*) FROM People")))
     End Sub
 
+    Private Class Person
+        Inherits DataClass
+        Public Name As String
+        Public Hours As Integer = 8
+        Private Note As String = "kept"
+        Public ReadOnly Property NoteValue As String
+            Get
+                Return Note
+            End Get
+        End Property
+    End Class
+
+    <Fact>
+    Public Sub DataClass_MembersWhoseColumnTheRowLacksKeepTheirValue()
+        Dim DT As New DataTable
+        DT.Columns.Add("Name", GetType(String))
+        Dim P As New Person
+        P.LoadFromDataRow(DT.Rows.Add("Mario Rossi"))
+        Assert.Equal("Mario Rossi", P.Name)
+        Assert.Equal(8, P.Hours)
+        Assert.Equal("kept", P.NoteValue)
+    End Sub
+
     Private Shared ReadOnly DataDir As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data"))
 
     ''' <summary>Runs the upgrade (its dialogs confirmed) of the folder's scripts on the folder's test.s3db</summary>

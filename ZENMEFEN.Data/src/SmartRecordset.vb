@@ -88,6 +88,9 @@ Public MustInherit Class DataClass
                 'Value was not found
                 Throw New ArgumentException( _
                            String.Format("The {0} field in the table was not found and it's not optional", FieldName))
+            Else
+                'Optional value not found: the member keeps its value
+                Continue For
             End If
 
             If Not IsNull(Value) Then

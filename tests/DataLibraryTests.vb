@@ -65,6 +65,14 @@ Public Class DataLibraryTests
         Assert.Equal("kept", P.NoteValue)
     End Sub
 
+    <Fact>
+    Public Sub Connectors_GiveTheODBCControlAsTheyReportIt()
+        Assert.True(ZENMEFEN.Data.WinForms.Connectors.IsConnectorImplemented(DataMaster.DataProviderEnum.ODBC))
+        Using C As ZENMEFEN.Data.WinForms.ConnectorControlBase = ZENMEFEN.Data.WinForms.Connectors.GetConnectorControl(DataMaster.DataProviderEnum.ODBC)
+            Assert.IsType(Of ZENMEFEN.Data.WinForms.ODBCConnector)(C)
+        End Using
+    End Sub
+
     Private Shared ReadOnly DataDir As String = Path.GetFullPath(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "data"))
 
     ''' <summary>Runs the upgrade (its dialogs confirmed) of the folder's scripts on the folder's test.s3db</summary>

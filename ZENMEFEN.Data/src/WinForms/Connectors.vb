@@ -55,8 +55,7 @@ Public Class Connectors
     End Property
 
     ''' <summary>
-    ''' Both Oracle variants return OracleConnector, and each call creates a new control. ODBC
-    ''' passes the check above but reaches Case Else.
+    ''' Both Oracle variants return OracleConnector, and each call creates a new control.
     ''' </summary>
     Public Shared ReadOnly Property GetConnectorControl(ByVal Provider As DataMaster.DataProviderEnum) As ConnectorControlBase
         Get
@@ -73,6 +72,9 @@ Public Class Connectors
 
                 Case DataMaster.DataProviderEnum.SunOracle
                     Return New OracleConnector
+
+                Case DataMaster.DataProviderEnum.ODBC
+                    Return New ODBCConnector
 
                 Case Else
                     Throw New NotImplementedException("La finestra di dialogo per il provider " & Provider.ToString() & " non è gestita")

@@ -155,6 +155,24 @@ Public Class DialogRulesTests
     End Sub
 
     <Fact>
+    Public Sub InputBox2_WithoutTheTouchInterfaceStillHidesAPasswordAndTakesOnlyNumbers()
+        Dim Masked As Boolean = False
+        Using T As New Timer With {.Interval = 200}
+            AddHandler T.Tick, Sub()
+                                   Dim Dlg As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(F) F.Modal)
+                                   If Dlg Is Nothing Then Return
+                                   T.Stop()
+                                   Masked = Dlg.Controls.OfType(Of TextBox).First.UseSystemPasswordChar
+                                   Dlg.DialogResult = DialogResult.Cancel
+                               End Sub
+            T.Start()
+            Assert.Null(InputBox2.Show("Codice", "Teleassistenza", "", InputBox2Options.Password))
+        End Using
+        Assert.True(Masked)
+        Assert.Equal("13", TypeIntoInputBox("1a3", InputBox2Options.OnlyIntNumbers))
+    End Sub
+
+    <Fact>
     Public Sub MessageBox2_TouchAbortButtonAnswersAbort()
         Options.TouchFriendlyInterface = True
         Try

@@ -8,7 +8,9 @@ Public Class InputBox2
 
         Try
             'Crea il componente a seconda delle opzioni attive
-            If Global.ZENMEFEN.WinForms.Options.pTouchFriendlyInterface Then
+            ' The standard InputBox can neither hide a password nor refuse characters, so any
+            ' option takes the touch dialog, which honours them.
+            If Global.ZENMEFEN.WinForms.Options.pTouchFriendlyInterface OrElse Options <> InputBox2Options.None Then
                 Dlg = New _TouchInputBox
             Else
                 ' The standard InputBox returns an empty string both on Cancel and on empty input,

@@ -36,6 +36,13 @@ Public Class DialogRulesTests
             Assert.Equal(DialogResult.OK, ClickOK(Dlg))
             Assert.Equal({"127.0.8.2", "255.255.0.0", "127.0.8.254"}, {Dlg.SelectedIPAddress.ToString, Dlg.SelectedSubnetMask.ToString, Dlg.SelectedGateway.ToString})
             Assert.Equal(5005, Dlg.SelectedTCPPort)
+            ' Terminal not updated: subnet mask and gateway are hidden and not checked
+            Find(Of CheckBox)(Dlg, "UpdateTermCheckBox").Checked = False
+            Find(Of TextBox)(Dlg, "SubnetMaskTextBox").Text = ""
+            Find(Of TextBox)(Dlg, "GatewayTextBox").Text = ""
+            Assert.Equal(DialogResult.OK, ClickOK(Dlg))
+            Assert.Null(Dlg.SelectedGateway)
+            Find(Of CheckBox)(Dlg, "UpdateTermCheckBox").Checked = True
             ' DHCP: no address to check
             Find(Of RadioButton)(Dlg, "DHCPRadioButton").Checked = True
             Find(Of TextBox)(Dlg, "IPAddressTextbox").Text = ""

@@ -177,8 +177,8 @@ Public Class IPAddressChangeDialog
                     Me.ErrorProvider.SetError(Me.IPAddressTextbox, Nothing)
                 End If
 
-                ' Subnet mask and gateway are checked only while the terminal panel is shown.
-                If Me.UpdatePanel.Visible Then
+                ' Subnet mask and gateway are checked only while shown, that is while the terminal is updated.
+                If Me.UpdateTermCheckBox.Checked Then
                     'Test Subnet mask
                     If Not IPAddress.TryParse(Me.SubnetMaskTextBox.Text, CheckAddress) Then
                         e.Cancel = True

@@ -350,6 +350,25 @@ Public Class MaintenanceTests
     End Sub
 
     <Fact>
+    Public Sub Shift_CancelWhileTheRunIsBusyKeepsTheDialogOpenUntilTheRunEnds()
+        Punch(AddUser("1"), New Date(2024, 3, 4, 8, 0, 0))
+        DM.CloseConnection()
+        Using Dlg As New ShiftElabDialog, T As New Timer With {.Interval = 200}
+            Dim Started As Boolean = False
+            ' Starts the run and cancels it at once; once the run has ended, Cancel again closes the dialog
+            AddHandler T.Tick, Sub()
+                                   If Not Dlg.Visible OrElse Not Dlg.OKBtn.Enabled Then Return
+                                   If Not Started Then Dlg.OKBtn.PerformClick() : Started = True
+                                   Dlg.CancelBtn.PerformClick()
+                               End Sub
+            T.Start()
+            Answer(Sub() Assert.Equal(DialogResult.Cancel, Dlg.ShowDialog()))
+            Assert.True(Started)
+            Assert.False(Dlg.BackgroundWorker.IsBusy)
+        End Using
+    End Sub
+
+    <Fact>
     Public Sub Shift_AnExitOnlyWithinTheMaximumHoursOfItsEntry()
         Dim D As New Date(2024, 3, 4)
         Dim Times As Date() = {D.AddHours(22), D.AddDays(1).AddHours(10), D.AddDays(1).AddHours(12), D.AddDays(2), D.AddDays(2).AddHours(20)}

@@ -25,6 +25,9 @@ Public Class ShiftElabDialog
     End Sub
 
     Private Sub ShiftElabDialog_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+        ' Setting CancelButton gives the button the Cancel result, which would close the dialog
+        ' before CancelBtn_Click could wait for a busy run: the handler closes it instead.
+        Me.CancelBtn.DialogResult = Windows.Forms.DialogResult.None
         Try
             UI.RegisterControl(Me.OKBtn, My.Resources.Spunta64)
             UI.RegisterControl(Me.CancelBtn, My.Resources.Cancel64)

@@ -71,7 +71,11 @@ Module AutoUpdate
                 Else
                     AddLog(EventType.Error, "Errore in EndCheckUpdatesCallBack", ex)
                 End If
-                MainFrm.BeginInvoke(Sub() MainFrm.ControllaAggiornamentiToolStripMenuItem.Enabled = True)
+                ' As every other failure of the check: the menu item back and the after-load step
+                MainFrm.BeginInvoke(Sub()
+                                        MainFrm.ControllaAggiornamentiToolStripMenuItem.Enabled = True
+                                        MainFrm.OnAfterLoadLastStep()
+                                    End Sub)
             End Try
         End If
     End Sub

@@ -226,6 +226,17 @@ Public Class UserJobsTests
         Assert.Equal(UserPrivileges.Enroller, DB.GetAllUsers().Single.Type)
     End Sub
 
+    ' The dialog edits a clone: the clone's fingerprints are its own, the original's stay the original's
+    <Fact>
+    Public Sub UserClone_LeavesTheOriginalsFingerprintsAlone()
+        Dim U As New DBUserInfo With {.Code = "1", .Surname = "Rossi"}
+        U.Fingerprints.Add(U, New Byte() {1, 2, 3})
+        Dim C As DBUserInfo = CType(U.Clone, DBUserInfo)
+        Assert.Same(U, U.Fingerprints.Single.User)
+        Assert.Same(C, C.Fingerprints.Single.User)
+        Assert.Equal(New Byte() {1, 2, 3}, C.Fingerprints.Single.Fingerprint)
+    End Sub
+
     <Fact>
     Public Sub ReadRFIDFromDevice_TakesTheBadgeFromTheTerminalsEvent()
         Using S As StandIn = Start("127.0.3.4")

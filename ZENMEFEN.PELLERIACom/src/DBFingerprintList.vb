@@ -131,7 +131,7 @@ Public Class DBFingerprintList
   Public Function Clone() As Object Implements System.ICloneable.Clone
     Dim ris As New DBFingerprintList
     For Each X In Me
-      ris.Add(X)
+      ris.Add(DirectCast(X.Clone, DBFingerprintInfo))
     Next
     ' Keeps the source's Changed state rather than the True set by the adds above.
     ris.Changed = Changed

@@ -316,4 +316,15 @@ Public Class TimeCardTests
         Assert.Equal(New TimeSpan(11, 0, 0), S.UserWorkedTime) ' 3:00 + 5:30 + 2:30
     End Sub
 
+    <Fact>
+    Public Sub Rules_MonthSummaryLeavesOutAPunchOfThePreviousMonthsLastVirtualDay()
+        Start()
+        MainModule.Config.VirtualMidnightTime = New TimeSpan(4, 0, 0)
+        ' April 1st 01:00 counts for March 31st, a day April has not; 08:00-12:00 is April 1st
+        Punch(Verdi, T1, "2024-04-01 01:00", "2024-04-01 08:00", "2024-04-01 12:00")
+        Dim S = TimbEditResultInfoList.LoadFromDB(Verdi, #4/1/2024#, #5/1/2024#).CalcMonthSummary(2024, 4)
+        Assert.Equal(1, S.UserWorkedDays)
+        Assert.Equal(New TimeSpan(4, 0, 0), S.UserWorkedTime)
+    End Sub
+
 End Class

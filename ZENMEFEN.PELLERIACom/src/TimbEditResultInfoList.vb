@@ -271,12 +271,14 @@ Public Class TimbEditResultInfoList
             End If
         Next
 
-        ' Every non-deleted item is counted, whatever its date. Year and Month only shape the day
-        ' table. Pairing restarts at each virtual day.
+        ' Every non-deleted item whose virtual day falls in Year and Month is counted; one of
+        ' another month's virtual day belongs to that month's summary. Pairing restarts at each
+        ' virtual day.
         For Each T As TimbEditResultInfo In OrderBy(Function(Item) Item.DateTime)
             If Not T.IsDeleted Then
                 y = T.DateTime
                 D = y.Subtract(Config.VirtualMidnightTime)
+                If D.Year <> Year OrElse D.Month <> Month Then Continue For
                 Worked(D.Day) = True
                 If D.Date <> DLast Then
                     DLast = D.Date

@@ -59,6 +59,7 @@ Partial Class ShiftElabDialog
         'CancelBtn
         '
         Me.CancelBtn.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.CancelBtn.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.CancelBtn.Image = My.Resources.Resources.Cancel24
         Me.CancelBtn.ImageAlign = System.Drawing.ContentAlignment.MiddleRight
         Me.CancelBtn.Location = New System.Drawing.Point(293, 9)
